@@ -1,0 +1,462 @@
+Option Strict On
+
+Partial Public Class Form91
+    Inherits Form
+
+    ''' <summary>
+    ''' Draws a low-tension curve from (ax, ay) to (bx, by) that bows to one side, and writes a
+    ''' label beside its middle. syurui = 1 bows to the right of the a→b direction on screen (y
+    ''' grows downward); any other value bows to the left. When bai &lt;= 0 the label is sh;
+    ''' otherwise it is the length divided by bai.
+    ''' </summary>
+    Sub senho3(ax As Integer, ay As Integer, bx As Integer, by As Integer, bai As Integer, syurui As Integer, sh As String, sen As Boolean)
+        'ラジアンの測り方をデグリーに変更
+        Dim g_smDP1 As Single = CType(Math.Atan2(by - ay, bx - ax) * 180 / Math.PI, Single)
+        Dim g_smDP3, g_smDP4 As Single
+        Dim g_smDP25 As String
+        Dim g_smDP26 As String
+        Dim g_smDP27, g_smDP28, g_smDP29, g_smDP30, g_smDP31, g_smDP32, g_smDP33, g_smDP34 As Integer
+        Dim g_smDP36, g_smDP37, g_smDP38, g_smDP39, g_smDP40, g_smDP41, g_smDP42 As Integer
+        Dim g_smDP45, g_smDP46, g_smDP47, g_smDP48, g_smDP49, g_smDP50, g_smDP51 As Integer
+        Dim g_smDP52 As Integer
+        '------ スーパーの直線の寸法設定
+        g_smDP52 = CType(Math.Sqrt(Math.Pow(CDbl(ax - bx), 2) + Math.Pow(CDbl(ay - by), 2)), Integer)
+        ' Control points sit 1/7, 2/7 and 3/7 of the way in from each end. Example: a length of
+        ' 140 gives 20, 40 and 60.
+        Dim g_smDP53 As Integer = CType(g_smDP52 / 7, Integer)
+        Dim g_smDP54 As Integer = CType(g_smDP52 * 2 / 7, Integer)
+        Dim g_smDP55 As Integer = CType(g_smDP52 * 3 / 7, Integer)
+        ' This is the angle whose tangent is 80/length, so longer chords bow wider, but not in
+        ' proportion to their length. A length of 140 gives about 29.7°; a length of 280 gives
+        ' about 16.0°.
+        g_smDP3 = CSng(Math.Abs(Math.Atan2(80, g_smDP52) * 180 / Math.PI))
+        ' Same idea with 110, giving a wider angle that is used only to place the label outside
+        ' the curve. A length of 140 gives about 38.2°.
+        g_smDP4 = CSng(Math.Abs(Math.Atan2(110, g_smDP52) * 180 / Math.PI))
+        '------- 中心点を求める
+        If syurui = 1 Then
+            ' The multipliers 1.3, 1.2 and 1.0, from the ends inward, make the curve leave a and b
+            ' steeply and flatten toward the middle. The b-side points mirror the a-side ones by
+            ' starting from 180° + chord angle with the sign flipped. For a length of 140 the
+            ' a-side points stand about 12, 23 and 30 px off the chord.
+            g_smDP27 = CType(ax + g_smDP53 * Math.Cos((g_smDP1 + g_smDP3 * 1.3) / 180 * Math.PI), Integer)
+            g_smDP33 = CType(ay + g_smDP53 * Math.Sin((g_smDP1 + g_smDP3 * 1.3) / 180 * Math.PI), Integer)
+            g_smDP28 = CType(ax + g_smDP54 * Math.Cos((g_smDP1 + g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP34 = CType(ay + g_smDP54 * Math.Sin((g_smDP1 + g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP29 = CType(ax + g_smDP55 * Math.Cos((g_smDP1 + g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP36 = CType(ay + g_smDP55 * Math.Sin((g_smDP1 + g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP30 = CType(bx + g_smDP55 * Math.Cos((180 + g_smDP1 - g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP37 = CType(by + g_smDP55 * Math.Sin((180 + g_smDP1 - g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP31 = CType(bx + g_smDP54 * Math.Cos((180 + g_smDP1 - g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP38 = CType(by + g_smDP54 * Math.Sin((180 + g_smDP1 - g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP32 = CType(bx + g_smDP53 * Math.Cos((180 + g_smDP1 - g_smDP3 * 1.3) / 180 * Math.PI), Integer)
+            g_smDP39 = CType(by + g_smDP53 * Math.Sin((180 + g_smDP1 - g_smDP3 * 1.3) / 180 * Math.PI), Integer)
+            ' These are two points 3/7 in from each end on the wider angle. Their midpoint is the
+            ' label anchor and lies on the chord's perpendicular bisector. A length of 140 puts it
+            ' about 37 px off the chord.
+            g_smDP45 = CType(ax + g_smDP55 * Math.Cos((g_smDP1 + g_smDP4 * 1) / 180 * Math.PI), Integer)
+            g_smDP47 = CType(ay + g_smDP55 * Math.Sin((g_smDP1 + g_smDP4 * 1) / 180 * Math.PI), Integer)
+            g_smDP46 = CType(bx + g_smDP55 * Math.Cos((180 + g_smDP1 - g_smDP4 * 1) / 180 * Math.PI), Integer)
+            g_smDP48 = CType(by + g_smDP55 * Math.Sin((180 + g_smDP1 - g_smDP4 * 1) / 180 * Math.PI), Integer)
+        Else
+            g_smDP27 = CType(ax + g_smDP53 * Math.Cos((g_smDP1 - g_smDP3 * 1.3) / 180 * Math.PI), Integer)
+            g_smDP33 = CType(ay + g_smDP53 * Math.Sin((g_smDP1 - g_smDP3 * 1.3) / 180 * Math.PI), Integer)
+            g_smDP28 = CType(ax + g_smDP54 * Math.Cos((g_smDP1 - g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP34 = CType(ay + g_smDP54 * Math.Sin((g_smDP1 - g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP29 = CType(ax + g_smDP55 * Math.Cos((g_smDP1 - g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP36 = CType(ay + g_smDP55 * Math.Sin((g_smDP1 - g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP30 = CType(bx + g_smDP55 * Math.Cos((180 + g_smDP1 + g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP37 = CType(by + g_smDP55 * Math.Sin((180 + g_smDP1 + g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP31 = CType(bx + g_smDP54 * Math.Cos((180 + g_smDP1 + g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP38 = CType(by + g_smDP54 * Math.Sin((180 + g_smDP1 + g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP32 = CType(bx + g_smDP53 * Math.Cos((180 + g_smDP1 + g_smDP3 * 1.3) / 180 * Math.PI), Integer)
+            g_smDP39 = CType(by + g_smDP53 * Math.Sin((180 + g_smDP1 + g_smDP3 * 1.3) / 180 * Math.PI), Integer)
+            g_smDP45 = CType(ax + g_smDP55 * Math.Cos((g_smDP1 - g_smDP4 * 1) / 180 * Math.PI), Integer)
+            g_smDP47 = CType(ay + g_smDP55 * Math.Sin((g_smDP1 - g_smDP4 * 1) / 180 * Math.PI), Integer)
+            g_smDP46 = CType(bx + g_smDP55 * Math.Cos((180 + g_smDP1 + g_smDP4 * 1) / 180 * Math.PI), Integer)
+            g_smDP48 = CType(by + g_smDP55 * Math.Sin((180 + g_smDP1 + g_smDP4 * 1) / 180 * Math.PI), Integer)
+        End If
+        ' Halving a Double and converting it to Integer rounds halves to even, so odd sums can
+        ' land one pixel either way.
+        g_smDP40 = CType((g_smDP45 + g_smDP46) / 2, Integer)
+        g_smDP41 = CType((g_smDP47 + g_smDP48) / 2, Integer)
+        g_smDP25 = ""
+        '文字列用
+        Dim g_smDP44 As Integer
+        If bai <= 0 Then
+            g_smDP26 = sh
+            If sen Then
+                g_smDP25 = "cm"
+            End If
+            g_smDP26 = g_smDP26 & g_smDP25
+            ' Half the label width, assuming 15 px per character, so the text is centred on the
+            ' anchor. "12cm" gives 30.
+            g_smDP44 = CType(g_smDP26.Length / 2 * 15, Integer)
+            ' Under binary string comparison this is true when the text starts with a lowercase
+            ' a–z, since "{" follows "z". Such labels use fntcc and sit 8 px higher.
+            If g_smDP26 >= "a" And g_smDP26 < "{" Then
+                g.DrawString(g_smDP26, fntcc, Brushes.Black, CType(g_smDP40 - g_smDP44, Single), CType(g_smDP41 - 20, Single))
+            Else
+                g.DrawString(g_smDP26, fnt1, Brushes.Black, CType(g_smDP40 - g_smDP44, Single), CType(g_smDP41 - 12, Single))
+            End If
+        Else
+            ' bai > 0 here. Math.Round rounds halves to even: 70/20 gives "4" and 50/20 gives "2".
+            g_smDP26 = Math.Round(g_smDP52 / bai).ToString
+            If sen Then
+                g_smDP25 = "cm"
+            End If
+            g_smDP26 = g_smDP26 & g_smDP25
+            g_smDP44 = CType(g_smDP26.Length / 2 * 15, Integer)
+            If g_smDP26 >= "a" And g_smDP26 < "{" Then
+                g.DrawString(g_smDP26, fntcc, Brushes.Black, CType(g_smDP40 - g_smDP44, Single), CType(g_smDP41 - 20, Single))
+            Else
+                g.DrawString(g_smDP26, fnt1, Brushes.Black, CType(g_smDP40 - g_smDP44, Single), CType(g_smDP41 - 12, Single))
+            End If
+        End If
+
+        Dim ten1 As New Point(ax, ay)
+        Dim ten2 As New Point(g_smDP27, g_smDP33)
+        Dim ten3 As New Point(g_smDP28, g_smDP34)
+        Dim ten4 As New Point(g_smDP29, g_smDP36)
+        Dim ten5 As New Point(g_smDP30, g_smDP37)
+        Dim ten6 As New Point(g_smDP31, g_smDP38)
+        Dim ten7 As New Point(g_smDP32, g_smDP39)
+        Dim ten8 As New Point(bx, by)
+        Dim p() As Point = {ten1, ten2, ten3, ten4, ten5, ten6, ten7, ten8}
+        ' A tension of 0.2 keeps the spline close to straight segments between the eight points,
+        ' so it cannot swing far past them.
+        g.DrawCurve(pen1b, p, 0.2F)
+    End Sub
+    ''' <summary>
+    ''' Draws the same bowed curve, dashed, with a label. Nothing is drawn when write is False.
+    ''' modori selects the label: 0 = sh, 1 = length/bai, 2 = sh with "#num/den#" fractions and √, 3
+    ''' = length/bai without the side shift. Returns length/bai for modori 0 and 1, the pixel length
+    ''' for 2 and 3, and 0 for any other modori.
+    ''' </summary>
+    Function Senatai(ByVal ax As Integer, ByVal ay As Integer, ByVal bx As Integer, ByVal by As Integer, ByVal bai As Integer, syurui As Integer, sh As String, sen As Boolean, modori As Integer, write As Boolean) As Integer
+        '    ラジアンの測り方をデグリーに変更 
+        Dim g_smDP1, g_smDP3, g_smDP4 As Single
+        Dim g_smDP25, g_smDP26, g_smDP27 As String
+        Dim g_smDP28, g_smDP29, g_smDP30, g_smDP31, g_smDP32, g_smDP33, g_smDP34, g_smDP35, g_smDP36, g_smDP37, g_smDP38, g_smDP39, g_smDP40, g_smDP41, g_smDP42 As Integer
+        Dim g_smDP43, g_smDP44, g_smDP45, g_smDP46, g_smDP51, g_smDP52, g_smDP53, g_smDP54 As Integer
+        Dim g_smDP57, g_smDPx, g_smDPy As Integer
+        ' Chord midpoint. g_smDP57 is later reused as half the label width, so the closeness test
+        ' below must stay before the Select Case.
+        g_smDP57 = CType((ax + bx) / 2, Integer)
+        g_smDPx = CType((ay + by) / 2, Integer)
+        ' This changes the shared npen even when write is False, so any later drawing with npen is
+        ' dashed as well.
+        npen.DashPattern = {4.0F, 4.0F, 4.0F, 4.0F}
+        g_smDP1 = CType(Math.Atan2(by - ay, bx - ax) * 180 / Math.PI, Single)
+        g_smDP51 = CType(Math.Sqrt(Math.Pow(CDbl(ax - bx), 2) + Math.Pow(CDbl(ay - by), 2)), Integer)
+        g_smDP52 = CType(g_smDP51 / 7, Integer)
+        g_smDP53 = CType(g_smDP51 * 2 / 7, Integer)
+        g_smDP54 = CType(g_smDP51 * 3 / 7, Integer)
+        g_smDP3 = CSng(Math.Abs(Math.Atan2(80, g_smDP51) * 180 / Math.PI))
+        g_smDP4 = CSng(Math.Abs(Math.Atan2(110, g_smDP51) * 180 / Math.PI))
+        If syurui = 1 Then
+            ' The end multiplier here is 1.5 instead of 1.3, so this curve leaves a and b more
+            ' steeply than in senho3.
+            g_smDP28 = CType(ax + g_smDP52 * Math.Cos((g_smDP1 + g_smDP3 * 1.5) / 180 * Math.PI), Integer)
+            g_smDP34 = CType(ay + g_smDP52 * Math.Sin((g_smDP1 + g_smDP3 * 1.5) / 180 * Math.PI), Integer)
+            g_smDP29 = CType(ax + g_smDP53 * Math.Cos((g_smDP1 + g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP35 = CType(ay + g_smDP53 * Math.Sin((g_smDP1 + g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP30 = CType(ax + g_smDP54 * Math.Cos((g_smDP1 + g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP37 = CType(ay + g_smDP54 * Math.Sin((g_smDP1 + g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP31 = CType(bx + g_smDP54 * Math.Cos((180 + g_smDP1 - g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP38 = CType(by + g_smDP54 * Math.Sin((180 + g_smDP1 - g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP32 = CType(bx + g_smDP53 * Math.Cos((180 + g_smDP1 - g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP39 = CType(by + g_smDP53 * Math.Sin((180 + g_smDP1 - g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP33 = CType(bx + g_smDP52 * Math.Cos((180 + g_smDP1 - g_smDP3 * 1.5) / 180 * Math.PI), Integer)
+            g_smDP40 = CType(by + g_smDP52 * Math.Sin((180 + g_smDP1 - g_smDP3 * 1.5) / 180 * Math.PI), Integer)
+            g_smDP43 = CType(ax + g_smDP54 * Math.Cos((g_smDP1 + g_smDP4 * 1) / 180 * Math.PI), Integer)
+            g_smDP45 = CType(ay + g_smDP54 * Math.Sin((g_smDP1 + g_smDP4 * 1) / 180 * Math.PI), Integer)
+            g_smDP44 = CType(bx + g_smDP54 * Math.Cos((180 + g_smDP1 - g_smDP4 * 1) / 180 * Math.PI), Integer)
+            g_smDP46 = CType(by + g_smDP54 * Math.Sin((180 + g_smDP1 - g_smDP4 * 1) / 180 * Math.PI), Integer)
+        Else
+            g_smDP28 = CType(ax + g_smDP52 * Math.Cos((g_smDP1 - g_smDP3 * 1.5) / 180 * Math.PI), Integer)
+            g_smDP34 = CType(ay + g_smDP52 * Math.Sin((g_smDP1 - g_smDP3 * 1.5) / 180 * Math.PI), Integer)
+            g_smDP29 = CType(ax + g_smDP53 * Math.Cos((g_smDP1 - g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP35 = CType(ay + g_smDP53 * Math.Sin((g_smDP1 - g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP30 = CType(ax + g_smDP54 * Math.Cos((g_smDP1 - g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP37 = CType(ay + g_smDP54 * Math.Sin((g_smDP1 - g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP31 = CType(bx + g_smDP54 * Math.Cos((180 + g_smDP1 + g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP38 = CType(by + g_smDP54 * Math.Sin((180 + g_smDP1 + g_smDP3 * 1) / 180 * Math.PI), Integer)
+            g_smDP32 = CType(bx + g_smDP53 * Math.Cos((180 + g_smDP1 + g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP39 = CType(by + g_smDP53 * Math.Sin((180 + g_smDP1 + g_smDP3 * 1.2) / 180 * Math.PI), Integer)
+            g_smDP33 = CType(bx + g_smDP52 * Math.Cos((180 + g_smDP1 + g_smDP3 * 1.5) / 180 * Math.PI), Integer)
+            g_smDP40 = CType(by + g_smDP52 * Math.Sin((180 + g_smDP1 + g_smDP3 * 1.5) / 180 * Math.PI), Integer)
+            g_smDP43 = CType(ax + g_smDP54 * Math.Cos((g_smDP1 - g_smDP4 * 1) / 180 * Math.PI), Integer)
+            g_smDP45 = CType(ay + g_smDP54 * Math.Sin((g_smDP1 - g_smDP4 * 1) / 180 * Math.PI), Integer)
+            g_smDP44 = CType(bx + g_smDP54 * Math.Cos((180 + g_smDP1 + g_smDP4 * 1) / 180 * Math.PI), Integer)
+            g_smDP46 = CType(by + g_smDP54 * Math.Sin((180 + g_smDP1 + g_smDP4 * 1) / 180 * Math.PI), Integer)
+        End If
+        g_smDP42 = CType((g_smDP43 + g_smDP44) / 2, Integer)
+        g_smDPy = CType((g_smDP45 + g_smDP46) / 2, Integer)
+        ' If the anchor is within about 31.6 px (√1000) of the chord midpoint, it is pushed
+        ' outward along x by a factor of 1.8, so 20 px becomes 36. Only x moves, so for a
+        ' near-horizontal chord, whose anchor offset is vertical, this changes little.
+        If Math.Pow(CDbl(g_smDP42 - g_smDP57), 2) + Math.Pow(CDbl(g_smDPy - g_smDPx), 2) < 1000 Then
+            g_smDP42 = CType((g_smDP42 - g_smDP57) * 1.8 + g_smDP57, Integer)
+        End If
+        ' Moves the anchor 10 px left for syurui = 1 and 10 px right otherwise, before the
+        ' per-mode shifts are applied.
+        If syurui = 1 Then
+            g_smDP42 = g_smDP42 - 10
+        Else
+            g_smDP42 = g_smDP42 + 10
+        End If
+        g_smDP25 = ""
+        Dim g_smDP47, g_smDP48, g_smDP49, g_smDP50 As Integer
+        Dim g_wk As Integer
+        Select Case modori
+            Case 0 '' 基本（セット取得するため）
+                g_smDP26 = sh
+                If sen Then
+                    g_smDP25 = "cm"
+                End If
+                g_smDP27 = g_smDP26 & g_smDP25
+                ' Half the width of label plus unit at 15 px per character. This overwrites the
+                ' chord midpoint x.
+                g_smDP57 = CType(g_smDP27.Length / 2 * 15, Integer)
+                If write = True Then
+                    ' Both operands equal sh here. The test is true for text starting with a
+                    ' lowercase a–z under binary comparison.
+                    If sh >= "a" And g_smDP26 < "{" Then
+                        If syurui = 1 Then
+                            ' Combined with the 10 px move above, the net shift is +10 px for
+                            ' syurui = 1 and -10 px otherwise.
+                            g_smDP42 = g_smDP42 + 20
+                        Else
+                            g_smDP42 = g_smDP42 - 20
+                        End If
+                        g.DrawString(g_smDP26, fntcc, Brushes.Black, CType(g_smDP42 - g_smDP57, Single), CType(g_smDPy - 18, Single))
+                        ' The unit is drawn in fnt1 after the fntcc text, assuming 15 px per
+                        ' character plus a 2 px gap.
+                        g.DrawString(g_smDP25, fnt1, Brushes.Black, CType(g_smDP42 - g_smDP57 + (g_smDP26.Length) * 15 + 2, Single), CType(g_smDPy - 12, Single))
+                    Else
+                        g_smDP26 = sh
+                        g_smDP47 = CType(g_smDP42 - g_smDP57, Integer)
+                        g_smDP48 = 0
+                        g_smDP49 = 0
+                        ' Draws one character per pass and consumes sh from the front. Each
+                        ' character advances 14 px, but "√" advances 19 so the radicand starts
+                        ' clear of the sign. An empty sh draws nothing here.
+                        For i As Integer = 1 To g_smDP26.Length
+                            If Microsoft.VisualBasic.Left(g_smDP26, 1) = "√" Then
+                                g.DrawString("√", fnt1, Brushes.Black, CType(g_smDP47, Single), CType(g_smDPy - 12, Single))
+                                g_smDP47 = g_smDP47 + 14 + 5
+                                ' Start of the overline. Only the last "√" counts, and 0 means no
+                                ' root was seen.
+                                g_smDP48 = g_smDP47
+                            Else
+                                g.DrawString(Microsoft.VisualBasic.Left(g_smDP26, 1), fnt1, Brushes.Black, CType(g_smDP47, Single), CType(g_smDPy - 12, Single))
+                                g_smDP47 = g_smDP47 + 14
+                            End If
+
+                            g_smDP26 = g_smDP26.Substring(1)
+                        Next
+                        g_smDP49 = g_smDP47 + 7
+                        If g_smDP48 <> 0 Then
+                            ' The overline runs from just after the last root to 7 px past the
+                            ' last character. For "2√3" starting at x0 it spans x0+33 to x0+54.
+                            g.DrawLine(pen2b, g_smDP48, g_smDPy - 12 + 2, g_smDP49, g_smDPy - 12 + 1)
+                        End If
+                        g.DrawString(g_smDP25, fnt1, Brushes.Black, CType(g_smDP47 + 5, Single), CType(g_smDPy - 12, Single))
+                    End If
+                End If
+                ' bai must be nonzero here. A zero divisor gives infinity or NaN, and converting
+                ' that to Integer throws OverflowException. Halves round to even, so 70/20 returns
+                ' 4.
+                g_wk = CType(g_smDP51 / bai, Integer)
+            Case 1 '' 個数
+                ' Uses the same rounding as the return value, so the label and the result agree.
+                g_smDP26 = Math.Round(g_smDP51 / bai).ToString
+                If sen Then
+                    g_smDP25 = "cm"
+                End If
+                g_smDP27 = g_smDP26 & g_smDP25
+                g_smDP57 = CType(g_smDP27.Length / 2 * 15, Integer)
+                If write = True Then
+                    If syurui = 1 Then
+                        g_smDP42 = g_smDP42 + 20
+                    Else
+                        g_smDP42 = g_smDP42 - 20
+                    End If
+                    If g_smDP26 >= "a" And g_smDP26 < "{" Then
+                        g.DrawString(g_smDP26, fntcc, Brushes.Black, CType(g_smDP42 - g_smDP57, Single), CType(g_smDPy - 18, Single))
+                        g.DrawString(g_smDP25, fnt1, Brushes.Black, CType(g_smDP42 - g_smDP57 + (g_smDP26.Length) * 15 + 2, Single), CType(g_smDPy - 12, Single))
+                    Else
+                        g.DrawString(g_smDP26, fnt1, Brushes.Black, CType(g_smDP42 - g_smDP57, Single), CType(g_smDPy - 12, Single))
+                        g.DrawString(g_smDP25, fnt1, Brushes.Black, CType(g_smDP42 - g_smDP57 + (g_smDP26.Length) * 15, Single), CType(g_smDPy - 12, Single))
+                    End If
+                End If
+                g_wk = CType(g_smDP51 / bai, Integer)
+            Case 2 '完全 スーパーとその下の数値表示の調整
+                g_smDP26 = sh
+                If sen Then
+                    g_smDP25 = "cm"
+                End If
+                g_smDP27 = g_smDP26 & g_smDP25
+                g_smDP57 = CType(g_smDP27.Length / 2 * 15, Integer)
+                If write = True Then
+                    ' Fraction format is "#numerator/denominator#". sh must contain "/" and then a
+                    ' second "#". If either is missing, IndexOf gives -1 and Left throws
+                    ' ArgumentException.
+                    If Microsoft.VisualBasic.Left(g_smDP26, 1) = "#" Then
+                        g_smDP26 = sh
+                        g_smDP47 = CType(g_smDP42 - g_smDP57, Integer)
+                        ' Fraction baseline, 9 px below the anchor's y. Relative to it, the
+                        ' numerator sits at -13, the bar at +13 and the denominator at +11.
+                        g_smDP50 = CType(g_smDPy - 20 + 11, Integer)
+                        g_smDP26 = g_smDP26.Remove(0, 1) & " "
+                        Dim 分子 As Integer = g_smDP26.IndexOf("/")
+                        Dim 分子２ As String = Microsoft.VisualBasic.Left(g_smDP26, 分子)
+                        g_smDP26 = g_smDP26.Remove(0, 分子 + 1) & "   　  "
+                        Dim 分母 As Integer = g_smDP26.IndexOf("#")
+                        Dim 分母２ As String = Microsoft.VisualBasic.Left(g_smDP26, 分母)
+                        g_smDP26 = g_smDP26.Remove(0, 分母) & "    　 "
+                        Dim 数 As Integer
+                        Dim 位置 As Integer
+                        Dim 数４ As Integer
+                        Dim 数５ As Integer
+                        ' A numerator of "0" is shown as a plain 0, and a denominator of "1" shows
+                        ' the numerator alone; neither gets a bar.
+                        If 分子２ = "0" Then
+                            g.DrawString("0", fnt1, Brushes.Black, CType(g_smDP47 + 数, Single), CType(g_smDP50, Single))
+                            数 = 数 + 15
+                            位置 = 位置 + 1
+                        ElseIf 分母２ = "1" Then
+                            g.DrawString(分子２, fnt1, Brushes.Black, CType(g_smDP47 + 数, Single), CType(g_smDP50, Single))
+                            数 = 数 + 分子２.Length * 15
+                            位置 = 位置 + 分子２.ToString.Length
+                        Else
+                            If 分子２.ToString.Length < 分母２.ToString.Length Then
+                                ' Centres the shorter numerator by shifting it 7 px (half of a 14
+                                ' px character) per missing digit. Example: in 3/12 the 3 moves
+                                ' right by 7.
+                                Dim 数２ As Integer = (分母２.ToString.Length - 分子２.ToString.Length) * 7
+                                g.DrawString(分子２.ToString, fnt1, Brushes.Black, CType(g_smDP47 + 数 + 5 + 数２, Single), CType(g_smDP50 - 13, Single))
+                                g.DrawString(分母２.ToString, fnt1, Brushes.Black, CType(g_smDP47 + 数 + 5, Single), CType(23 + g_smDP50 - 12, Single))
+                                数５ = 分母２.ToString.Length * 13 + 5
+                                ' The bar is 13 px per denominator character plus 7, so two digits
+                                ' give 33 px.
+                                g.DrawLine(pen2b, g_smDP47 + 数 + 5, 25 + g_smDP50 - 12, g_smDP47 + 数 + 数５ + 7, 25 + g_smDP50 - 12)
+                                数 = 数 + 数５ + 7 + 5
+                                位置 = 位置 + 分母２.ToString.Length + 1
+                            Else
+                                ' When the numerator is not shorter, the denominator is centred
+                                ' instead. It shifts 7 px per extra numerator character, plus 2 px
+                                ' more when the numerator contains a root.
+                                Dim 数２ As Integer = (分子２.ToString.Length - 分母２.ToString.Length) * 7
+                                Dim 数３ As Integer = CType(g_smDP47 + 数 + 5, Integer)
+                                数４ = 0
+                                Dim 判定1 As Integer = 0
+                                Dim 判定2 As Integer = 0
+                                Dim 判定3 As Integer = 0
+
+                                For i As Integer = 0 To 分子２.Length - 1
+                                    ' The numerator is drawn one character at a time so that a "√"
+                                    ' can take a 17 px advance and get an overline over what
+                                    ' follows. Only the last root counts.
+                                    If 分子２.Substring(i, 1) = "√" Then
+                                        g.DrawString("√", fnt1, Brushes.Black, CType(数３, Single), CType(g_smDP50 - 12, Single))
+                                        判定1 = CType(数３ + 15 + 5, Integer)
+                                        数３ = CType(数３ + 15 + 2, Integer)
+                                        数４ = 6
+                                        判定3 = 2
+                                    Else
+                                        g.DrawString(分子２.Substring(i, 1), fnt1, Brushes.Black, CType(数３, Single), CType(g_smDP50 - 13, Single))
+                                        数３ = CType(数３ + 14, Integer)
+                                    End If
+                                Next
+                                If 数４ = 6 Then
+                                    判定2 = CType(数３ + 5, Integer)
+                                    ' The overline runs from 20 px after the last root's left edge
+                                    ' to 5 px past the end of the numerator.
+                                    g.DrawLine(pen2b, 判定1, g_smDP50 - 10, 判定2, g_smDP50 - 10)
+                                End If
+                                g.DrawString(分母２.ToString, fnt1, Brushes.Black, CType(g_smDP47 + 数 + 5 + 数２ + 判定3, Single), CType(23 + g_smDP50 - 12, Single))
+                                数５ = 分子２.ToString.Length * 13 + 5
+                                ' 数４ widens the bar by 6 px when the numerator contains a root.
+                                g.DrawLine(pen2b, g_smDP47 + 数 + 5, 25 + g_smDP50 - 12, g_smDP47 + 数 + 数５ + 7 + 数４, 25 + g_smDP50 - 12)
+                            End If
+                        End If
+                        If sen = True Then
+                            g.DrawString(g_smDP25, fnt1, Brushes.Black, CType(g_smDP47 + 数 + 数５ + 7 + 数４ + 5, Single), CType(g_smDPy - 12, Single))
+                        End If
+                    Else
+                        If sh >= "a" And g_smDP26 < "{" Then
+                            If syurui = 1 Then
+                                ' Against the 10 px move above, the net shift here is 0, unlike
+                                ' modori 0.
+                                g_smDP42 = g_smDP42 + 20 - 10
+                            Else
+                                g_smDP42 = g_smDP42 - 20 + 10
+                            End If
+                            g.DrawString(g_smDP26, fntcc, Brushes.Black, CType(g_smDP42 - g_smDP57, Single), CType(g_smDPy - 18, Single))
+                            g.DrawString(g_smDP25, fnt1, Brushes.Black, CType(g_smDP42 - g_smDP57 + (g_smDP26.Length) * 15 + 2, Single), CType(g_smDPy - 12, Single))
+                        Else
+                            g_smDP26 = sh
+                            g_smDP47 = CType(g_smDP42 - g_smDP57, Integer)
+                            g_smDP48 = 0
+                            g_smDP49 = 0
+                            For i As Integer = 1 To g_smDP26.Length
+                                If Microsoft.VisualBasic.Left(g_smDP26, 1) = "√" Then
+                                    g.DrawString("√", fnt1, Brushes.Black, CType(g_smDP47, Single), CType(g_smDPy - 12, Single))
+                                    g_smDP47 = g_smDP47 + 14 + 5
+                                    g_smDP48 = g_smDP47
+                                Else
+                                    g.DrawString(Microsoft.VisualBasic.Left(g_smDP26, 1), fnt1, Brushes.Black, CType(g_smDP47, Single), CType(g_smDPy - 12, Single))
+                                    g_smDP47 = g_smDP47 + 14
+                                End If
+                                g_smDP26 = g_smDP26.Substring(1)
+                            Next
+                            g_smDP49 = g_smDP47 + 7
+                            If g_smDP48 <> 0 Then
+                                g.DrawLine(pen2b, g_smDP48, g_smDPy - 12 + 2, g_smDP49, g_smDPy - 12 + 1)
+                            End If
+                            If sen = True Then
+                                g.DrawString(g_smDP25, fnt1, Brushes.Black, CType(g_smDP47 + 5, Single), CType(g_smDPy - 12, Single))
+                            End If
+                        End If
+                    End If
+                End If
+                ' g_smDP51 is already an Integer, so this returns the pixel length unchanged. bai
+                ' is not used in modori 2.
+                g_wk = CType(Math.Round(g_smDP51), Integer)
+            Case 3
+                g_smDP26 = Math.Round(g_smDP51 / bai).ToString
+                If sen Then
+                    g_smDP25 = "cm"
+                End If
+                g_smDP27 = g_smDP26 & g_smDP25
+                g_smDP57 = CType(g_smDP27.Length / 2 * 15, Integer)
+                ' Unlike modori 1, the anchor gets no extra 20 px shift here.
+                If write = True Then
+                    If g_smDP26 >= "a" And g_smDP26 < "{" Then
+                        g.DrawString(g_smDP26, fntcc, Brushes.Black, CType(g_smDP42 - g_smDP57, Single), CType(g_smDPy - 18, Single))
+                        g.DrawString(g_smDP25, fnt1, Brushes.Black, CType(g_smDP42 - g_smDP57 + (g_smDP26.Length) * 15 + 2, Single), CType(g_smDPy - 12, Single))
+                    Else
+                        g.DrawString(g_smDP26, fnt1, Brushes.Black, CType(g_smDP42 - g_smDP57, Single), CType(g_smDPy - 12, Single))
+                        g.DrawString(g_smDP25, fnt1, Brushes.Black, CType(g_smDP42 - g_smDP57 + (g_smDP26.Length) * 15, Single), CType(g_smDPy - 12, Single))
+                    End If
+                End If
+                g_wk = CType(Math.Round(g_smDP51), Integer)
+        End Select
+        If write = True Then
+            Dim ten1 As New Point(ax, ay)
+            Dim ten2 As New Point(g_smDP28, g_smDP34)
+            Dim ten3 As New Point(g_smDP29, g_smDP35)
+            Dim ten4 As New Point(g_smDP30, g_smDP37)
+            Dim ten5 As New Point(g_smDP31, g_smDP38)
+            Dim ten6 As New Point(g_smDP32, g_smDP39)
+            Dim ten7 As New Point(g_smDP33, g_smDP40)
+            Dim ten8 As New Point(bx, by)
+            Dim p() As Point = {ten1, ten2, ten3, ten4, ten5, ten6, ten7, ten8}
+            ' Uses the same tension as senho3. The curve is drawn after the label.
+            g.DrawCurve(npen, p, 0.2F)
+        End If
+        Return g_wk
+    End Function
+End Class
