@@ -593,7 +593,7 @@ Partial Public Class Form11
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
         ' The output windows are closed before the sheet is rebuilt and shown again only after all
         ' six problems are drawn.
-        Form12.Close()
+        Form72.Close()
         Form13.Close()
         ' Each mon call redraws the shared img, so it has to be copied onto the sheet before the
         ' next call. The calls put problems 1–3 in the left column (x=25) and 4–6 in the right
@@ -617,14 +617,14 @@ Partial Public Class Form11
         gc.DrawImage(img, 675, y, 600, 600)
         ' The divider sits midway between the columns, which span 25–625 and 675–1275.
         gc.DrawLine(pen1b, 650, 0, 650, 1935)
-        Form12.PictureBox1.Image = canvas
-        Form12.Show()
+        Form72.PictureBox1.Image = canvas
+        Form72.Show()
         Form13.Show()
     End Sub
 
     Private Sub Form11_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         ' Closing the related windows here keeps them from staying open after this form closes.
-        Form12.Close()
+        Form72.Close()
         Form13.Close()
         Form14.Close()
         Form15.Close()

@@ -38,31 +38,31 @@ Partial Public Class Form11
         For i = 1 To l
 
             '英字
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 ' Only lower-case a to z land here. They are drawn in fntcc 6 px higher; m and w
                 ' advance 22 px, the rest 15.
-                g4.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + px, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                g4.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + px, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     px += 22
                 Else
                     px += 15
                 End If
                 suu += 1
                 '三乗記号
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 ' ~ and ^ become a small 3 or 2 in fntt, taking 12 px and one unit.
                 g4.DrawString("3", fntt, Brushes.Black, xx + px + 3, yy)
                 px += 12
                 suu += 1
             Else
-                If Left(st, 1) = "&" Then
+                If Strings.Left(st, 1) = "&" Then
                     ' The marker is dropped and three spaces are added. After the Remove below,
                     ' the closing & sits at the front and the Remove at the end of the pass
                     ' deletes it, so this pass eats len + 2 characters. The len + 2 spaces in s_12
                     ' give that back, so later passes still have a character to remove.
                     st = st.Remove(0, 1) + "   "
                     s1_3 = st.IndexOf("&")
-                    sl_11 = Left(st, s1_3)
+                    sl_11 = Strings.Left(st, s1_3)
                     s_12 = ""
                     For j = 1 To sl_11.Length + 2
                         s_12 += " "
@@ -77,10 +77,10 @@ Partial Public Class Form11
                     g4.DrawLine(pen1b, xx + px - sl_11.Length * 16, yy + 1, xx + px, yy + 1)
 
                 Else
-                    If Left(st, 1) = "@" Then
+                    If Strings.Left(st, 1) = "@" Then
                         st = st.Remove(0, 1) + "   "
                         s1_3 = st.IndexOf("@")
-                        sl_11 = Left(st, s1_3)
+                        sl_11 = Strings.Left(st, s1_3)
                         s_12 = ""
                         For j = 1 To sl_11.Length + 2
                             s_12 += " "
@@ -92,10 +92,10 @@ Partial Public Class Form11
                         px += sl_11.Length * 16
                         suu += sl_11.Length
                     Else
-                        If Left(st, 1) = "¢" Then
+                        If Strings.Left(st, 1) = "¢" Then
                             st = st.Remove(0, 1) + "   "
                             s1_3 = st.IndexOf("¢")
-                            sl_11 = Left(st, s1_3)
+                            sl_11 = Strings.Left(st, s1_3)
                             s_12 = ""
                             For j = 1 To sl_11.Length + 2
                                 s_12 += " "
@@ -117,10 +117,10 @@ Partial Public Class Form11
                             End If
                             '漢字1文字
                         Else
-                            If Left(st, 1) = "£" Then
+                            If Strings.Left(st, 1) = "£" Then
                                 st = st.Remove(0, 1) + "   "
                                 s1_3 = st.IndexOf("£")
-                                sl_11 = Left(st, s1_3)
+                                sl_11 = Strings.Left(st, s1_3)
                                 s_12 = ""
                                 For j = 1 To sl_11.Length + 2
                                     s_12 += " "
@@ -144,7 +144,7 @@ Partial Public Class Form11
                                 End If
                                 '±
                             Else
-                                If Left(st, 1) = "Æ" Then
+                                If Strings.Left(st, 1) = "Æ" Then
                                     ' The plus is drawn 2 px up and the minus 8 px down so they
                                     ' stack into one ± sign 17 px wide.
                                     g4.DrawString("+", fnt, Brushes.Black, xx + px + 3, yy - 2)
@@ -153,13 +153,13 @@ Partial Public Class Form11
                                     suu += 1
                                     '二乗記号
                                 Else
-                                    If Left(st, 1) = "^" Then
+                                    If Strings.Left(st, 1) = "^" Then
                                         g4.DrawString("2", fntt, Brushes.Black, xx + px + 3, yy)
                                         px += 12
                                         suu += 1
                                     Else
                                         '分数
-                                        If Left(st, 1) = "#" Then
+                                        If Strings.Left(st, 1) = "#" Then
                                             ' The numerator runs up to "/" and the denominator up
                                             ' to the closing "#". Both must be present, since Left
                                             ' rejects the -1 that IndexOf returns otherwise. The
@@ -171,10 +171,10 @@ Partial Public Class Form11
                                             ' empties before the loop ends and Remove throws.
                                             st = st.Remove(0, 1) + " "
                                             s1_3 = st.IndexOf("/")
-                                            s1_1 = Left(st, s1_3)
+                                            s1_1 = Strings.Left(st, s1_3)
                                             st = st.Remove(0, s1_3 + 1) + "   　  "
                                             s1_3 = st.IndexOf("#")
-                                            s1_2 = Left(st, s1_3)
+                                            s1_2 = Strings.Left(st, s1_3)
                                             st = st.Remove(0, s1_3) + "    　 "
                                             ' A numerator of 0 is drawn as a single 0. A
                                             ' denominator of 1 draws only the numerator, inline.
@@ -279,16 +279,16 @@ Partial Public Class Form11
                                                 End If
                                             End If
                                         Else
-                                            g4.DrawString(Left(st, 1), fnt, Brushes.Black, xx + px, yy)
+                                            g4.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + px, yy)
                                             ' A character whose LenB equals its Length takes 14 px
                                             ' and one unit. Others take two units and 28 px,
                                             ' except ° at 12 px. The padding spaces, including the
                                             ' full-width ones, are drawn here too.
-                                            If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                            If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                 px += 14
                                                 suu += 1
                                             Else
-                                                If Left(st, 1) = "°" Then
+                                                If Strings.Left(st, 1) = "°" Then
                                                     px += 12
                                                 Else
                                                     px += 28
@@ -364,24 +364,24 @@ Partial Public Class Form11
         For i = 1 To l
 
             '英字
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + px, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + px, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     px += 22
                 Else
                     px += 15
                 End If
                 suu += 1
                 '三乗記号
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g.DrawString("3", fntt, Brushes.Black, xx + px + 3, yy)
                 px += 12
                 suu += 1
             Else
-                If Left(st, 1) = "&" Then
+                If Strings.Left(st, 1) = "&" Then
                     st = st.Remove(0, 1) + "   "
                     s1_3 = st.IndexOf("&")
-                    sl_11 = Left(st, s1_3)
+                    sl_11 = Strings.Left(st, s1_3)
                     s_12 = ""
                     For j = 1 To sl_11.Length + 2
                         s_12 += " "
@@ -394,10 +394,10 @@ Partial Public Class Form11
                     g.DrawLine(pen1b, xx + px - sl_11.Length * 16, yy + 1, xx + px, yy + 1)
 
                 Else
-                    If Left(st, 1) = "@" Then
+                    If Strings.Left(st, 1) = "@" Then
                         st = st.Remove(0, 1) + "   "
                         s1_3 = st.IndexOf("@")
-                        sl_11 = Left(st, s1_3)
+                        sl_11 = Strings.Left(st, s1_3)
                         s_12 = ""
                         For j = 1 To sl_11.Length + 2
                             s_12 += " "
@@ -407,10 +407,10 @@ Partial Public Class Form11
                         px += sl_11.Length * 16
                         suu += sl_11.Length
                     Else
-                        If Left(st, 1) = "¢" Then
+                        If Strings.Left(st, 1) = "¢" Then
                             st = st.Remove(0, 1) + "   "
                             s1_3 = st.IndexOf("¢")
-                            sl_11 = Left(st, s1_3)
+                            sl_11 = Strings.Left(st, s1_3)
                             s_12 = ""
                             For j = 1 To sl_11.Length + 2
                                 s_12 += " "
@@ -426,10 +426,10 @@ Partial Public Class Form11
                             End If
                             '漢字1文字
                         Else
-                            If Left(st, 1) = "£" Then
+                            If Strings.Left(st, 1) = "£" Then
                                 st = st.Remove(0, 1) + "   "
                                 s1_3 = st.IndexOf("£")
-                                sl_11 = Left(st, s1_3)
+                                sl_11 = Strings.Left(st, s1_3)
                                 s_12 = ""
                                 For j = 1 To sl_11.Length + 2
                                     s_12 += " "
@@ -445,26 +445,26 @@ Partial Public Class Form11
                                 End If
                                 '±
                             Else
-                                If Left(st, 1) = "Æ" Then
+                                If Strings.Left(st, 1) = "Æ" Then
                                     g.DrawString("+", fnt, Brushes.Black, xx + px + 3, yy - 2)
                                     g.DrawString("-", fnt, Brushes.Black, xx + px + 3, yy + 8)
                                     px += 17
                                     suu += 1
                                     '二乗記号
                                 Else
-                                    If Left(st, 1) = "^" Then
+                                    If Strings.Left(st, 1) = "^" Then
                                         g.DrawString("2", fntt, Brushes.Black, xx + px + 3, yy)
                                         px += 12
                                         suu += 1
                                     Else
                                         '分数
-                                        If Left(st, 1) = "#" Then
+                                        If Strings.Left(st, 1) = "#" Then
                                             st = st.Remove(0, 1) + " "
                                             s1_3 = st.IndexOf("/")
-                                            s1_1 = Left(st, s1_3)
+                                            s1_1 = Strings.Left(st, s1_3)
                                             st = st.Remove(0, s1_3 + 1) + "   　  "
                                             s1_3 = st.IndexOf("#")
-                                            s1_2 = Left(st, s1_3)
+                                            s1_2 = Strings.Left(st, s1_3)
                                             st = st.Remove(0, s1_3) + "    　 "
                                             If s1_1 = "0" Then
                                                 g.DrawString("0", fnt, Brushes.Black, xx + px, yy)
@@ -543,12 +543,12 @@ Partial Public Class Form11
                                                 End If
                                             End If
                                         Else
-                                            g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + px, yy)
-                                            If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                            g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + px, yy)
+                                            If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                 px += 14
                                                 suu += 1
                                             Else
-                                                If Left(st, 1) = "°" Then
+                                                If Strings.Left(st, 1) = "°" Then
                                                     px += 12
                                                 Else
                                                     px += 28

@@ -127,17 +127,17 @@ Public Class Form13
         px = 0
         zz = 0
         For n = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, px, py - 6)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, px, py - 6)
                 px = px + 15
                 zz = zz + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g.DrawString("2", fntt, Brushes.Black, px + 3, py)
                 px = px + 12
                 zz = zz + 1
             Else
-                g.DrawString(Left(st, 1), fnt, Brushes.Black, px, py)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, px, py)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     px = px + 15
                     zz = zz + 1
                 Else
@@ -181,18 +181,18 @@ Public Class Form13
         Dim asu2, bsu2 As String
 
         For n = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + px, yy - 6)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + px, yy - 6)
                 px = px + 15
                 py = py + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g.DrawString("3", fntt, Brushes.Black, xx + px + 3, yy)
                 px = px + 12
                 py = py + 1
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 pos2 = st.IndexOf("@")
-                asu = Left(st, pos2)
+                asu = Strings.Left(st, pos2)
                 asu2 = ""
                 For n2 = 1 To asu.Length + 2
                     asu2 = asu2 & " "
@@ -202,22 +202,22 @@ Public Class Form13
                 px = px + asu.Length * 16
                 py = py + asu.Length
 
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 g.DrawString("+", fnt, Brushes.Black, xx + px + 3, yy - 2)
                 g.DrawString("-", fnt, Brushes.Black, xx + px + 3, yy + 8)
                 px = px + 17
                 py = py + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g.DrawString("2", fntt, Brushes.Black, xx + px + 3, yy)
                 px = px + 12
                 py = py + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) & " "
                 pos2 = st.IndexOf("/")
-                asu = Left(st, pos2)
+                asu = Strings.Left(st, pos2)
                 st = st.Remove(0, pos2 + 1) & "   　  "
                 pos2 = st.IndexOf("#")
-                bsu = Left(st, pos2)
+                bsu = Strings.Left(st, pos2)
 
                 st = st.Remove(0, pos2) & "    　 "
 
@@ -252,8 +252,8 @@ Public Class Form13
                     End If
                 End If
             Else
-                g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + px, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + px, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     px = px + 15
                     py = py + 1
                 Else
@@ -308,25 +308,25 @@ Public Class Form13
         For n = 1 To st.Length
             ' Lowercase letters are set in italic Times and raised 6 px. m and w take 22 px, the
             ' others 15.
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g3.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + px, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + px, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     px = px + 22
                 Else
                     px = px + 15
                 End If
                 py = py + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g3.DrawString("3", fntt, Brushes.Black, xx + px + 3, yy)
                 px = px + 12
                 py = py + 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 ' In this method "&…&" is a square root, drawn as √ with a bar over the radicand.
                 ' For "&3&" px advances 1 * 16 + 24 = 40 and the bar covers the last 16 px. Here
                 ' "Æ" is ±.
                 st = st.Remove(0, 1) & "   "
                 pos2 = st.IndexOf("&")
-                asu = Left(st, pos2)
+                asu = Strings.Left(st, pos2)
                 asu2 = ""
                 For n2 = 1 To asu.Length + 2
                     asu2 = asu2 & " "
@@ -337,12 +337,12 @@ Public Class Form13
                 px = px + asu.Length * 16 + 24
                 py = py + asu.Length + 1
                 g3.DrawLine(pen1b, xx + px - asu.Length * 16, yy + 1, xx + px, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 ' "@…@" draws its contents as one upright run, so letters inside it are not
                 ' italicised. It takes 16 px and one unit per character.
                 st = st.Remove(0, 1) & "   "
                 pos2 = st.IndexOf("@")
-                asu = Left(st, pos2)
+                asu = Strings.Left(st, pos2)
                 asu2 = ""
                 For n2 = 1 To asu.Length + 2
                     asu2 = asu2 & " "
@@ -351,12 +351,12 @@ Public Class Form13
                 g3.DrawString(asu, fnt, Brushes.Black, xx + px + 3, yy)
                 px = px + asu.Length * 16
                 py = py + asu.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 ' "¢…¢" draws its run like "@" and adds a flat arc, starting at 185° and sweeping
                 ' 170°, centred over the middle of the run.
                 st = st.Remove(0, 1) & "   "
                 pos2 = st.IndexOf("¢")
-                asu = Left(st, pos2)
+                asu = Strings.Left(st, pos2)
                 asu2 = ""
                 For n2 = 1 To asu.Length + 2
                     asu2 = asu2 & " "
@@ -366,24 +366,24 @@ Public Class Form13
                 px = px + asu.Length * 16
                 py = py + asu.Length
                 g3.DrawArc(pen1b, xx + px - asu.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + px + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + px + 3, yy + 8)
                 px = px + 17
                 py = py + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g3.DrawString("2", fntt, Brushes.Black, xx + px + 3, yy)
                 px = px + 12
                 py = py + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 ' "#a/b#" is a fraction with a over b. Without a "/" or a closing "#", IndexOf
                 ' returns -1 and Left throws.
                 st = st.Remove(0, 1) & " "
                 pos2 = st.IndexOf("/")
-                asu = Left(st, pos2)
+                asu = Strings.Left(st, pos2)
                 st = st.Remove(0, pos2 + 1) & "   　  "
                 pos2 = st.IndexOf("#")
-                bsu = Left(st, pos2)
+                bsu = Strings.Left(st, pos2)
 
                 st = st.Remove(0, pos2) & "    　 "
 
@@ -488,16 +488,16 @@ Public Class Form13
                     End If
                 End If
             Else
-                g3.DrawString(Left(st, 1), fnt, Brushes.Black, xx + px, yy)
+                g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + px, yy)
                 ' LenB equals Length only for single-byte Shift_JIS characters, so half-width text
                 ' advances 14 px and full-width text 28 px.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     px = px + 14
                     py = py + 1
                 Else
                     ' "°" falls in the double-byte branch but needs only 12 px. It still counts 2
                     ' units toward the line break.
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         px = px + 12
                     Else
                         px = px + 28

@@ -19,24 +19,24 @@ Partial Public Class Form81
         For cnt As Integer = 1 To st.Length
             ' Lowercase letters use fntcc and sit 6 px higher than other text. m and w take 22 px,
             ' the rest 15 px.
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g4.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + x, yy - 6)  '１文字印刷
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g4.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + x, yy - 6)  '１文字印刷
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     x = x + 22
                 Else
                     x = x + 15     '横方向移動
                 End If
                 y = y + 1
             Else
-                If Left(st, 1) = "~" Then    '立方
+                If Strings.Left(st, 1) = "~" Then    '立方
                     g4.DrawString("3", fntt, Brushes.Black, xx + x + 3, yy)  '２文字印刷
                     x = x + 12     '横方向移動
                     y = y + 1
                 Else
-                    If Left(st, 1) = "&" Then    'ルート 例)&√53& '2文字できめてください
+                    If Strings.Left(st, 1) = "&" Then    'ルート 例)&√53& '2文字できめてください
                         st = st.Remove(0, 1) + "   "
                         p = st.IndexOf("&")
-                        ss = Left(st, p)   'ルートの数字を抜き出す
+                        ss = Strings.Left(st, p)   'ルートの数字を抜き出す
                         ts = ""
                         ' These spaces plus the three from the line above outnumber the ss.Length
                         ' + 1 extra characters used up, so later passes still have input.
@@ -56,10 +56,10 @@ Partial Public Class Form81
                     Else
                         ' The text between the @ markers is printed as it stands, slash included,
                         ' at 16 px per character.
-                        If Left(st, 1) = "@" Then    '分数 例)@5/2@
+                        If Strings.Left(st, 1) = "@" Then    '分数 例)@5/2@
                             st = st.Remove(0, 1) + "   "
                             p = st.IndexOf("@")
-                            ss = Left(st, p)   '1つ目の数字を抜き出す
+                            ss = Strings.Left(st, p)   '1つ目の数字を抜き出す
                             ts = ""
                             For v = 1 To ss.Length + 2
                                 ts += " "
@@ -72,10 +72,10 @@ Partial Public Class Form81
                             ' Prints the text with an arc above it. The arc sweeps 170° from 185°,
                             ' which is the upper half of the ellipse because the y axis points
                             ' down.
-                            If Left(st, 1) = "¢" Then    '2上げ表示
+                            If Strings.Left(st, 1) = "¢" Then    '2上げ表示
                                 st = st.Remove(0, 1) + "   "
                                 p = st.IndexOf("¢")
-                                ss = Left(st, p)
+                                ss = Strings.Left(st, p)
                                 ts = ""
                                 For v = 1 To ss.Length + 2
                                     ts += " "
@@ -98,10 +98,10 @@ Partial Public Class Form81
                                 ' For example, length 4 with LenB 6 gives k = 2, so 92 px and 3
                                 ' units. When LenB equals the length, every character gets 32 px
                                 ' instead of 14.
-                                If Left(st, 1) = "£" Then    '2上げ表示（斜体）
+                                If Strings.Left(st, 1) = "£" Then    '2上げ表示（斜体）
                                     st = st.Remove(0, 1) + "   "
                                     p = st.IndexOf("£")
-                                    ss = Left(st, p)
+                                    ss = Strings.Left(st, p)
                                     ts = ""
                                     For v = 1 To ss.Length + 2
                                         ts += " "
@@ -120,14 +120,14 @@ Partial Public Class Form81
                                 Else
                                     ' Plus and minus are drawn 10 px apart in one 17 px cell,
                                     ' counted as one unit.
-                                    If Left(st, 1) = "Æ" Then    'プラスマイナス
+                                    If Strings.Left(st, 1) = "Æ" Then    'プラスマイナス
                                         g4.DrawString("+", fnt, Brushes.Black, xx + x + 3, yy - 2)  '２文字印刷
                                         g4.DrawString("-", fnt, Brushes.Black, xx + x + 3, yy + 8)  '２文字印刷
                                         x = x + 17     '横方向移動
                                         y = y + 1
                                     Else
                                         ' Like ~ for 3, the raised 2 takes 12 px and one unit.
-                                        If Left(st, 1) = "^" Then    '2乗
+                                        If Strings.Left(st, 1) = "^" Then    '2乗
                                             g4.DrawString("2", fntt, Brushes.Black, xx + x + 3, yy)  '２文字印刷
                                             x = x + 12     '横方向移動
                                             y = y + 1
@@ -138,13 +138,13 @@ Partial Public Class Form81
                                             ' Left throw. For example, #2/3# uses up 5 characters
                                             ' in one pass and adds 13 of padding, full-width
                                             ' spaces included, for the 4 surplus passes.
-                                            If Left(st, 1) = "#" Then    'べき乗 例)#a/b@_  又は_#a@/b#
+                                            If Strings.Left(st, 1) = "#" Then    'べき乗 例)#a/b@_  又は_#a@/b#
                                                 st = st.Remove(0, 1) + " "
                                                 p = st.IndexOf("/")
-                                                st2 = Left(st, p)
+                                                st2 = Strings.Left(st, p)
                                                 st = st.Remove(0, p + 1) + "   　  "
                                                 p = st.IndexOf("#")
-                                                ss = Left(st, p)
+                                                ss = Strings.Left(st, p)
                                                 st = st.Remove(0, p) + "    　 "
                                                 ' A zero numerator prints 0 alone and drops the
                                                 ' denominator.
@@ -255,15 +255,15 @@ Partial Public Class Form81
                                                 ' Any other character. When LenB equals its length
                                                 ' it counts as half-width, taking 14 px and one
                                                 ' unit; otherwise 28 px and two units.
-                                                g4.DrawString(Left(st, 1), fnt, Brushes.Black, xx + x, yy)  '１文字印刷
-                                                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                g4.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + x, yy)  '１文字印刷
+                                                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                     x = x + 14     '横方向移動（半角）
                                                     y = y + 1
                                                 Else
                                                     ' ° reaches here only when LenB differs from its
                                                     ' length. It advances just 12 px but still counts
                                                     ' two units.
-                                                    If Left(st, 1) = "°" Then
+                                                    If Strings.Left(st, 1) = "°" Then
                                                         x = x + 12
                                                     Else
                                                         x = x + 28     '横方向移動（全角）
@@ -314,24 +314,24 @@ Partial Public Class Form81
         Dim n, m, p, q, r, v, w As Integer
         Dim ss, spk, st2, ts, ts2 As String
         For cnt As Integer = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + x, yy - 6)  '１文字印刷
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + x, yy - 6)  '１文字印刷
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     x = x + 22
                 Else
                     x = x + 15     '横方向移動
                 End If
                 y = y + 1
             Else
-                If Left(st, 1) = "~" Then    '立方
+                If Strings.Left(st, 1) = "~" Then    '立方
                     g.DrawString("3", fntt, Brushes.Black, xx + x + 3, yy)  '２文字印刷
                     x = x + 12     '横方向移動
                     y = y + 1
                 Else
-                    If Left(st, 1) = "&" Then    'ルート 例)&√53& '2文字できめてください
+                    If Strings.Left(st, 1) = "&" Then    'ルート 例)&√53& '2文字できめてください
                         st = st.Remove(0, 1) + "   "
                         p = st.IndexOf("&")
-                        ss = Left(st, p)   'ルートの数字を抜き出す
+                        ss = Strings.Left(st, p)   'ルートの数字を抜き出す
                         ts = ""
                         For v = 1 To ss.Length + 2
                             ts += " "
@@ -343,10 +343,10 @@ Partial Public Class Form81
                         y = y + (ss.Length + 1)
                         g.DrawLine(pen1b, xx + x - (ss.Length * 16), yy + 1, xx + x, yy + 1)
                     Else
-                        If Left(st, 1) = "@" Then    '分数 例)@5/2@
+                        If Strings.Left(st, 1) = "@" Then    '分数 例)@5/2@
                             st = st.Remove(0, 1) + "   "
                             p = st.IndexOf("@")
-                            ss = Left(st, p)   '1つ目の数字を抜き出す
+                            ss = Strings.Left(st, p)   '1つ目の数字を抜き出す
                             ts = ""
                             For v = 1 To ss.Length + 2
                                 ts += " "
@@ -356,10 +356,10 @@ Partial Public Class Form81
                             x = x + (ss.Length * 16)     '横方向移動
                             y = y + ss.Length
                         Else
-                            If Left(st, 1) = "¢" Then    '2上げ表示
+                            If Strings.Left(st, 1) = "¢" Then    '2上げ表示
                                 st = st.Remove(0, 1) + "   "
                                 p = st.IndexOf("¢")
-                                ss = Left(st, p)
+                                ss = Strings.Left(st, p)
                                 ts = ""
                                 For v = 1 To ss.Length + 2
                                     ts += " "
@@ -374,10 +374,10 @@ Partial Public Class Form81
                                     g.DrawArc(pen1b, xx + x - (ss.Length * 8) - 17, yy - 2, 40, 10, 185, 170)
                                 End If
                             Else
-                                If Left(st, 1) = "£" Then    '2上げ表示（斜体）
+                                If Strings.Left(st, 1) = "£" Then    '2上げ表示（斜体）
                                     st = st.Remove(0, 1) + "   "
                                     p = st.IndexOf("£")
-                                    ss = Left(st, p)
+                                    ss = Strings.Left(st, p)
                                     ts = ""
                                     For v = 1 To ss.Length + 2
                                         ts += " "
@@ -392,24 +392,24 @@ Partial Public Class Form81
                                         y = y + (LenB(ss) - ss.Length) + ((ss.Length - (LenB(ss) - ss.Length)) / 2)
                                     End If
                                 Else
-                                    If Left(st, 1) = "Æ" Then    'プラスマイナス
+                                    If Strings.Left(st, 1) = "Æ" Then    'プラスマイナス
                                         g.DrawString("+", fnt, Brushes.Black, xx + x + 3, yy - 2)  '２文字印刷
                                         g.DrawString("-", fnt, Brushes.Black, xx + x + 3, yy + 8)  '２文字印刷
                                         x = x + 17     '横方向移動
                                         y = y + 1
                                     Else
-                                        If Left(st, 1) = "^" Then    '2乗
+                                        If Strings.Left(st, 1) = "^" Then    '2乗
                                             g.DrawString("2", fntt, Brushes.Black, xx + x + 3, yy)  '２文字印刷
                                             x = x + 12     '横方向移動
                                             y = y + 1
                                         Else
-                                            If Left(st, 1) = "#" Then    'べき乗 例)#a/b@_  又は_#a@/b#
+                                            If Strings.Left(st, 1) = "#" Then    'べき乗 例)#a/b@_  又は_#a@/b#
                                                 st = st.Remove(0, 1) + " "
                                                 p = st.IndexOf("/")
-                                                st2 = Left(st, p)
+                                                st2 = Strings.Left(st, p)
                                                 st = st.Remove(0, p + 1) + "   　  "
                                                 p = st.IndexOf("#")
-                                                ss = Left(st, p)
+                                                ss = Strings.Left(st, p)
                                                 st = st.Remove(0, p) + "    　 "
                                                 If st2 = "0" Then
                                                     g.DrawString("0", fnt, Brushes.Black, xx + x, yy)  '１文字印刷
@@ -484,12 +484,12 @@ Partial Public Class Form81
                                                     End If
                                                 End If
                                             Else    '一文字印刷
-                                                g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + x, yy)  '１文字印刷
-                                                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + x, yy)  '１文字印刷
+                                                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                     x = x + 14     '横方向移動（半角）
                                                     y = y + 1
                                                 Else
-                                                    If Left(st, 1) = "°" Then
+                                                    If Strings.Left(st, 1) = "°" Then
                                                         x = x + 12
                                                     Else
                                                         x = x + 28     '横方向移動（全角）

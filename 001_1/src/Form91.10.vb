@@ -166,7 +166,7 @@ Partial Public Class Form91
     ''' </summary>
     Function Tkten(ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer, _
         ByVal x3 As Integer, ByVal y3 As Integer) As Integer()
-        Tkten = New Integer(2) {}
+        Dim z1(2) As Integer
         Dim hantei, hu As Integer
 
         hantei = (y3 - y1) * (x2 - x1) * (y2 - y1) + x3 * (x2 - x1) * (x2 - x1) + x1 * (y2 - y1) * (y2 - y1)
@@ -182,7 +182,8 @@ Partial Public Class Form91
         ' t2 is computed from the already rounded t1.
         t2 = hantei / hu
 
-        Tkten(1) = t1 : Tkten(2) = t2
+        z1(1) = t1 : z1(2) = t2
+        Tkten = z1
 
     End Function
     ''' <summary>
@@ -192,7 +193,7 @@ Partial Public Class Form91
     ''' </summary>
     Function Suisen(ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer, _
                    ByVal cx As Integer, ByVal cy As Integer) As Integer()
-        Suisen = New Integer(2) {}
+        Dim s1(2) As Integer
 
 
         Dim sx, sy As Integer
@@ -216,8 +217,9 @@ Partial Public Class Form91
 
         End If
 
-        Suisen(1) = sx
-        Suisen(2) = sy
+        s1(1) = sx
+        s1(2) = sy
+        Suisen = s1
 
     End Function
 

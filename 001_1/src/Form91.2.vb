@@ -25,25 +25,25 @@ Partial Public Class Form91
         ' advances.
         For i As Integer = 1 To st.Length
             ' Lowercase letters use fntcc raised 6 px; "m" and "w" take 22 px instead of 15.
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                gc.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + s3, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                gc.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + s3, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     s3 = s3 + 11 * 2
                 Else
                     s3 = s3 + 11 + 4
                 End If
                 s4 = s4 + 1
-            ElseIf Left(st, 1) = "~" Then    '〟
+            ElseIf Strings.Left(st, 1) = "~" Then    '〟
                 ' "~" and "^" draw a small 3 or 2 in fntt, taking 12 px.
                 gc.DrawString("3", fntt, Brushes.Black, xx + s3 + 3, yy)
                 s3 = s3 + 12
                 s4 = s4 + 1
-            ElseIf Left(st, 1) = "&" Then    '√
+            ElseIf Strings.Left(st, 1) = "&" Then    '√
                 st = st.Remove(0, 1) & "   "
                 ' A closing "&" is required. With none left, IndexOf gives -1 and Left throws on
                 ' the negative length. The same holds for the "@", "¢", "£" and "#" groups.
                 dd = st.IndexOf("&")
-                te = Left(st, dd) : te1 = ""
+                te = Strings.Left(st, dd) : te1 = ""
                 For k As Integer = 1 To te.Length + 2 : te1 = te1 & " " : Next
                 st = st.Remove(0, dd) & te1
                 gc.DrawString("√", fnt, Brushes.Black, xx + s3 + 3, yy)
@@ -53,10 +53,10 @@ Partial Public Class Form91
                 s3 = s3 + (te.Length * 16) + 19 + 5
                 s4 = s4 + te.Length + 1
                 gc.DrawLine(pen1b, xx + s3 - (te.Length * 16), yy + 1, xx + s3, yy + 1)
-            ElseIf Left(st, 1) = "@" Then    '-~
+            ElseIf Strings.Left(st, 1) = "@" Then    '-~
                 st = st.Remove(0, 1) & "   "
                 dd = st.IndexOf("@")
-                te = Left(st, dd) : te1 = ""
+                te = Strings.Left(st, dd) : te1 = ""
                 For k As Integer = 1 To te.Length + 2 : te1 = te1 & " " : Next
                 st = st.Remove(0, dd) & te1
                 ' The text between the "@" markers is drawn at 16 px per character with no other
@@ -64,10 +64,10 @@ Partial Public Class Form91
                 gc.DrawString(te, fnt, Brushes.Black, xx + s3 + 3, yy)
                 s3 = s3 + (te.Length * 16)
                 s4 = s4 + te.Length
-            ElseIf Left(st, 1) = "¢" Then    '‿
+            ElseIf Strings.Left(st, 1) = "¢" Then    '‿
                 st = st.Remove(0, 1) & "   "
                 dd = st.IndexOf("¢")
-                te = Left(st, dd) : te1 = ""
+                te = Strings.Left(st, dd) : te1 = ""
                 For k As Integer = 1 To te.Length + 2 : te1 = te1 & " " : Next
                 st = st.Remove(0, dd) & te1
                 gc.DrawString(te, fnt, Brushes.Black, xx + s3 + 3, yy)
@@ -81,10 +81,10 @@ Partial Public Class Form91
                 Else
                     gc.DrawArc(pen1b, xx + s3 - (te.Length * 8) - 17, yy - 2, 40, 10, 185, 170)
                 End If
-            ElseIf Left(st, 1) = "£" Then
+            ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1) & "   "
                 dd = st.IndexOf("£")
-                te = Left(st, dd) : te1 = ""
+                te = Strings.Left(st, dd) : te1 = ""
                 For k As Integer = 1 To te.Length + 2 : te1 = te1 & " " : Next
                 st = st.Remove(0, dd) & te1
                 gc.DrawString(te, fnti, Brushes.Black, xx + s3 + 3, yy)
@@ -100,25 +100,25 @@ Partial Public Class Form91
                     s3 = s3 + (LenB(te) - te.Length) * 16 * 2 + (te.Length - (LenB(te) - te.Length)) * 14
                     s4 = s4 + (LenB(te) - te.Length) + (te.Length - (LenB(te) - te.Length)) / 2
                 End If
-            ElseIf Left(st, 1) = "Æ" Then    '±
+            ElseIf Strings.Left(st, 1) = "Æ" Then    '±
                 ' The plus sits 10 px above the minus so the two stack as ±.
                 gc.DrawString("+", fnt, Brushes.Black, xx + s3 + 3, yy - 2)
                 gc.DrawString("-", fnt, Brushes.Black, xx + s3 + 3, yy + 8)
                 s3 = s3 + 17
                 s4 = s4 + 1
-            ElseIf Left(st, 1) = "^" Then    '2
+            ElseIf Strings.Left(st, 1) = "^" Then    '2
                 gc.DrawString("2", fntt, Brushes.Black, xx + s3 + 3, yy)
                 s3 = s3 + 12
                 s4 = s4 + 1
-            ElseIf Left(st, 1) = "#" Then    '/
+            ElseIf Strings.Left(st, 1) = "#" Then    '/
                 ' Expected form is "#numerator/denominator#". te1 takes the text before "/" and
                 ' te2 the text up to the closing "#".
                 st = st.Remove(0, 1) & " "
                 dd = st.IndexOf("/")
-                te1 = Left(st, dd)
+                te1 = Strings.Left(st, dd)
                 st = st.Remove(0, dd + 1) & "   　  "
                 dd = st.IndexOf("#")
-                te2 = Left(st, dd)
+                te2 = Strings.Left(st, dd)
                 st = st.Remove(0, dd) & "    　 "
                 ' A numerator of "0" is drawn as a single 0, and a denominator of "1" leaves the
                 ' numerator alone; both are inline with no bar.
@@ -202,14 +202,14 @@ Partial Public Class Form91
                     End If
                 End If
             Else
-                gc.DrawString(Left(st, 1), fnt, Brushes.Black, xx + s3, yy)
+                gc.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + s3, yy)
                 ' Characters where LenB equals Length advance 14 px and count 1 unit. Others count
                 ' 2 and advance 28 px, except "°", which advances only 12.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     s3 = s3 + 14
                     s4 = s4 + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         s3 = s3 + 12
                     Else
                         s3 = s3 + (14 + 14)
@@ -246,22 +246,22 @@ Partial Public Class Form91
         Dim dd, mm, nn, ll, k1, k2, v As Integer
         Dim te, te1, te2 As String
         For i As Integer = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g44.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + s3, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g44.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + s3, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     s3 = s3 + 11 * 2
                 Else
                     s3 = s3 + 11 + 4
                 End If
                 s4 = s4 + 1
-            ElseIf Left(st, 1) = "~" Then    '〟
+            ElseIf Strings.Left(st, 1) = "~" Then    '〟
                 g44.DrawString("3", fntt, Brushes.Black, xx + s3 + 3, yy)
                 s3 = s3 + 12
                 s4 = s4 + 1
-            ElseIf Left(st, 1) = "&" Then    '√
+            ElseIf Strings.Left(st, 1) = "&" Then    '√
                 st = st.Remove(0, 1) & "   "
                 dd = st.IndexOf("&")
-                te = Left(st, dd) : te1 = ""
+                te = Strings.Left(st, dd) : te1 = ""
                 For k As Integer = 1 To te.Length + 2 : te1 = te1 & " " : Next
                 st = st.Remove(0, dd) & te1
                 g44.DrawString("√", fnt, Brushes.Black, xx + s3 + 3, yy)
@@ -269,19 +269,19 @@ Partial Public Class Form91
                 s3 = s3 + (te.Length * 16) + 19 + 5
                 s4 = s4 + te.Length + 1
                 g44.DrawLine(pen1b, xx + s3 - (te.Length * 16), yy + 1, xx + s3, yy + 1)
-            ElseIf Left(st, 1) = "@" Then    '-~
+            ElseIf Strings.Left(st, 1) = "@" Then    '-~
                 st = st.Remove(0, 1) & "   "
                 dd = st.IndexOf("@")
-                te = Left(st, dd) : te1 = ""
+                te = Strings.Left(st, dd) : te1 = ""
                 For k As Integer = 1 To te.Length + 2 : te1 = te1 & " " : Next
                 st = st.Remove(0, dd) & te1
                 g44.DrawString(te, fnt, Brushes.Black, xx + s3 + 3, yy)
                 s3 = s3 + (te.Length * 16)
                 s4 = s4 + te.Length
-            ElseIf Left(st, 1) = "¢" Then    '‿
+            ElseIf Strings.Left(st, 1) = "¢" Then    '‿
                 st = st.Remove(0, 1) & "   "
                 dd = st.IndexOf("¢")
-                te = Left(st, dd) : te1 = ""
+                te = Strings.Left(st, dd) : te1 = ""
                 For k As Integer = 1 To te.Length + 2 : te1 = te1 & " " : Next
                 st = st.Remove(0, dd) & te1
                 g44.DrawString(te, fnt, Brushes.Black, xx + s3 + 3, yy)
@@ -292,10 +292,10 @@ Partial Public Class Form91
                 Else
                     g44.DrawArc(pen1b, xx + s3 - (te.Length * 8) - 17, yy - 2, 40, 10, 185, 170)
                 End If
-            ElseIf Left(st, 1) = "£" Then
+            ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1) & "   "
                 dd = st.IndexOf("£")
-                te = Left(st, dd) : te1 = ""
+                te = Strings.Left(st, dd) : te1 = ""
                 For k As Integer = 1 To te.Length + 2 : te1 = te1 & " " : Next
                 st = st.Remove(0, dd) & te1
                 g44.DrawString(te, fnti, Brushes.Black, xx + s3 + 3, yy)
@@ -306,22 +306,22 @@ Partial Public Class Form91
                     s3 = s3 + (LenB(te) - te.Length) * 16 * 2 + (te.Length - (LenB(te) - te.Length)) * 14
                     s4 = s4 + (LenB(te) - te.Length) + (te.Length - (LenB(te) - te.Length)) / 2
                 End If
-            ElseIf Left(st, 1) = "Æ" Then    '±
+            ElseIf Strings.Left(st, 1) = "Æ" Then    '±
                 g44.DrawString("+", fnt, Brushes.Black, xx + s3 + 3, yy - 2)
                 g44.DrawString("-", fnt, Brushes.Black, xx + s3 + 3, yy + 8)
                 s3 = s3 + 17
                 s4 = s4 + 1
-            ElseIf Left(st, 1) = "^" Then    '2
+            ElseIf Strings.Left(st, 1) = "^" Then    '2
                 g44.DrawString("2", fntt, Brushes.Black, xx + s3 + 3, yy)
                 s3 = s3 + 12
                 s4 = s4 + 1
-            ElseIf Left(st, 1) = "#" Then    '/
+            ElseIf Strings.Left(st, 1) = "#" Then    '/
                 st = st.Remove(0, 1) & " "
                 dd = st.IndexOf("/")
-                te1 = Left(st, dd)
+                te1 = Strings.Left(st, dd)
                 st = st.Remove(0, dd + 1) & "   　  "
                 dd = st.IndexOf("#")
-                te2 = Left(st, dd)
+                te2 = Strings.Left(st, dd)
                 st = st.Remove(0, dd) & "    　 "
                 If te1 = "0" Then
                     g44.DrawString("0", fnt, Brushes.Black, xx + s3, yy)
@@ -390,12 +390,12 @@ Partial Public Class Form91
                     End If
                 End If
             Else
-                g44.DrawString(Left(st, 1), fnt, Brushes.Black, xx + s3, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g44.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + s3, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     s3 = s3 + 14
                     s4 = s4 + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         s3 = s3 + 12
                     Else
                         s3 = s3 + (14 + 14)

@@ -1,0 +1,68 @@
+''' <summary>
+''' What the tests share: the programs' default form instances, pixel counts and the parsing of the
+''' answer strings that the unit forms write ("y=-#3/2#x+4", "x=-#5/2#").
+''' </summary>
+Module Helpers
+
+    ReadOnly Property Forms As _1次関数.My.MyProject.MyForms
+        Get
+            Return _1次関数.My.MyProject.Forms
+        End Get
+    End Property
+
+    Function IsOpen(Of T As Form)() As Boolean
+        Return Application.OpenForms.OfType(Of T)().Any(Function(f) f.Visible)
+    End Function
+
+    ''' <summary>Closes every open window, so the next use of a default instance makes a new form.</summary>
+    Sub CloseAll()
+        For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Close()
+        Next
+    End Sub
+
+    Sub Click(f As Form, name As String)
+        CType(f.Controls(name), Button).PerformClick()
+    End Sub
+
+    ''' <summary>Counts the dark pixels in the rectangle, looking at every step-th pixel.</summary>
+    Function DarkPixels(img As Image, r As Rectangle, Optional stepSize As Integer = 1) As Integer
+        Dim bmp = DirectCast(img, Bitmap)
+        Dim n = 0
+        For y = r.Top To r.Bottom - 1 Step stepSize
+            For x = r.Left To r.Right - 1 Step stepSize
+                Dim c = bmp.GetPixel(x, y)
+                If c.A > 128 AndAlso c.GetBrightness() < 0.5 Then n += 1
+            Next
+        Next
+        Return n
+    End Function
+
+    Function DarkPixels(img As Image) As Integer
+        Return DarkPixels(img, New Rectangle(0, 0, img.Width, img.Height))
+    End Function
+
+    ''' <summary>A number as the forms write it: "7", "-3", "#5/2#" or "-#5/2#".</summary>
+    Function Num(s As String) As Double
+        s = s.Trim()
+        Dim sign = 1.0
+        If s.StartsWith("+") Then s = s.Substring(1)
+        If s.StartsWith("-") Then sign = -1.0 : s = s.Substring(1)
+        If s.StartsWith("#") Then
+            Dim p = s.Trim("#"c).Split("/"c)
+            Return sign * Double.Parse(p(0)) / Double.Parse(p(1))
+        End If
+        Return sign * Double.Parse(s)
+    End Function
+
+    ''' <summary>Slope and intercept of "y=ax+b" as the forms write it.</summary>
+    Function Line(s As String) As Double()
+        s = s.Replace(" ○", "").Replace("y=", "")
+        Dim i = s.IndexOf("x")
+        Dim a = s.Substring(0, i)
+        Dim b = s.Substring(i + 1)
+        Dim slope = If(a = "", 1.0, If(a = "-", -1.0, Num(a)))
+        Return {slope, If(b = "", 0.0, Num(b))}
+    End Function
+
+End Module
