@@ -10,6 +10,12 @@ Module Helpers
         End Get
     End Property
 
+    ReadOnly Property GraphForms As グラフ.My.MyProject.MyForms
+        Get
+            Return グラフ.My.MyProject.Forms
+        End Get
+    End Property
+
     Function IsOpen(Of T As Form)() As Boolean
         Return Application.OpenForms.OfType(Of T)().Any(Function(f) f.Visible)
     End Function
