@@ -1,6 +1,12 @@
 ''' <summary>The 1次関数 program's start menu and Form11, through the default instances.</summary>
 Public Class Form11Tests
 
+    ''' <summary>The six 600 x 600 problem cells of a 6題印刷 sheet.</summary>
+    Friend Shared ReadOnly SixCells As Rectangle() = {
+        New Rectangle(25, 0, 600, 600), New Rectangle(675, 0, 600, 600),
+        New Rectangle(25, 645, 600, 600), New Rectangle(675, 645, 600, 600),
+        New Rectangle(25, 1290, 600, 600), New Rectangle(675, 1290, 600, 600)}
+
     <Fact>
     Sub Menu_buttons_open_each_unit_form()
         CloseAll()
@@ -26,15 +32,7 @@ Public Class Form11Tests
     <InlineData(6, 27, 30)>
     Sub Problem_button_draws_its_problem_and_fills_its_answers(n As Integer, first As Integer, last As Integer)
         Dim f = Forms.Form11
-        f.Show()
-        f.PictureBox1.Image = Nothing
-        Array.Clear(f.monkotas, 0, f.monkotas.Length)
-        Click(f, "Button" & n)
-        Assert.Equal(n, f.monnum)
-        For i = first To last
-            Assert.False(String.IsNullOrEmpty(f.monkotas(i)), "monkotas(" & i & ")")
-        Next
-        Assert.True(DarkPixels(f.PictureBox1.Image) > 1000)
+        AssertProblem(f, n, Function() f.monnum, f.monkotas, first, last)
     End Sub
 
     ' ア, イ and ウ are table cells: each must lie on the answer line at one of the table's x,
@@ -97,32 +95,14 @@ Public Class Form11Tests
 
     <Fact>
     Sub Answer_button_draws_the_current_answers_and_nothing_before_a_problem()
-        CloseAll()
-        Dim f = Forms.Form11
-        f.Show()
-        Click(f, "Button7")
-        Dim area = New Rectangle(0, 0, 275, 350)
-        Assert.Equal(0, DarkPixels(f.PictureBox3.Image, area))
-        Click(f, "Button4")
-        Assert.Equal(0, DarkPixels(f.PictureBox3.Image, area))
-        Click(f, "Button7")
-        Assert.True(DarkPixels(f.PictureBox3.Image, area) > 200)
+        AssertAnswers(Function() Forms.Form11, 4)
     End Sub
 
     <Fact>
     Sub Six_problem_sheet_shows_in_Form72_and_Form13_gets_the_answers()
         Dim f = Forms.Form11
-        f.Show()
         Array.Clear(f.monkotas, 0, f.monkotas.Length)
-        Click(f, "Button8")
-        Assert.Same(f.canvas, Forms.Form72.PictureBox1.Image)
-        Assert.True(IsOpen(Of _1次関数.Form72)())
-        For Each x In {25, 675}
-            For Each y In {0, 645, 1290}
-                Assert.True(DarkPixels(f.canvas, New Rectangle(x, y, 600, 600), 3) > 100)
-            Next
-        Next
-        Assert.True(IsOpen(Of _1次関数.Form13)())
+        AssertSheet(f, f.canvas, Function() Forms.Form72, Function() Forms.Form13, SixCells)
         Dim answers = CType(GetType(_1次関数.Form13).GetField("monkotas", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Forms.Form13), String())
         For i = 1 To 30
             Assert.False(String.IsNullOrEmpty(f.monkotas(i)))

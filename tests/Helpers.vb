@@ -45,8 +45,60 @@ Module Helpers
     End Function
 
     Function DarkPixels(img As Image) As Integer
-        Return DarkPixels(img, New Rectangle(0, 0, img.Width, img.Height))
+        Return DarkPixels(img, New Rectangle(0, 0, img.Width, img.Height), 2)
     End Function
+
+    ''' <summary>
+    ''' A unit form's 問題 button n draws a new problem into PictureBox1, sets monnum to n and
+    ''' fills the answer slots first to last.
+    ''' </summary>
+    Sub AssertProblem(f As Form, n As Integer, monnum As Func(Of Integer), monkotas As String(), first As Integer, last As Integer)
+        f.Show()
+        Dim pic = CType(f.Controls("PictureBox1"), PictureBox)
+        pic.Image = Nothing
+        Array.Clear(monkotas, 0, monkotas.Length)
+        Click(f, "Button" & n)
+        Assert.Equal(n, monnum())
+        For i = first To last
+            Assert.False(String.IsNullOrEmpty(monkotas(i)), "monkotas(" & i & ")")
+        Next
+        Assert.True(DarkPixels(pic.Image) > 500)
+    End Sub
+
+    ''' <summary>
+    ''' On a new unit form 答え (Button7) leaves PictureBox3 blank; after problem n it draws the
+    ''' answers into the visible part of the picture.
+    ''' </summary>
+    Sub AssertAnswers(newForm As Func(Of Form), n As Integer)
+        CloseAll()
+        Dim f = newForm()
+        f.Show()
+        Dim pic = CType(f.Controls("PictureBox3"), PictureBox)
+        Click(f, "Button7")
+        Dim area = New Rectangle(0, 0, Math.Min(pic.Image.Width, 275), Math.Min(pic.Image.Height, 100))
+        Assert.Equal(0, DarkPixels(pic.Image, area))
+        Click(f, "Button" & n)
+        Click(f, "Button7")
+        Assert.True(DarkPixels(pic.Image, area) > 100)
+    End Sub
+
+    ''' <summary>
+    ''' 印刷 (Button8) puts every problem on the unit form's canvas, shows it in the sheet window and
+    ''' opens the answer window, which draws the answers as it loads.
+    ''' </summary>
+    Sub AssertSheet(f As Form, canvas As Bitmap, sheet As Func(Of Form), answers As Func(Of Form), cells As Rectangle())
+        f.Show()
+        Click(f, "Button8")
+        Dim s = sheet()
+        Assert.True(s.Visible)
+        Assert.Same(canvas, CType(s.Controls("PictureBox1"), PictureBox).Image)
+        For Each r In cells
+            Assert.True(DarkPixels(canvas, r, 3) > 100, r.ToString())
+        Next
+        Dim a = answers()
+        Assert.True(a.Visible)
+        Assert.True(DarkPixels(CType(a.Controls("PictureBox1"), PictureBox).Image) > 100)
+    End Sub
 
     ''' <summary>A number as the forms write it: "7", "-3", "#5/2#" or "-#5/2#".</summary>
     Function Num(s As String) As Double

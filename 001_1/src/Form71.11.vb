@@ -218,8 +218,8 @@ Partial Public Class Form71
         Dim jy As Integer
 
         If x1 = x2 Then
-            jx = cx
-            jy = cy + 100
+            jx = cx + 100
+            jy = cy
         ElseIf x1 = cx Then
             ' x2 is used here because x1 equals cx, and using it would return the centre itself.
             jx = x2

@@ -188,7 +188,7 @@ Partial Public Class Form91
     End Function
     ''' <summary>
     ''' Returns a second point on the perpendicular through (cx, cy), at indices 1 and 2. For a
-    ''' vertical line this point is 100 px below the centre. Otherwise it uses whichever of x1 or x2
+    ''' vertical line this point is 100 px right of the centre. Otherwise it uses whichever of x1 or x2
     ''' differs from cx, and y1 must differ from y2.
     ''' </summary>
     Function Suisen(ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer, _
@@ -200,8 +200,8 @@ Partial Public Class Form91
 
 
         If x1 = x2 Then
-            sx = cx
-            sy = cy + 100
+            sx = cx + 100
+            sy = cy
         Else
 
 
