@@ -103,7 +103,7 @@ Public Class Form11Tests
         Dim f = Forms.Form11
         Array.Clear(f.monkotas, 0, f.monkotas.Length)
         AssertSheet(f, f.canvas, Function() Forms.Form72, Function() Forms.Form13, SixCells)
-        Dim answers = CType(GetType(_1次関数.Form13).GetField("monkotas", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Forms.Form13), String())
+        Dim answers = CopiedAnswers(Forms.Form13)
         For i = 1 To 30
             Assert.False(String.IsNullOrEmpty(f.monkotas(i)))
             Assert.Equal(f.monkotas(i), answers(i))

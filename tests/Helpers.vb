@@ -31,6 +31,11 @@ Module Helpers
         CType(f.Controls(name), Button).PerformClick()
     End Sub
 
+    ''' <summary>The answers that an answer window copied into its private monkotas as it loaded.</summary>
+    Function CopiedAnswers(answerWindow As Form) As String()
+        Return CType(answerWindow.GetType().GetField("monkotas", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(answerWindow), String())
+    End Function
+
     ''' <summary>Counts the dark pixels in the rectangle, looking at every step-th pixel.</summary>
     Function DarkPixels(img As Image, r As Rectangle, Optional stepSize As Integer = 1) As Integer
         Dim bmp = DirectCast(img, Bitmap)

@@ -36,7 +36,7 @@ Public Class UnitFormTests
     Sub Form71_sheet_shows_in_Form72_and_Form73_gets_the_answers()
         Dim f = Forms.Form71
         AssertSheet(f, f.canvas, Function() Forms.Form72, Function() Forms.Form73, Form11Tests.SixCells)
-        Dim answers = CType(GetType(_1次関数.Form73).GetField("monkotas", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Forms.Form73), String())
+        Dim answers = CopiedAnswers(Forms.Form73)
         For i = 1 To 20
             Assert.Equal(f.monkotas(i), answers(i))
         Next
