@@ -80,6 +80,26 @@ Public Class UnitFormTests
         AssertSheet(f, f.canvas, Function() Forms.Form82, Function() Forms.Form83, ThreeBlocks)
     End Sub
 
+    ' Form81's problem 1: of the two x for the asked area, the first lies on AB (monkotas(1),
+    ' y by monkotas(2)) and the second on AD (monkotas(3), y by monkotas(4)), at the same area.
+    <Fact>
+    Sub Form81_problem1_answers_lie_in_their_ranges_at_the_same_area()
+        Dim f = Forms.Form81
+        f.Show()
+        For t = 1 To 30
+            Click(f, "Button1")
+            Dim xs = f.monkotas(5).Replace("@cm@", "").Replace("x=", "").Split({" と "}, StringSplitOptions.None).Select(AddressOf Num).ToArray()
+            Dim areas = New Double(1) {}
+            For i = 0 To 1
+                Dim range = f.monkotas(1 + 2 * i).Replace("xの変域 ", "").Split({"≦x≦"}, StringSplitOptions.None)
+                Assert.InRange(xs(i), Num(range(0)), Num(range(1)))
+                Dim ab = Line(f.monkotas(2 + 2 * i))
+                areas(i) = ab(0) * xs(i) + ab(1)
+            Next
+            Assert.Equal(areas(0), areas(1), 9)
+        Next
+    End Sub
+
     <Theory>
     <InlineData(1, 1, 4)>
     <InlineData(2, 5, 7)>

@@ -386,16 +386,18 @@ Partial Public Class Form81
         If e - d = -2 Then
             monkotas(4) = "y=-x+" + (d * (d + c - e) / 2).ToString
         End If
-        n2 = d * (d + c - e) / 2
-        m2 = rnd.Next(n2 / 2, n2)
+        ' The area rises from 0 to c*d/2 while P goes from B to A and falls to c*e/2 while P goes
+        ' on to D, so an area from c*e/2 up to but not including c*d/2 is reached once on each side.
+        n2 = c * d / 2
+        m2 = rnd.Next(c * e / 2, n2)
         kaz2 = "　△BPEの面積が" + m2.ToString + "@cm@^になるときのxの値を求めなさい。"
-        ' On AB the area is c*x/2, so x = 2*m2/c, reduced. Example: m2=30, c=8 gives 60/8, written
-        ' as 15/2.
+        ' On AB the area is c*x/2, so x = 2*m2/c, reduced. Example: m2=18, c=8 gives 36/8, written
+        ' as 9/2.
         n1 = m2 * 2
         m1 = c
         n = 1
         ' Keeps the largest count up to 100 dividing both, their greatest common divisor while
-        ' that is at most 100; here 2*m2 is at most 218 and c at most 18.
+        ' that is at most 100; here 2*m2 is at most 178 and c at most 18.
         For count = 1 To 100
             If ((n1 Mod count = 0) And ((m1 Mod count = 0))) Then
                 n = count
