@@ -273,8 +273,8 @@ Partial Public Class Form11
                         Dim ky As Integer = CInt(y2 + siti * 1.42 * Math.Sin((cc + 45) / 180 * Math.PI))
                         Dim c1 As Integer = CInt(x2 + siti * Math.Cos((aa) / 180 * Math.PI))
                         Dim c2 As Integer = CInt(y2 + siti * Math.Sin((aa) / 180 * Math.PI))
-                        g.DrawLine(pen2b, x, y, kx, ky)
-                        g.DrawLine(pen2b, c1, c2, kx, ky)
+                        pg.DrawLine(pen2b, x, y, kx, ky)
+                        pg.DrawLine(pen2b, c1, c2, kx, ky)
                     Else
                         x = CInt(x2 + hiti * Math.Cos(((cc + aa) / 2) / 180 * Math.PI))
                         y = CInt(y2 + hiti * Math.Sin(((cc + aa) / 2) / 180 * Math.PI))
@@ -361,7 +361,7 @@ Partial Public Class Form11
         a = Math.Atan2(y1 - y2, x1 - x2) * 180 / Math.PI
         b = Math.Atan2(y3 - y2, x3 - x2) * 180 / Math.PI
         If ka = True Then
-            pg.DrawLine(pen2b, x2, y2, x1, y1)
+            g4.DrawLine(pen2b, x2, y2, x1, y1)
             g4.DrawLine(pen2b, x2, y2, x3, y3)
         End If
         If Math.Abs(b - a) > 180 Then
@@ -429,8 +429,8 @@ Partial Public Class Form11
                         Dim ky As Integer = CInt(y2 + siti * 1.42 * Math.Sin((cc + 45) / 180 * Math.PI))
                         Dim c1 As Integer = CInt(x2 + siti * Math.Cos((aa) / 180 * Math.PI))
                         Dim c2 As Integer = CInt(y2 + siti * Math.Sin((aa) / 180 * Math.PI))
-                        g.DrawLine(pen2b, x, y, kx, ky)
-                        g.DrawLine(pen2b, c1, c2, kx, ky)
+                        g4.DrawLine(pen2b, x, y, kx, ky)
+                        g4.DrawLine(pen2b, c1, c2, kx, ky)
                     Else
                         x = CInt(x2 + hiti * Math.Cos(((cc + aa) / 2) / 180 * Math.PI))
                         y = CInt(y2 + hiti * Math.Sin(((cc + aa) / 2) / 180 * Math.PI))
