@@ -543,6 +543,8 @@ Partial Public Class Form11
                         gyou2(65 + 60 * d + 8 - 16, 145, bd + "#" + Math.Abs(i).ToString + "/" + i2.ToString + "#", 5)
                     Case 4
                         gyou2(65 + 60 * d + 8 - 24, 145, bd + "#" + Math.Abs(i).ToString + "/" + i2.ToString + "#", 5)
+                    Case 5
+                        gyou2(65 + 60 * d + 8 - 32, 145, bd + "#" + Math.Abs(i).ToString + "/" + i2.ToString + "#", 5)
                 End Select
             End If
         Next
