@@ -458,7 +458,7 @@ Partial Public Class Form11
             Case 2
                 mon(1) = rnd.Next(20, 40)
                 mon(2) = rnd.Next(3, 5)
-                bb = "　面積が" & mon(1).ToString & "@cm@^の台形で，上底がx@cm@，下底が" & mon(2).ToString & "@cm@，高さが@ycm@"
+                bb = "　面積が" & mon(1).ToString & "@cm@^の台形で，上底がx@cm@，下底が" & mon(2).ToString & "@cm@，高さがy@cm@"
                 monkotas(28) = "y=#" & (mon(1) * 2).ToString & "/x+" & mon(2).ToString & "#"
 
         End Select
