@@ -150,7 +150,6 @@ Partial Public Class Form11
                                 gc.DrawString(qq.ToString, fnt, Brushes.Black, CSng(xx + mi + 5 + [is]), CSng(yy - 12))
                             End If
 
-                            gc.DrawString(qq.ToString, fnt, Brushes.Black, CSng(xx + mi + 5 + [is]), CSng(yy - 12))
                             gc.DrawString(rr.ToString, fnt, Brushes.Black, CSng(xx + mi + 5), CSng(23 + yy - 12))
                             ' Example: rr "12" gives ii = 31. The bar runs from xx+mi+5 to
                             ' xx+mi+38, and mi grows by 43.
@@ -377,7 +376,6 @@ Partial Public Class Form11
                                 g44.DrawString(qq.ToString, fnt, Brushes.Black, CSng(xx + mi + 5 + [is]), CSng(yy - 12))
                             End If
 
-                            g44.DrawString(qq.ToString, fnt, Brushes.Black, CSng(xx + mi + 5 + [is]), CSng(yy - 12))
                             g44.DrawString(rr.ToString, fnt, Brushes.Black, CSng(xx + mi + 5), CSng(23 + yy - 12))
                             ii = rr.ToString.Length * 13 + 5
                             g44.DrawLine(pen1b, xx + mi + 5, 25 + yy - 12, xx + mi + ii + 7, 25 + yy - 12)
