@@ -98,7 +98,7 @@ Partial Public Class Form11
                                 suu2 = suu2 + syo.Length
                                 ' The arc spans 185° to 355° of a 24×10 ellipse, which draws a
                                 ' shallow curve over the text.
-                                g3.DrawArc(pen1b, suu1 - syo.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                g3.DrawArc(pen1b, xx + suu1 - syo.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                             Else   ' ＋－の表記
 
 
@@ -132,7 +132,7 @@ Partial Public Class Form11
                                             bun = Microsoft.VisualBasic.Left(st, bunS)
 
 
-                                            st = st.Remove(0, bunS) & "    　 "
+                                            st = st.Remove(0, bunS) & "    　 " & Space(syoS + bunS)
                                             ' A numerator of "0" prints just "0", and "n/1" prints
                                             ' just n, so neither draws a fraction bar.
                                             If syo = "0" Then
@@ -389,7 +389,7 @@ Partial Public Class Form11
 
         ' y is read off line AB at the foot's x. In the example, y = (-10)(5 - 10) / (-10) + 10 =
         ' 5, so the foot is (5,5).
-        dd(2) = (ay - by) * (dd(1) - bx) / (ax - bx) + by
+        If ax = bx Then dd(2) = cy Else dd(2) = (ay - by) * (dd(1) - bx) / (ax - bx) + by
 
         ' 0 only computes the foot. 1 draws C to the foot with pen2b. 2 and 3 also add the
         ' right-angle mark. Any other value draws nothing.
