@@ -199,7 +199,7 @@ Partial Public Class Form11
                                 g.DrawString(cb.ToString, fnt1, System.Drawing.Brushes.Black, hdd + hbb + 5, 23 + mh - 12)
                                 hbrs = cb.ToString.Length * 13 + 5
                                 g.DrawLine(pen2b, hdd + hbb + 5, 25 + mh - 12, hdd + hbb + hbrs + 7, 25 + mh - 12)
-                                hbb = hbb + hbrs + 7 + 5 : hbl = hbl + cb.ToString.Length + 1
+                                hbl = hbl + cb.ToString.Length + 1
                             Else
                                 bbb = (ca.ToString.Length - cb.ToString.Length) * 7
                                 ccb = hdd + hbb + 5 : ce = 0 : dsd = 0 : eaa = 0 : ruutoz = 0
