@@ -228,7 +228,6 @@ Partial Public Class Form11
                                     pg.DrawString(taro2.ToString, fnt1, Brushes.Black, shozix + w2 + 5, 23 + shoziy - 12)
                                     sw4 = taro2.ToString.Length * 13 + 5
                                     pg.DrawLine(pen2b, shozix + w2 + 5, 25 + shoziy - 12, shozix + w2 + sw4 + 7, 25 + shoziy - 12)
-                                    w2 = w2 + sw4 + 7 + 5
                                     w3 = w3 + taro2.ToString.Length + 1
                                 Else
 
