@@ -262,7 +262,6 @@ Partial Public Class Form11
                             g4.DrawLine(pen2b, sx + ky + 5, shy11 + 25 - 12,
                                         sx + ky + keta + 7, shy11 + 25 - 12)
 
-                            ky = ky + keta + 7 + 5
                             kx = kx + ssq.ToString.Length + 1
 
                         Else
