@@ -251,7 +251,6 @@ Partial Public Class Form11
                                     g.DrawString(zs2.ToString, fnt1, Brushes.Black, tenbx + lngymd + 5, 23 + tenbw - 12)
                                     bunlng = (zs2.ToString.Length * 13) + 5
                                     g.DrawLine(pen2b, tenbx + lngymd + 5, 25 + tenbw - 12, tenbx + lngymd + bunlng + 7, 25 + tenbw - 12)
-                                    lngymd = lngymd + bunlng + 7 + 5
                                     htm = htm + zs2.ToString.Length + 1
                                 Else
                                     w = (zs1.ToString.Length - zs2.ToString.Length) * 7
