@@ -109,6 +109,7 @@ Public Class Form13
         ' The button is hidden so it does not appear in the captured image.
         Button1.Hide()
         Me.BackColor = Color.White
+        Me.Refresh()
         PrintForm(Me)
         Me.BackColor = SystemColors.Control
         Button1.Show()
