@@ -181,7 +181,7 @@ Public Class Form53
         For v As Integer = 1 To len2
 
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, v) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, i, k - 6)
                 i = i + 15
                 j = j + 1
@@ -239,7 +239,7 @@ Public Class Form53
 
             ' Variables are set in the italic font and raised 6 px so they line up with the
             ' upright text.
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, v) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + i, yy - 6)
                 i = i + 15
                 j = j + 1
@@ -390,7 +390,7 @@ Public Class Form53
 
         For v As Integer = 1 To len2
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, v) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + i, yy - 6)
                 i = i + 15
                 j = j + 1
