@@ -295,9 +295,9 @@ Partial Public Class Form71
         bunsi = abunsi * b * bbunbo + bbunsi * abunbo
         bunbo = abunbo * bbunbo
         ' kouyaku still holds the last value, but x=1 always matches, so the loop replaces it with
-        ' the largest divisor up to 15. A zero numerator is divisible by every x, so kouyaku
-        ' becomes the largest divisor of the denominator up to 15.
-        For x As Integer = 1 To 15
+        ' the largest divisor up to 20. A zero numerator is divisible by every x, so kouyaku
+        ' becomes the largest divisor of the denominator up to 20.
+        For x As Integer = 1 To 20
             If bunsi Mod x = 0 And bunbo Mod x = 0 Then
                 kouyaku = x
             End If
