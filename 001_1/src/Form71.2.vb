@@ -141,7 +141,7 @@ Partial Public Class Form71
                 st = st.Remove(0, aa + 1) + "   " + "　" + "  " '------------↓
                 aa = st.IndexOf("#")
                 s2 = Strings.Left(st, aa)   '分母　　　　　　　　　　　　　　　　　↓分子をカットして
-                st = st.Remove(0, aa) + "    " + "　" + " " '分母の部分になる
+                st = st.Remove(0, aa) + "    " + "　" + " " + New String(" "c, s1.Length + s2.Length) '分母の部分になる
                 ' A zero numerator draws just 0, and a denominator of 1 draws the numerator
                 ' inline; neither case draws a bar.
                 If s1 = "0" Then
@@ -163,7 +163,6 @@ Partial Public Class Form71
                         Else
                             gc.DrawString(s1.ToString, fnt, Brushes.Black, xx + a + 5 + xx0, yy - 12)
                         End If
-                        gc.DrawString(s1.ToString, fnt, Brushes.Black, xx + a + 5 + xx0, yy - 12)
                         ' The denominator sits 23 px below the numerator, with the bar at yy + 13
                         ' between them.
                         gc.DrawString(s2.ToString, fnt, Brushes.Black, xx + a + 5, 23 + yy - 12)
@@ -382,7 +381,7 @@ Partial Public Class Form71
                 st = st.Remove(0, aa + 1) + "   " + "　" + "  " '------------↓
                 aa = st.IndexOf("#")
                 s2 = Strings.Left(st, aa)   '分母　　　　　　　　　　　　　　　　　↓分子をカットして
-                st = st.Remove(0, aa) + "    " + "　" + " " '分母の部分になる
+                st = st.Remove(0, aa) + "    " + "　" + " " + New String(" "c, s1.Length + s2.Length) '分母の部分になる
                 If s1 = "0" Then
                     g44.DrawString("0", fnt, Brushes.Black, xx + a, yy)
                     a = a + 15
@@ -399,7 +398,6 @@ Partial Public Class Form71
                         Else
                             g44.DrawString(s1.ToString, fnt, Brushes.Black, xx + a + 5 + xx0, yy - 12)
                         End If
-                        g44.DrawString(s1.ToString, fnt, Brushes.Black, xx + a + 5 + xx0, yy - 12)
                         g44.DrawString(s2.ToString, fnt, Brushes.Black, xx + a + 5, 23 + yy - 12)
                         zz = s2.ToString.Length * 13 + 5
                         g44.DrawLine(pen1b, xx + a + 5, 25 + yy - 12, xx + a + zz + 7, 25 + yy - 12)
