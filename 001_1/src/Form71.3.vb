@@ -112,12 +112,12 @@ Partial Public Class Form71
                 x4 += 1
             ElseIf Strings.Left(st, 1) = "#" Then
                 ' A fraction is written #numerator/denominator#. A missing "/" or closing "#"
-                ' makes su1 -1 and Strings.Left throws. The 1 + 6 + 7 padding characters cover a
-                ' numerator and denominator of up to 12 characters together.
+                ' makes su1 -1 and Strings.Left throws. The padding appended grows with the
+                ' numerator and denominator, so it covers the characters they use up.
                 st = st.Remove(0, 1) + " " : su1 = st.IndexOf("/")
                 xx3 = Strings.Left(st, su1)
                 st = st.Remove(0, su1 + 1) + "   　  " : su1 = st.IndexOf("#")
-                xx4 = Strings.Left(st, su1) : st = st.Remove(0, su1) + "    　 "
+                xx4 = Strings.Left(st, su1) : st = st.Remove(0, su1) + "    　 " + New String(" "c, xx3.Length + xx4.Length)
                 ' A zero numerator is drawn as a plain 0, and a denominator of 1 as the numerator
                 ' alone, both inline without a bar.
                 If xx3 = "0" Then
@@ -137,7 +137,6 @@ Partial Public Class Form71
                         Else
                             g4.DrawString(xx3.ToString, fnt, Brushes.Black, xx + x3 + 5 + su22, yy - 12)
                         End If
-                        g4.DrawString(xx3.ToString, fnt, Brushes.Black, xx + x3 + 5 + su22, yy - 12)
                         g4.DrawString(xx4.ToString, fnt, Brushes.Black, xx + x3 + 5, 23 + yy - 12)
                         su23 = xx4.ToString.Length * 13 + 5
                         g4.DrawLine(pen1b, xx + x3 + 5, 25 + yy - 12, xx + x3 + su23 + 7, 25 + yy - 12)
@@ -337,12 +336,12 @@ Partial Public Class Form71
                 x3 += 12
                 x4 += 1
             ElseIf Strings.Left(st, 1) = "#" Then
-                ' Same #numerator/denominator# rules as gyou4: up to 12 characters together, and a
+                ' Same #numerator/denominator# rules as gyou4: padding grows with the fraction, and a
                 ' missing "/" or "#" throws.
                 st = st.Remove(0, 1) + " " : su1 = st.IndexOf("/")
                 xx3 = Strings.Left(st, su1)
                 st = st.Remove(0, su1 + 1) + "   　  " : su1 = st.IndexOf("#")
-                xx4 = Strings.Left(st, su1) : st = st.Remove(0, su1) + "    　 "
+                xx4 = Strings.Left(st, su1) : st = st.Remove(0, su1) + "    　 " + New String(" "c, xx3.Length + xx4.Length)
                 If xx3 = "0" Then
                     g.DrawString("0", fnt, Brushes.Black, xx + x3, yy)
                     x3 += 15 : x4 += 1
@@ -357,7 +356,6 @@ Partial Public Class Form71
                         Else
                             g.DrawString(xx3.ToString, fnt, Brushes.Black, xx + x3 + 5 + su22, yy - 12)
                         End If
-                        g.DrawString(xx3.ToString, fnt, Brushes.Black, xx + x3 + 5 + su22, yy - 12)
                         g.DrawString(xx4.ToString, fnt, Brushes.Black, xx + x3 + 5, 23 + yy - 12)
                         su23 = xx4.ToString.Length * 13 + 5
                         g.DrawLine(pen1b, xx + x3 + 5, 25 + yy - 12, xx + x3 + su23 + 7, 25 + yy - 12)
