@@ -113,7 +113,7 @@ Partial Public Class Form71
                                     st = st.Remove(0, ax) & space0
                                     pg.DrawString(a3, fnti, Brushes.Black, xx + x22 + 3, yy)
                                     If a3.Length = LenB(a3) Then   '「半角文字だけなら
-                                        x22 = x22 + a3.Length * 32
+                                        x22 = x22 + a3.Length * 14
                                         bsu = bsu + a3.Length
                                     Else            '「全角，半角が記述されていたら
                                         ' With d = LenB(a3) - a3.Length, d characters advance 32
