@@ -95,7 +95,7 @@ Partial Public Class Form71
                 st = st.Remove(0, cut + 1) + "   　  "
                 cut = st.IndexOf("#")
                 buyo2 = Strings.Left(st, cut)
-                st = st.Remove(0, cut) + "    　 "
+                st = st.Remove(0, cut) + "    　 " + Space(buyo.Length + buyo2.Length)
 
                 ' A zero numerator prints only "0", and a denominator of "1" prints the numerator
                 ' alone, with no bar.
@@ -283,9 +283,13 @@ Partial Public Class Form71
         d = (cy - by) * (ay - by) * (ax - bx) + (ay - by) ^ 2 * bx + (ax - bx) ^ 2 * cx
         ' The quotient is rounded to an Integer, so the foot lands on whole pixels.
         rr(1) = d / c
-        ' y comes from the slope of AB through B, so ax must differ from bx, and A must differ
-        ' from B or c is zero. The example above gives 5.
-        rr(2) = (ay - by) * (rr(1) - bx) / (ax - bx) + by
+        ' y comes from the slope of AB through B, or equals cy when AB is vertical, and A must
+        ' differ from B or c is zero. The example above gives 5.
+        If ax = bx Then
+            rr(2) = cy
+        Else
+            rr(2) = (ay - by) * (rr(1) - bx) / (ax - bx) + by
+        End If
 
         Select Case kaku
             Case 0
