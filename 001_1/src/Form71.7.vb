@@ -198,7 +198,6 @@ Partial Public Class Form71
                                 pg.DrawString(m_b2.ToString, fnt1, Brushes.Black, CSng(bunx + bunw + 5), CSng(23 + buny - 12))
                                 m_b2_n = m_b2.ToString.Length * 13 + 5
                                 pg.DrawLine(pen2b, bunx + bunw + 5, 25 + buny - 12, bunx + bunw + m_b2_n + 7, 25 + buny - 12)
-                                bunw = bunw + m_b2_n + 7 + 5
                                 bunn = bunn + m_b2.ToString.Length + 1
                             Else
                                 m_b1_n = (m_b1.ToString.Length - m_b2.ToString.Length) * 7
