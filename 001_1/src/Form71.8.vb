@@ -273,7 +273,6 @@ Partial Public Class Form71
                                     ' from +5 to +38.
                                     x13 = moziretu3.ToString.Length * 13 + 5
                                     g4.DrawLine(pen2b, iti1 + iti2 + 5, 25 + imozi1 - 12, iti1 + iti2 + x13 + 7, 25 + imozi1 - 12)
-                                    iti2 = iti2 + x13 + 7 + 5
                                     '書いた数
                                     kosuu = kosuu + moziretu3.ToString.Length + 1
                                 Else
