@@ -342,7 +342,6 @@ Partial Public Class Form71
                                     g.DrawString(bun1.ToString, fnt1, System.Drawing.Brushes.Black, atai1 + z7 + 5, 23 + atai2 - 12)
                                     z6 = CType(bun1.ToString.Length, Integer) * 13 + 5
                                     g.DrawLine(pen2b, atai1 + z7 + 5, 25 + atai2 - 12, atai1 + z7 + z6 + 7, 25 + atai2 - 12)
-                                    z7 = z7 + z6 + 7 + 5
                                     z8 = z8 + CType(bun1.ToString.Length, Integer) + 1
                                 Else
                                     z5 = (CType(bun.ToString.Length, Integer) - bun1.ToString.Length) * 7
