@@ -36,6 +36,10 @@ Public Class Form72
             End If
         End If
 
+        psdlg.Dispose()
+        pdlg.Dispose()
+        pd.Dispose()
+
     End Sub
 
     '実際に印刷されるとき発生する
@@ -68,11 +72,11 @@ Public Class Form72
                     'オブジェクトをコピー (設定) する.
                     Windows.Forms.Clipboard.SetDataObject(.Image, True)
 
+                    MessageBox.Show("クリックボードにコピーしました。")
+
                 End If
 
             End With
-
-            MessageBox.Show("クリックボードにコピーしました。")
 
         Else
             Exit Sub
