@@ -76,6 +76,8 @@ Public Class Form73
 
         'イメージの破棄
         memoryImage.Dispose()
+        ps.Dispose()
+        pd.Dispose()
 
     End Sub
     'コントロールのキャプチャを取る
@@ -111,6 +113,7 @@ Public Class Form73
         ' Hidden so the print button does not appear in the capture.
         Button1.Hide()
         BackColor = Color.White
+        Refresh()
         PrintForm(Me)
         ' The background ends as SystemColors.Control after printing, whatever it was before.
         BackColor = SystemColors.Control
@@ -362,7 +365,7 @@ Public Class Form73
                 g3.DrawString(ss, fnt, Brushes.Black, xx + org + 3, yy)
                 org = org + ss.Length * 16
                 ji += ss.Length
-                g3.DrawArc(pen1b, org - ss.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + org - ss.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + org + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + org + 3, yy + 8)
