@@ -138,7 +138,6 @@ Partial Public Class Form81
                     Else
                         gc.DrawString(kk1.ToString, fnt, Brushes.Black, xx + i1 + 5 + dx, yy - 12)
                     End If
-                    gc.DrawString(kk1.ToString, fnt, Brushes.Black, xx + i1 + 5 + dx, yy - 12)
                     gc.DrawString(kk2.ToString, fnt, Brushes.Black, xx + i1 + 5, 23 + yy - 12)
                     Dim l As Integer = (kk2.ToString.Length * 13) + 5
                     gc.DrawLine(pen1b, xx + i1 + 5, 25 + yy - 12, xx + i1 + l + 7, 25 + yy - 12)
@@ -351,7 +350,6 @@ Partial Public Class Form81
                     Else
                         g44.DrawString(kk1.ToString, fnt, Brushes.Black, xx + i1 + 5 + dx, yy - 12)
                     End If
-                    g44.DrawString(kk1.ToString, fnt, Brushes.Black, xx + i1 + 5 + dx, yy - 12)
                     g44.DrawString(kk2.ToString, fnt, Brushes.Black, xx + i1 + 5, 23 + yy - 12)
                     Dim l As Integer = (kk2.ToString.Length * 13) + 5
                     g44.DrawLine(pen1b, xx + i1 + 5, 25 + yy - 12, xx + i1 + l + 7, 25 + yy - 12)
