@@ -173,7 +173,6 @@ Partial Public Class Form81
                                                             Else
                                                                 g4.DrawString(st2.ToString, fnt, Brushes.Black, xx + x + 5 + n, yy - 12)  '１文字印刷
                                                             End If
-                                                            g4.DrawString(st2.ToString, fnt, Brushes.Black, xx + x + 5 + n, yy - 12)  '２文字印刷
                                                             g4.DrawString(ss.ToString, fnt, Brushes.Black, xx + x + 5, 23 + yy - 12)  '２文字印刷
                                                             p = ss.ToString.Length * 13 + 5:g4.DrawLine(pen1b, xx + x + 5, 25 + yy - 12, xx + x + p + 7, 25 + yy - 12)
                                                             x = x + p + 7 + 5 '横方向移動
@@ -428,7 +427,6 @@ Partial Public Class Form81
                                                             Else
                                                                 g.DrawString(st2.ToString, fnt, Brushes.Black, xx + x + 5 + n, yy - 12)  '１文字印刷
                                                             End If
-                                                            g.DrawString(st2.ToString, fnt, Brushes.Black, xx + x + 5 + n, yy - 12)  '２文字印刷
                                                             g.DrawString(ss.ToString, fnt, Brushes.Black, xx + x + 5, 23 + yy - 12)  '２文字印刷
                                                             p = ss.ToString.Length * 13 + 5:g.DrawLine(pen1b, xx + x + 5, 25 + yy - 12, xx + x + p + 7, 25 + yy - 12)
                                                             x = x + p + 7 + 5 '横方向移動
