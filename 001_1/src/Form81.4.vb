@@ -128,7 +128,7 @@ Partial Public Class Form81
                 st = st.Remove(0, x1 + 1) & "   　  "
                 x2 = st.IndexOf("#") '次の#までの文字数
                 bunsu2 = Strings.Left(st, x2)
-                st = st.Remove(0, x2) & "    　 "
+                st = st.Remove(0, x2) & "    　 " & Space(bunsu1.Length + bunsu2.Length)
                 ' A zero numerator is drawn as a plain 0, and a denominator of 1 as the numerator
                 ' alone, both with no bar.
                 If bunsu1 = "0" Then
@@ -338,7 +338,7 @@ Partial Public Class Form81
                 st = st.Remove(0, x1 + 1) & "   　  "
                 x2 = st.IndexOf("#") '次の#までの文字数
                 bunsu2 = Strings.Left(st, x2)
-                st = st.Remove(0, x2) & "    　 "
+                st = st.Remove(0, x2) & "    　 " & Space(bunsu1.Length + bunsu2.Length)
                 If bunsu1 = "0" Then
                     g3.DrawString("0", fnt, Brushes.Black, xx + i, yy)
                     i += 15
