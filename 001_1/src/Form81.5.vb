@@ -317,7 +317,6 @@ Partial Public Class Form81
                                     len4 = sho1.ToString.Length * 13 + 5
                                     '線を書く
                                     g.DrawLine(pen2b, len1 + len2 + 5, 25 + shy1 - 12, len1 + len2 + len4 + 7, 25 + shy1 - 12)
-                                    len2 = len2 + len4 + 7 + 5
                                     len3 = len3 + sho1.ToString.Length + 1
                                 Else
                                     ' Here the numerator is at least as long as the denominator
