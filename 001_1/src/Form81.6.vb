@@ -204,7 +204,6 @@ Partial Public Class Form81
                             pg.DrawString(moziSita.ToString, fnt1, Brushes.Black, moziX + moziW + 5, 23 + moziY - 12)
                             senW = moziSita.ToString.Length * 13 + 5
                             pg.DrawLine(pen2b, moziX + moziW + 5, 25 + moziY - 12, moziX + moziW + senW + 7, 25 + moziY - 12)
-                            moziW = moziW + senW + 7 + 5
                             side2 = side2 + moziSita.ToString.Length + 1
                         Else
                             nagasa = (moziOue.ToString.Length - moziSita.ToString.Length) * 7
