@@ -245,7 +245,6 @@ Partial Public Class Form81
                                     g.DrawString(bunnsenn.ToString, fnt1, Brushes.Black, sx + ssu + 5, 23 + sy - 12)
                                     lbunsu = bunnsenn.ToString.Length * 13 + 5
                                     g.DrawLine(pen2b, sx + ssu + 5, 25 + sy - 12, sx + ssu + lbunsu + 7, 25 + sy - 12)
-                                    ssu = ssu + lbunsu + 7 + 5
                                     ssn = ssn + bunnsenn.ToString.Length + 1
                                 Else
                                     uenoidou = (bunsu_sbun.ToString.Length - bunnsenn.ToString.Length) * 7
