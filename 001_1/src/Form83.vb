@@ -158,6 +158,7 @@ Public Class Form83
 
         '   例なので、背景色を白にする
         Me.BackColor = Color.White
+        Me.Refresh()
         '印刷する
         PrintForm(Me)
         '元に戻す
@@ -399,7 +400,7 @@ Public Class Form83
 
         For i As Integer = 1 To st.Length
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + zz, yy - 6)
                 zz = zz + 15
                 hankaku = hankaku + 1
@@ -531,7 +532,7 @@ Public Class Form83
 
         For i As Integer = 1 To st.Length
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g2.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + zz, yy - 6)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     zz = zz + 22
@@ -635,7 +636,7 @@ Public Class Form83
                                         hankaku = hankaku + 1
                                     Else
                                         If Markanji = "^" Then
-                                            g.DrawString("2", fntt, Brushes.Black, xx + zz + 3, yy + 0)
+                                            g2.DrawString("2", fntt, Brushes.Black, xx + zz + 3, yy + 0)
                                             zz = zz + 12
                                             hankaku = hankaku + 1
                                         Else
@@ -665,7 +666,6 @@ Public Class Form83
                                                             Else
                                                                 g2.DrawString(suu2.ToString, fnt, Brushes.Black, xx + zz + 5 + jj, yy - 12)
                                                             End If
-                                                            g2.DrawString(suu2.ToString, fnt, Brushes.Black, xx + zz + 5 + jj, yy - 12)
                                                             g2.DrawString(sUU3.ToString, fnt, Brushes.Black, xx + zz + 5, 23 + yy - 12)
                                                             Dim jj2 As Integer = sUU3.ToString.Length * 13 + 5
                                                             g2.DrawLine(pen1b, xx + zz + 5, 25 + yy - 12, xx + zz + jj2 + 7, 25 + yy - 12)
