@@ -120,6 +120,7 @@ Partial Public Class Form91
                 dd = st.IndexOf("#")
                 te2 = Strings.Left(st, dd)
                 st = st.Remove(0, dd) & "    　 "
+                If te1.Length + te2.Length > 11 Then st = st & New String(" "c, te1.Length + te2.Length - 11)
                 ' A numerator of "0" is drawn as a single 0, and a denominator of "1" leaves the
                 ' numerator alone; both are inline with no bar.
                 If te1 = "0" Then
@@ -142,7 +143,6 @@ Partial Public Class Form91
                         Else
                             gc.DrawString(te1.ToString, fnt, Brushes.Black, xx + s3 + 5 + ll, yy - 12)
                         End If
-                        gc.DrawString(te1.ToString, fnt, Brushes.Black, xx + s3 + 5 + ll, yy - 12)
                         gc.DrawString(te2.ToString, fnt, Brushes.Black, xx + s3 + 5, 23 + yy - 12)
                         mm = te2.ToString.Length * 13 + 5
                         gc.DrawLine(pen1b, xx + s3 + 5, 25 + yy - 12, xx + s3 + mm + 7, 25 + yy - 12)
@@ -323,6 +323,7 @@ Partial Public Class Form91
                 dd = st.IndexOf("#")
                 te2 = Strings.Left(st, dd)
                 st = st.Remove(0, dd) & "    　 "
+                If te1.Length + te2.Length > 11 Then st = st & New String(" "c, te1.Length + te2.Length - 11)
                 If te1 = "0" Then
                     g44.DrawString("0", fnt, Brushes.Black, xx + s3, yy)
                     s3 = s3 + 11 + 4
@@ -339,7 +340,6 @@ Partial Public Class Form91
                         Else
                             g44.DrawString(te1.ToString, fnt, Brushes.Black, xx + s3 + 5 + ll, yy - 12)
                         End If
-                        g44.DrawString(te1.ToString, fnt, Brushes.Black, xx + s3 + 5 + ll, yy - 12)
                         g44.DrawString(te2.ToString, fnt, Brushes.Black, xx + s3 + 5, 23 + yy - 12)
                         mm = te2.ToString.Length * 13 + 5
                         g44.DrawLine(pen1b, xx + s3 + 5, 25 + yy - 12, xx + s3 + mm + 7, 25 + yy - 12)
