@@ -138,7 +138,7 @@ Partial Public Class Form91
                 st = st.Remove(0, k + 1) & Chr(32) & Chr(32) & Chr(32) & "　" & "  "
                 k = st.IndexOf("#")
                 st2 = Strings.Left(st, k)
-                st = st.Remove(0, k) & Chr(32) & Chr(32) & Chr(32) & Chr(32) & "　" & " "
+                st = st.Remove(0, k) & Chr(32) & Chr(32) & Chr(32) & Chr(32) & "　" & " " & Space(Math.Max(0, st1.Length + st2.Length - 11))
                 ' A numerator of "0" is drawn as a bare 0, and a denominator of "1" as the
                 ' numerator alone; neither gets a bar.
                 If st1 = "0" Then
@@ -159,7 +159,6 @@ Partial Public Class Form91
                     Else
                         g4.DrawString(st1.ToString, fnt, Brushes.Black, xx + sw + 5 + k, yy - 12)
                     End If
-                    g4.DrawString(st1.ToString, fnt, Brushes.Black, xx + sw + 5 + k, yy - 12)
                     ' The denominator sits 23 px below the numerator, and the bar 25 px below it.
                     g4.DrawString(st2.ToString, fnt, Brushes.Black, xx + sw + 5, 23 + yy - 12)
                     ' For example, a two-character denominator gives l = 31, a bar 33 px long and
@@ -385,7 +384,7 @@ Partial Public Class Form91
                 st = st.Remove(0, k + 1) & Chr(32) & Chr(32) & Chr(32) & "　" & "  "
                 k = st.IndexOf("#")
                 st2 = Strings.Left(st, k)
-                st = st.Remove(0, k) & Chr(32) & Chr(32) & Chr(32) & Chr(32) & "　" & " "
+                st = st.Remove(0, k) & Chr(32) & Chr(32) & Chr(32) & Chr(32) & "　" & " " & Space(Math.Max(0, st1.Length + st2.Length - 11))
                 If st1 = "0" Then
                     g.DrawString("0", fnt, Brushes.Black, xx + sw, yy)
                     sw = sw + 15
@@ -403,7 +402,6 @@ Partial Public Class Form91
                     Else
                         g.DrawString(st1.ToString, fnt, Brushes.Black, xx + sw + 5 + k, yy - 12)
                     End If
-                    g.DrawString(st1.ToString, fnt, Brushes.Black, xx + sw + 5 + k, yy - 12)
                     g.DrawString(st2.ToString, fnt, Brushes.Black, xx + sw + 5, 23 + yy - 12)
                     l = st2.ToString.Length * 13 + 5 '線の長さ
                     g.DrawLine(pen1b, xx + sw + 5, 25 + yy - 12, xx + sw + l + 7, 25 + yy - 12)
