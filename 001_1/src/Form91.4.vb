@@ -576,9 +576,13 @@ Partial Public Class Form91
         ' A must differ from B. With aa = 0 the division gives NaN, and the conversion to Integer
         ' throws.
         x2(1) = bb / aa
-        ' This uses the line's slope, so ax must differ from bx. A vertical AB divides by zero and
-        ' the conversion throws.
-        x2(2) = (ay - by) * (x2(1) - bx) / (ax - bx) + by
+        ' This uses the line's slope when ax differs from bx. For a vertical AB the foot shares
+        ' C's y.
+        If ax = bx Then
+            x2(2) = cy
+        Else
+            x2(2) = (ay - by) * (x2(1) - bx) / (ax - bx) + by
+        End If
         Dim rad As Single
         Dim hantei, x1, y1, x11, y11, x12, y12 As Integer
         ' With kaku 0 nothing is drawn, 1 draws C to the foot, and 2 and 3 add a right-angle mark
