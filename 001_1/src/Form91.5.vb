@@ -342,7 +342,6 @@ Partial Public Class Form91
                                 ' The bar is 13 px per denominator character plus 7, so two digits
                                 ' give 33 px.
                                 g.DrawLine(pen2b, g_smDP47 + 数 + 5, 25 + g_smDP50 - 12, g_smDP47 + 数 + 数５ + 7, 25 + g_smDP50 - 12)
-                                数 = 数 + 数５ + 7 + 5
                                 位置 = 位置 + 分母２.ToString.Length + 1
                             Else
                                 ' When the numerator is not shorter, the denominator is centred
