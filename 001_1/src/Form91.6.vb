@@ -232,7 +232,6 @@ Partial Public Class Form91
                             ' example, two characters give 31.
                             len1 = su1.ToString.Length * 13 + 5
                             pg.DrawLine(pen2b, kijunx + susumi + 5, 25 + kijuny - 12, kijunx + susumi + len1 + 7, 25 + kijuny - 12)
-                            susumi = susumi + len1 + 7 + 5
                             mojikazu = mojikazu + su1.ToString.Length + 1
                         Else
                             zure = (bunsi.ToString.Length - su1.ToString.Length) * 7
