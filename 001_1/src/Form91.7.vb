@@ -220,7 +220,6 @@ Partial Public Class Form91
                                 ' 31.
                                 Euler5 = (Muler2.ToString.Length) * 13 + 5
                                 g4.DrawLine(pen2b, euix1 + euix4 + 5, 25 + euix9 - 12, euix1 + euix4 + Euler5 + 7, 25 + euix9 - 12)
-                                euix4 = euix4 + Euler5 + 7 + 5
                                 euix5 = euix5 + Muler2.ToString.Length + 1
                             Else
                                 Euler2 = (Muler1.ToString.Length - Muler2.ToString.Length) * 7
