@@ -283,7 +283,6 @@ Partial Public Class Form91
                             g.DrawString(moji2.ToString, fnt1, Brushes.Black, bx2 + leng4 + 5, 23 + by2 - 12)
                             leng2 = moji2.ToString.Length * 13 + 5
                             g.DrawLine(pen2b, bx2 + leng4 + 5, 25 + by2 - 12, bx2 + leng4 + leng2 + 7, 25 + by2 - 12)
-                            leng4 = leng4 + leng2 + 7 + 5
                             kazu = kazu + moji2.ToString.Length + 1
                         Else
 
