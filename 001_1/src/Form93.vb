@@ -99,14 +99,18 @@ Public Class Form93
         '印刷ダイアログを作成する
         Dim dlg As New System.Windows.Forms.PrintDialog()
         dlg.Document = pd
-        ' On Cancel nothing prints, but the captured bitmap is still disposed below.
-        If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            '印刷する
-            pd.Print()
-        End If
-
-        'リソースを解放する
-        memoryImage.Dispose()
+        Try
+            ' On Cancel nothing prints, but the captured bitmap is still disposed below.
+            If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                '印刷する
+                pd.Print()
+            End If
+        Finally
+            'リソースを解放する
+            memoryImage.Dispose()
+            dlg.Dispose()
+            pd.Dispose()
+        End Try
     End Sub
 
     Function CaptureControl(ByVal ctrl As Control) As Bitmap
@@ -149,6 +153,7 @@ Public Class Form93
         ' The button is hidden for the capture and print and shown again afterwards.
         Me.Button1.Hide()
         Me.BackColor = Color.White
+        Me.Refresh()
         PrintForm(Me)
         ' After printing, the form keeps the Control background rather than the White set in the
         ' designer.
@@ -285,7 +290,7 @@ Public Class Form93
                 st = st.Remove(0, tura + 1) & "   　  "
                 tura = st.IndexOf("#")
                 Dim tur2 As String = Strings.Left(st, tura)
-                st = st.Remove(0, tura) & "    　 "
+                st = st.Remove(0, tura) & "    　 " & New String(" "c, tur.Length + tur2.Length)
                 Dim syaku As Integer
                 If tur = "0" Then
                     g.DrawString("0", fnt, Brushes.Black, xx + kug, yy)
@@ -368,7 +373,7 @@ Public Class Form93
         '切り上げて全部繰り返す
         Dim i As Integer
         For i = 1 To nagasa
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + kug, yy - 6)
                 kug = kug + 15
                 moji = moji + 1
@@ -481,7 +486,7 @@ Public Class Form93
         '切り上げて全部繰り返す
         Dim i As Integer
         For i = 1 To nagasa
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g2.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + kug, yy - 6)
                 ' m and w take 22 px instead of 15.
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
@@ -562,7 +567,7 @@ Public Class Form93
                 st = st.Remove(0, tura) & tur2
                 g2.DrawString(tur, fnti, Brushes.Black, xx + kug + 3, yy)
                 If tur.Length = LenB(tur) Then
-                    kug = kug + tur.Length * 32
+                    kug = kug + tur.Length * 14
                     moji = moji + tur.Length
                 Else
                     kug = kug + (LenB(tur) - tur.Length) * 32 + (tur.Length - (LenB(tur) - tur.Length)) * 14
@@ -603,7 +608,6 @@ Public Class Form93
                     Else
                         g2.DrawString(tur.ToString, fnt, Brushes.Black, xx + kug + 5 + syaku, yy - 12)
                     End If
-                    g2.DrawString(tur.ToString, fnt, Brushes.Black, xx + kug + 5 + syaku, yy - 12)
                     g2.DrawString(tur2.ToString, fnt, Brushes.Black, xx + kug + 5, 23 + yy - 12)
                     Dim lengthz As Integer = tur2.ToString.Length * 13 + 5
                     g2.DrawLine(pen1b, xx + kug + 5, 25 + yy - 12, xx + kug + lengthz + 7, 25 + yy - 12)
@@ -724,7 +728,7 @@ Public Class Form93
 
         ' Wrapped lines step down 40 px. Answer (1) takes two lines before reaching the (2) row at
         ' yc + 100.
-        gyou23(50, yc + 100, "(2)" & monkota(2), 39)
+        gyou23(50, yc + 100, "(2)" & monkota(2), 32)
 
         gyou23(50, yc + 150, "(3) 時間 " & monkota(3) & "  距離 " & monkota(4), 30)
 
