@@ -34,6 +34,7 @@ Public Class Form11
         g.DrawLine(mypen1, 0, 450, 420, 450)
         g.DrawString("x", fnte, Brushes.Black, 405, 430)
         g.DrawString("y", fnte, Brushes.Black, 210, -5)
+        mypen0.Dispose()
     End Sub
     '目盛幅4'
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
