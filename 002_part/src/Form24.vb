@@ -97,6 +97,7 @@ Public Class Form24
             {pp220, pp200, pp180, pp160, pp140, pp120, pp100, pp80, pp72, pp66, pp60, pp52, pp46,
     pp40, pp32, pp26, pp20, pp16, pp12, pp8, pp4, pp2}
         g.DrawCurve(p, pntb, 0.9)
+        p.Dispose()
         PictureBox1.Image = img
     End Sub
 
@@ -120,6 +121,7 @@ Public Class Form24
         For i = 0 To 22
             g.DrawLine(pen, 0, i * 20 + 10, 420, i * 20 + 10)
         Next
+        pen.Dispose()
         'ｘ軸とｙ軸
         g.DrawLine(mypen1, 210, 0, 210, 460)    'ｙ軸を描く
         g.DrawLine(mypen1, 0, 230, 420, 230)    'ｘ軸を描く
@@ -209,9 +211,9 @@ Public Class Form24
     End Sub
 
     Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
-        ' Single.Parse uses the current culture and throws on empty text. The sign comes from
-        ' Label24, not from the text.
-        a1 = Single.Parse(TextBox11.Text)
+        ' Single.TryParse uses the current culture; empty or non-numeric text draws nothing. The
+        ' sign comes from Label24, not from the text.
+        If Not Single.TryParse(TextBox11.Text, a1) Then Return
         If Label24.Text = "-" Then a1 = a1 * (-1)
         graphwrite(a1)
     End Sub
@@ -251,10 +253,12 @@ Public Class Form24
         If e.KeyChar = "+"c Then
 
             Label24.Text = ""
+            gta = False
 
             'マイナスボタンが押された時の動き
         ElseIf e.KeyChar = "-"c Then
             Label24.Text = "-"
+            gta = True
         End If
     End Sub
 End Class
