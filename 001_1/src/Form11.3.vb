@@ -198,7 +198,6 @@ Partial Public Class Form11
                                                         Else
                                                             g4.DrawString(s1_1.ToString, fnt, Brushes.Black, xx + px + 5 + s1_5, yy - 12)
                                                         End If
-                                                        g4.DrawString(s1_1.ToString, fnt, Brushes.Black, xx + px + 5 + s1_5, yy - 12)
                                                         g4.DrawString(s1_2.ToString, fnt, Brushes.Black, xx + px + 5, 23 + yy - 12)
                                                         s1_6 = s1_2.ToString.Length * 13 + 5
                                                         ' The bar sits at yy + 13, between the numerator at
@@ -483,7 +482,6 @@ Partial Public Class Form11
                                                         Else
                                                             g.DrawString(s1_1.ToString, fnt, Brushes.Black, xx + px + 5 + s1_5, yy - 12)
                                                         End If
-                                                        g.DrawString(s1_1.ToString, fnt, Brushes.Black, xx + px + 5 + s1_5, yy - 12)
                                                         g.DrawString(s1_2.ToString, fnt, Brushes.Black, xx + px + 5, 23 + yy - 12)
                                                         s1_6 = s1_2.ToString.Length * 13 + 5
                                                         g.DrawLine(pen1b, xx + px + 5, 25 + yy - 12, xx + px + s1_6 + 7, 25 + yy - 12)
