@@ -126,7 +126,7 @@ Partial Public Class Form11
                 st = st.Remove(0, zx + 1) + "   　  "
                 zx = (st.IndexOf("#"))
                 rr = Strings.Left(st, zx)
-                st = st.Remove(0, zx) + "    　 "
+                st = st.Remove(0, zx) + "    　 " + Space(qq.Length + rr.Length)
                 ' A numerator of "0" prints just "0", whatever rr holds.
                 If qq = "0" Then
                     gc.DrawString("0", fnt, Brushes.Black, CSng(xx + mi), yy)
@@ -357,7 +357,7 @@ Partial Public Class Form11
                 st = st.Remove(0, zx + 1) + "   　  "
                 zx = (st.IndexOf("#"))
                 rr = Strings.Left(st, zx)
-                st = st.Remove(0, zx) + "    　 "
+                st = st.Remove(0, zx) + "    　 " + Space(qq.Length + rr.Length)
                 If qq = "0" Then
                     g44.DrawString("0", fnt, Brushes.Black, CSng(xx + mi), yy)
                     mi += 15

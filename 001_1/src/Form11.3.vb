@@ -165,17 +165,16 @@ Partial Public Class Form11
                                             ' rejects the -1 that IndexOf returns otherwise. The
                                             ' "#" is left at the front for the end-of-pass Remove.
                                             ' The 13 padding characters, two of them full-width
-                                            ' spaces, leave st 11 - (numerator length +
-                                            ' denominator length) longer than the passes need. If
-                                            ' that total goes below zero across the string, st
-                                            ' empties before the loop ends and Remove throws.
+                                            ' spaces, and one more space per numerator and
+                                            ' denominator character leave st longer than the
+                                            ' passes need.
                                             st = st.Remove(0, 1) + " "
                                             s1_3 = st.IndexOf("/")
                                             s1_1 = Strings.Left(st, s1_3)
                                             st = st.Remove(0, s1_3 + 1) + "   　  "
                                             s1_3 = st.IndexOf("#")
                                             s1_2 = Strings.Left(st, s1_3)
-                                            st = st.Remove(0, s1_3) + "    　 "
+                                            st = st.Remove(0, s1_3) + "    　 " + Space(s1_1.Length + s1_2.Length)
                                             ' A numerator of 0 is drawn as a single 0. A
                                             ' denominator of 1 draws only the numerator, inline.
                                             If s1_1 = "0" Then
@@ -464,7 +463,7 @@ Partial Public Class Form11
                                             st = st.Remove(0, s1_3 + 1) + "   　  "
                                             s1_3 = st.IndexOf("#")
                                             s1_2 = Strings.Left(st, s1_3)
-                                            st = st.Remove(0, s1_3) + "    　 "
+                                            st = st.Remove(0, s1_3) + "    　 " + Space(s1_1.Length + s1_2.Length)
                                             If s1_1 = "0" Then
                                                 g.DrawString("0", fnt, Brushes.Black, xx + px, yy)
                                                 px += 15

@@ -220,7 +220,7 @@ Public Class Form13
                 pos2 = st.IndexOf("#")
                 bsu = Strings.Left(st, pos2)
 
-                st = st.Remove(0, pos2) & "    　 "
+                st = st.Remove(0, pos2) & "    　 " & Space(asu.Length + bsu.Length)
 
                 If asu = "0" Then
                     g.DrawString("0", fnt, Brushes.Black, xx + px, yy)
@@ -386,7 +386,7 @@ Public Class Form13
                 pos2 = st.IndexOf("#")
                 bsu = Strings.Left(st, pos2)
 
-                st = st.Remove(0, pos2) & "    　 "
+                st = st.Remove(0, pos2) & "    　 " & Space(asu.Length + bsu.Length)
 
                 If asu = "0" Then
                     g3.DrawString("0", fnt, Brushes.Black, xx + px, yy)

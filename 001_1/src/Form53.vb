@@ -296,7 +296,7 @@ Public Class Form53
                                     st = st.Remove(0, a + 1) & "   　  "
                                     a = st.IndexOf("#")
                                     dn = Strings.Left(st, a)
-                                    st = st.Remove(0, a) & "    　 "
+                                    st = st.Remove(0, a) & "    　 " & Space(up.Length + dn.Length)
 
                                     If up = "0" Then
                                         g.DrawString("0", fnt, Brushes.Black, xx + i, yy)
@@ -434,7 +434,7 @@ Public Class Form53
                                     st = st.Remove(0, a + 1) & "   　  "
                                     a = st.IndexOf("#")
                                     dn = Strings.Left(st, a)
-                                    st = st.Remove(0, a) & "    　 "
+                                    st = st.Remove(0, a) & "    　 " & Space(up.Length + dn.Length)
 
                                     If up = "0" Then
                                         g3.DrawString("0", fnt, Brushes.Black, xx + i, yy)

@@ -145,7 +145,7 @@ Partial Public Class Form71
                                                 st = st.Remove(0, ax + 1) & "   　  "
                                                 ax = st.IndexOf("#")
                                                 a3 = Strings.Left(st, ax)
-                                                st = st.Remove(0, ax) & "    　 "
+                                                st = st.Remove(0, ax) & "    　 " & Space(a2.Length + a3.Length)
 
                                                 ' A numerator of "0" draws only 0, and a denominator
                                                 ' of "1" draws only the numerator. Neither case

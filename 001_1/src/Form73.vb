@@ -233,7 +233,7 @@ Public Class Form73
                 st = st.Remove(0, k + 1) + "   　  "
                 k = st.IndexOf("#")
                 tt = Strings.Left(st, k)
-                st = st.Remove(0, k) + "    　 "
+                st = st.Remove(0, k) + "    　 " + Space(ss.Length + tt.Length)
 
                 ' A numerator of "0" draws just 0, and a denominator of "1" draws the numerator
                 ' inline.
@@ -384,7 +384,7 @@ Public Class Form73
                 st = st.Remove(0, k + 1) + "   　  "
                 k = st.IndexOf("#")
                 tt = Strings.Left(st, k)
-                st = st.Remove(0, k) + "    　 "
+                st = st.Remove(0, k) + "    　 " + Space(ss.Length + tt.Length)
 
                 If ss = "0" Then
                     g3.DrawString("0", fnt, Brushes.Black, xx + org, yy)

@@ -117,7 +117,7 @@ Partial Public Class Form81
                 st = st.Remove(0, k1 + 1) & "   　  "
                 k1 = st.IndexOf("#")
                 Dim kk2 As String = Strings.Left(st, k1) 'k1:分母となる
-                st = st.Remove(0, k1) & "    　 "
+                st = st.Remove(0, k1) & "    　 " & Space(kk1.Length + kk2.Length)
                 ' A zero numerator prints only 0, and a denominator of 1 prints only the
                 ' numerator. Neither case draws a bar.
                 If kk1 = "0" Then
@@ -334,7 +334,7 @@ Partial Public Class Form81
                 st = st.Remove(0, k1 + 1) & "   　  "
                 k1 = st.IndexOf("#")
                 Dim kk2 As String = Strings.Left(st, k1) 'k1:分母となる
-                st = st.Remove(0, k1) & "    　 "
+                st = st.Remove(0, k1) & "    　 " & Space(kk1.Length + kk2.Length)
                 If kk1 = "0" Then
                     g44.DrawString("0", fnt, Brushes.Black, xx + i1, yy)
                     i1 += 15

@@ -136,7 +136,7 @@ Partial Public Class Form81
                                             ' before the first /, and ss is the text up to the
                                             ' next #. A missing / or # makes IndexOf return -1 and
                                             ' Left throw. For example, #2/3# uses up 5 characters
-                                            ' in one pass and adds 13 of padding, full-width
+                                            ' in one pass and adds 15 of padding, full-width
                                             ' spaces included, for the 4 surplus passes.
                                             If Strings.Left(st, 1) = "#" Then    'べき乗 例)#a/b@_  又は_#a@/b#
                                                 st = st.Remove(0, 1) + " "
@@ -145,7 +145,7 @@ Partial Public Class Form81
                                                 st = st.Remove(0, p + 1) + "   　  "
                                                 p = st.IndexOf("#")
                                                 ss = Strings.Left(st, p)
-                                                st = st.Remove(0, p) + "    　 "
+                                                st = st.Remove(0, p) + "    　 " + Space(st2.Length + ss.Length)
                                                 ' A zero numerator prints 0 alone and drops the
                                                 ' denominator.
                                                 If st2 = "0" Then
@@ -409,7 +409,7 @@ Partial Public Class Form81
                                                 st = st.Remove(0, p + 1) + "   　  "
                                                 p = st.IndexOf("#")
                                                 ss = Strings.Left(st, p)
-                                                st = st.Remove(0, p) + "    　 "
+                                                st = st.Remove(0, p) + "    　 " + Space(st2.Length + ss.Length)
                                                 If st2 = "0" Then
                                                     g.DrawString("0", fnt, Brushes.Black, xx + x, yy)  '１文字印刷
                                                     x = x + 15     '横方向移動

@@ -305,7 +305,7 @@ Public Class Form83
                                     st = st.Remove(0, suu + 1) & "   　  "
                                     suu = st.IndexOf("#")
                                     Dim sUU3 As String = Strings.Left(st, suu)
-                                    st = st.Remove(0, suu) & "    　 "
+                                    st = st.Remove(0, suu) & "    　 " & Space(suu2.Length + sUU3.Length)
                                     ' A zero numerator prints a plain "0" whatever the
                                     ' denominator. A denominator of "1" prints the numerator
                                     ' inline.
@@ -446,7 +446,7 @@ Public Class Form83
                                     st = st.Remove(0, suu + 1) & "   　  "
                                     suu = st.IndexOf("#")
                                     Dim sUU3 As String = Strings.Left(st, suu)
-                                    st = st.Remove(0, suu) & "    　 "
+                                    st = st.Remove(0, suu) & "    　 " & Space(suu2.Length + sUU3.Length)
                                     If suu2 = "0" Then
                                         g3.DrawString("0", fnt, Brushes.Black, xx + zz, yy)
                                         zz = zz + 15
@@ -648,7 +648,7 @@ Public Class Form83
                                                 st = st.Remove(0, suu + 1) & "   　  "
                                                 suu = st.IndexOf("#")
                                                 Dim sUU3 As String = Strings.Left(st, suu)
-                                                st = st.Remove(0, suu) & "    　 "
+                                                st = st.Remove(0, suu) & "    　 " & Space(suu2.Length + sUU3.Length)
                                                 If suu2 = "0" Then
                                                     g2.DrawString("0", fnt, Brushes.Black, xx + zz, yy)
                                                     zz = zz + 15

@@ -177,7 +177,7 @@ Partial Public Class Form91
                 n = st.IndexOf("#")
                 Dim st4 As String = Strings.Left(st, n)
 
-                st = st.Remove(0, n) + "    　 "
+                st = st.Remove(0, n) + "    　 " + Space(st3.Length + st4.Length)
 
                 ' A numerator of "0" shows only "0", whatever the denominator is.
                 If st3 = "0" Then
@@ -434,7 +434,7 @@ Partial Public Class Form91
                 n = st.IndexOf("#")
                 Dim st4 As String = Strings.Left(st, n)
 
-                st = st.Remove(0, n) + "    　 "
+                st = st.Remove(0, n) + "    　 " + Space(st3.Length + st4.Length)
 
 
                 If st3 = "0" Then
