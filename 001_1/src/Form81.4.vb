@@ -463,7 +463,7 @@ Partial Public Class Form81
         fb = (cy - by) * (ay - by) * (ax - bx) + (ay - by) ^ 2 * bx + (ax - bx) ^ 2 * cx
         ' The division gives a Double that is rounded to Integer on assignment.
         tb(1) = fb / fc
-        tb(2) = (ay - by) * (tb(1) - bx) / (ax - bx) + by
+        If ax = bx Then tb(2) = cy Else tb(2) = (ay - by) * (tb(1) - bx) / (ax - bx) + by
         Dim angle As Single
         Dim back, x, y, bx2, by2, ax2, ay2 As Integer
         ' 0 only computes. 1 draws the perpendicular. 2 and 3 also draw a 20-pixel right-angle
