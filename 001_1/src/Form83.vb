@@ -193,7 +193,7 @@ Public Class Form83
 
             ' Characters matched here use the italic Latin font, drawn 6 px higher and advancing
             ' 15 px.
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, zz, zz2 - 6)
                 zz = zz + 15
                 hankaku = hankaku + 1
@@ -249,7 +249,7 @@ Public Class Form83
 
         For i As Integer = 1 To st.Length
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + zz, yy - 6)
                 zz = zz + 15
                 hankaku = hankaku + 1

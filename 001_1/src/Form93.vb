@@ -180,7 +180,7 @@ Public Class Form93
         '切り上げて全部繰り返す
         Dim i As Integer
         For i = 1 To nagasa
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 ' Letters are drawn in the italic Times font, 6 px higher than the Mincho text.
                 g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, kug, y - 6)
                 kug = kug + 15
@@ -241,7 +241,7 @@ Public Class Form93
         ' branch that consumes more than one character first appends blanks to st, so the final
         ' Remove never runs past its end. The surplus blanks are drawn as spaces at the end.
         For i = 1 To nagasa
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + kug, yy - 6)
                 kug = kug + 15
                 moji = moji + 1
