@@ -214,7 +214,6 @@ Partial Class Form71
 
                                     zasel = bunbo.ToString.Length * 13 + 5
                                     g.DrawLine(pen2b, maex + maeo + 5, 25 + maey - 12, maex + maeo + zasel + 7, 25 + maey - 12)
-                                    maeo = maeo + zasel + 7 + 5 '次の表示位置
                                     puas = puas + bunbo.ToString.Length + 1
                                 Else
                                     Dim sabun As Integer = (bunsi.ToString.Length - bunbo.ToString.Length) * 7

@@ -205,7 +205,6 @@ Partial Public Class Form81
                                     g4.DrawString(w11.ToString, fnt1, Brushes.Black, w1 + w2 + 5, 23 + w5 - 12)
                                     w6 = (w11.ToString.Length * 13) + 5
                                     g4.DrawLine(pen2b, w1 + w2 + 5, 25 + w5 - 12, w1 + w2 + w6 + 7, 25 + w5 - 12)
-                                    w2 += w6 + 7 + 5
                                     w3 += (w11.ToString.Length + 1)
                                 Else
                                     xx1 = (w7.ToString.Length - w11.ToString.Length) * 7
