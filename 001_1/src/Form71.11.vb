@@ -569,8 +569,8 @@ Partial Public Class Form71
         bff1 = a1 * x1 * a4 + a3 * a2
         bff2 = a2 * a4
         ' k3 is not reset here, but k = 1 always divides, so the first pass sets it before any
-        ' larger divisor can.
-        For k = 1 To 15 Step 1
+        ' larger divisor can. a2 * a4 is at most 100, so divisors up to 100 reach the greatest one.
+        For k = 1 To 100 Step 1
             If bff1 Mod k = 0 And bff2 Mod k = 0 Then
                 k3 = k
             End If
@@ -685,7 +685,7 @@ Partial Public Class Form71
             x1 = rnd.Next(0, 30 + 1) - 15
             bff1 = a1 * x1 * a4 + a3 * a2
             bff2 = a2 * a4
-            For k = 1 To 15 Step 1
+            For k = 1 To 100 Step 1
                 If bff1 Mod k = 0 And bff2 Mod k = 0 Then
                     k3 = k
                 End If
@@ -796,7 +796,7 @@ Partial Public Class Form71
             x1 = rnd.Next(0, 30 + 1) - 15
             bff1 = a1 * x1 * a4 + a3 * a2
             bff2 = a2 * a4
-            For k = 1 To 15 Step 1
+            For k = 1 To 100 Step 1
                 If bff1 Mod k = 0 And bff2 Mod k = 0 Then
                     k3 = k
                 End If
@@ -903,7 +903,7 @@ Partial Public Class Form71
             x1 = rnd.Next(0, 30 + 1) - 15
             bff1 = a1 * x1 * a4 + a3 * a2
             bff2 = a2 * a4
-            For k = 1 To 15 Step 1
+            For k = 1 To 100 Step 1
                 If bff1 Mod k = 0 And bff2 Mod k = 0 Then
                     k3 = k
                 End If

@@ -398,7 +398,7 @@ Partial Public Class Form71
             'y座標
             bunsi = abunsi * b * bbunbo + bbunsi * abunbo
             bunbo = abunbo * bbunbo
-            For x As Integer = 1 To 15
+            For x As Integer = 1 To 20
                 If bunsi Mod x = 0 And bunbo Mod x = 0 Then
                     kouyaku = x
                 End If
@@ -496,7 +496,7 @@ Partial Public Class Form71
             'y座標
             bunsi = abunsi * b * bbunbo + bbunsi * abunbo
             bunbo = abunbo * bbunbo
-            For x As Integer = 1 To 15
+            For x As Integer = 1 To 20
                 If bunsi Mod x = 0 And bunbo Mod x = 0 Then
                     kouyaku = x
                 End If
@@ -590,7 +590,7 @@ Partial Public Class Form71
             'y座標
             bunsi = abunsi * b * bbunbo + bbunsi * abunbo
             bunbo = abunbo * bbunbo
-            For x As Integer = 1 To 15
+            For x As Integer = 1 To 20
                 If bunsi Mod x = 0 And bunbo Mod x = 0 Then
                     kouyaku = x
                 End If
