@@ -96,7 +96,7 @@ Partial Public Class Form11
                 st = st.Remove(0, zx) + ii3
                 gc.DrawString(ss, fnti, Brushes.Black, CSng(xx + mi + 3), yy)  '@の小文字フォント
                 If ss.Length = LenB(ss) Then
-                    mi += ss.Length * 32
+                    mi += ss.Length * 14
                     ma += ss.Length
                 Else
                     ' Example: ss.Length 3 with LenB(ss) 4 adds 1*32 + 2*14 = 60 px. The "/" below
@@ -334,7 +334,7 @@ Partial Public Class Form11
                 st = st.Remove(0, zx) + ii3
                 g44.DrawString(ss, fnti, Brushes.Black, CSng(xx + mi + 3), yy)  '@の小文字フォント
                 If ss.Length = LenB(ss) Then
-                    mi += ss.Length * 32
+                    mi += ss.Length * 14
                     ma += ss.Length
                 Else
                     mi = mi + (LenB(ss) - ss.Length) * 32 + (ss.Length - (LenB(ss) - ss.Length)) * 14

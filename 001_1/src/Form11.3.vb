@@ -127,12 +127,12 @@ Partial Public Class Form11
                                 Next
                                 st = st.Remove(0, s1_3) + s_12
                                 g4.DrawString(sl_11, fnti, Brushes.Black, xx + px + 3, yy)
-                                ' When LenB equals Length, each character takes 32 px and one
+                                ' When LenB equals Length, each character takes 14 px and one
                                 ' unit. Otherwise d = LenB - Length characters take 32 px and the
                                 ' other Length - d take 14 px. With Length 3 and LenB 5, d is 2,
                                 ' giving 2 * 32 + 1 * 14 = 78 px.
                                 If sl_11.Length = LenB(sl_11) Then
-                                    px += sl_11.Length * 32
+                                    px += sl_11.Length * 14
                                     suu += sl_11.Length
                                 Else
                                     px += (LenB(sl_11) - sl_11.Length) * 32 + (sl_11.Length - (LenB(sl_11) - sl_11.Length)) * 14
@@ -435,7 +435,7 @@ Partial Public Class Form11
                                 st = st.Remove(0, s1_3) + s_12
                                 g.DrawString(sl_11, fnti, Brushes.Black, xx + px + 3, yy)
                                 If sl_11.Length = LenB(sl_11) Then
-                                    px += sl_11.Length * 32
+                                    px += sl_11.Length * 14
                                     suu += sl_11.Length
                                 Else
                                     px += (LenB(sl_11) - sl_11.Length) * 32 + (sl_11.Length - (LenB(sl_11) - sl_11.Length)) * 14

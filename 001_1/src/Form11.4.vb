@@ -97,10 +97,10 @@ Partial Public Class Form11
                 Next
                 st = st.Remove(0, kosu) & sbi2
                 pg.DrawString(sbi, fnti, Brushes.Black, xx + xo + 3, yy)
-                ' The advance is 32 pixels per character when LenB equals the character count;
+                ' The advance is 14 pixels per character when LenB equals the character count;
                 ' otherwise the 32 and 14 pixel widths are mixed.
                 If sbi.Length = LenB(sbi) Then
-                    xo = xo + sbi.Length * 32
+                    xo = xo + sbi.Length * 14
                     gs = gs + sbi.Length
                 Else
                     xo = xo + (LenB(sbi) - sbi.Length) * 32 + (sbi.Length - (LenB(sbi) - sbi.Length)) * 14

@@ -110,7 +110,7 @@ Partial Public Class Form71
                 st = st.Remove(0, aa) + tt
                 gc.DrawString(s, fnti, Brushes.Black, xx + a + 3, yy)   '日本語
                 If s.Length = LenB(s) Then
-                    a = a + s.Length * 32
+                    a = a + s.Length * 14
                     iy = iy + s.Length
                 Else
                     ' When LenB(s) exceeds s.Length by n, n characters count as 32 px and the
@@ -358,7 +358,7 @@ Partial Public Class Form71
                 st = st.Remove(0, aa) + tt
                 g44.DrawString(s, fnti, Brushes.Black, xx + a + 3, yy)   '日本語
                 If s.Length = LenB(s) Then
-                    a = a + s.Length * 32
+                    a = a + s.Length * 14
                     iy = iy + s.Length
                 Else
                     a = a + ((LenB(s) - s.Length) * 32) + ((s.Length - (LenB(s) - s.Length)) * 14)

@@ -96,7 +96,7 @@ Partial Public Class Form71
                 ' d take 14 px. "/ 2" gives a Double, and storing it in the Integer x4 rounds half
                 ' to even, so an odd Length - d can round either way depending on x4.
                 If xx3.Length = LenB(xx3) Then
-                    x3 += xx3.Length * 32
+                    x3 += xx3.Length * 14
                     x4 += xx3.Length
                 Else
                     x3 += (LenB(xx3) - xx3.Length) * 32 + (xx3.Length - (LenB(xx3) - xx3.Length)) * 14
@@ -320,7 +320,7 @@ Partial Public Class Form71
                 st = st.Remove(0, su1) + xx32
                 g.DrawString(xx3, fnti, Brushes.Black, xx + x3 + 3, yy)
                 If xx3.Length = LenB(xx3) Then
-                    x3 += xx3.Length * 32
+                    x3 += xx3.Length * 14
                     x4 += xx3.Length
                 Else
                     x3 += (LenB(xx3) - xx3.Length) * 32 + (xx3.Length - (LenB(xx3) - xx3.Length)) * 14

@@ -86,10 +86,10 @@ Partial Public Class Form81
                 Next
                 st = st.Remove(0, k1) & ss '抽出パラメータを削除し上記の追加した半角空白を追加
                 gc.DrawString(s1, fnti, Brushes.Black, xx + i1 + 3, yy)
-                ' When LenB equals Length, every character takes 32 pixels. Otherwise LenB -
+                ' When LenB equals Length, every character takes 14 pixels. Otherwise LenB -
                 ' Length characters take 32 and the rest take 14.
                 If s1.Length = LenB(s1) Then 'chrとvalの差が短縮文字の数
-                    i1 += s1.Length * 32
+                    i1 += s1.Length * 14
                     i2 += s1.Length
                 Else
                     i1 += (LenB(s1) - s1.Length) * 32 + (s1.Length - (LenB(s1) - s1.Length)) * 14
@@ -312,7 +312,7 @@ Partial Public Class Form81
                 st = st.Remove(0, k1) & ss '抽出パラメータを削除し上記の追加した半角空白を追加
                 g44.DrawString(s1, fnti, Brushes.Black, xx + i1 + 3, yy)
                 If s1.Length = LenB(s1) Then 'chrとvalの差が短縮文字の数
-                    i1 += s1.Length * 32
+                    i1 += s1.Length * 14
                     i2 += s1.Length
                 Else
                     i1 += (LenB(s1) - s1.Length) * 32 + (s1.Length - (LenB(s1) - s1.Length)) * 14

@@ -96,8 +96,7 @@ Partial Public Class Form81
                                 ' Italic text. With k = LenB(ss) - ss.Length, the span advances
                                 ' k*32 + (ss.Length - k)*14 px and k + (ss.Length - k)/2 units.
                                 ' For example, length 4 with LenB 6 gives k = 2, so 92 px and 3
-                                ' units. When LenB equals the length, every character gets 32 px
-                                ' instead of 14.
+                                ' units. When LenB equals the length, every character gets 14 px.
                                 If Strings.Left(st, 1) = "£" Then    '2上げ表示（斜体）
                                     st = st.Remove(0, 1) + "   "
                                     p = st.IndexOf("£")
@@ -109,7 +108,7 @@ Partial Public Class Form81
                                     st = st.Remove(0, p) + ts
                                     g4.DrawString(ss, fnti, Brushes.Black, xx + x + 3, yy)  '２文字印刷
                                     If ss.Length = LenB(ss) Then
-                                        x = x + (ss.Length * 32) '横方向移動
+                                        x = x + (ss.Length * 14) '横方向移動
                                         y = y + (ss.Length)
                                     Else
                                         x = x + (((LenB(ss) - ss.Length) * 32) + ((ss.Length - (LenB(ss) - ss.Length)) * 14))  '横方向移動
@@ -384,7 +383,7 @@ Partial Public Class Form81
                                     st = st.Remove(0, p) + ts
                                     g.DrawString(ss, fnti, Brushes.Black, xx + x + 3, yy)  '２文字印刷
                                     If ss.Length = LenB(ss) Then
-                                        x = x + (ss.Length * 32) '横方向移動
+                                        x = x + (ss.Length * 14) '横方向移動
                                         y = y + (ss.Length)
                                     Else
                                         x = x + (((LenB(ss) - ss.Length) * 32) + ((ss.Length - (LenB(ss) - ss.Length)) * 14))  '横方向移動

@@ -97,7 +97,7 @@ Partial Public Class Form81
                 st = st.Remove(0, x1) & bunsu2
                 pg.DrawString(bunsu1, fnti, Brushes.Black, xx + i + 3, yy)
                 If bunsu1.Length = LenB(bunsu1) Then
-                    i += (bunsu1.Length * 32)
+                    i += (bunsu1.Length * 14)
                     z += (bunsu1.Length)
                 Else
                     ' With d = LenB - Length, width is 32 per d plus 14 for each remaining

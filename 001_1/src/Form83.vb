@@ -619,9 +619,9 @@ Public Class Form83
                                     ' adds the full-width count plus half the rest, rounded by
                                     ' CInt to even. Example "角A": 3 bytes and length 2, so zz
                                     ' grows by 32 + 14 = 46. A group that is all half-width
-                                    ' advances 32 px per character.
+                                    ' advances 14 px per character.
                                     If suu2.Length = LenB(suu2) Then
-                                        zz = zz + suu2.Length * 32
+                                        zz = zz + suu2.Length * 14
                                         hankaku = hankaku + suu2.Length
                                     Else
                                         zz = zz + (LenB(suu2) - suu2.Length) * 32 + (suu2.Length - (LenB(suu2) - suu2.Length)) * 14

@@ -88,9 +88,9 @@ Partial Public Class Form91
                 For k As Integer = 1 To te.Length + 2 : te1 = te1 & " " : Next
                 st = st.Remove(0, dd) & te1
                 gc.DrawString(te, fnti, Brushes.Black, xx + s3 + 3, yy)
-                ' When LenB equals Length every character advances 32 px, so "ab" takes 64 px.
+                ' When LenB equals Length every character advances 14 px, so "ab" takes 28 px.
                 If te.Length = LenB(te) Then
-                    s3 = s3 + te.Length * 16 * 2
+                    s3 = s3 + te.Length * 14
                     s4 = s4 + te.Length
                 Else
                     ' (LenB - Length) is taken as the count of characters LenB counts twice. Those
@@ -300,7 +300,7 @@ Partial Public Class Form91
                 st = st.Remove(0, dd) & te1
                 g44.DrawString(te, fnti, Brushes.Black, xx + s3 + 3, yy)
                 If te.Length = LenB(te) Then
-                    s3 = s3 + te.Length * 16 * 2
+                    s3 = s3 + te.Length * 14
                     s4 = s4 + te.Length
                 Else
                     s3 = s3 + (LenB(te) - te.Length) * 16 * 2 + (te.Length - (LenB(te) - te.Length)) * 14

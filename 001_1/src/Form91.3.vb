@@ -104,7 +104,7 @@ Partial Public Class Form91
 
                 g4.DrawString(st2, fnti, Brushes.Black, xx + sw + 3, yy)
                 If st2.Length = LenB(st2) Then
-                    sw = sw + st2.Length * 32
+                    sw = sw + st2.Length * 14
                     ci = ci + st2.Length
                 Else
                     ' LenB(st2) − Length characters get 32 px each and the rest 14 px. For
@@ -360,7 +360,7 @@ Partial Public Class Form91
 
                 g.DrawString(st2, fnti, Brushes.Black, xx + sw + 3, yy)
                 If st2.Length = LenB(st2) Then
-                    sw = sw + st2.Length * 32
+                    sw = sw + st2.Length * 14
                     ci = ci + st2.Length
                 Else
                     sw = sw + (LenB(st2) - st2.Length) * 32 + (st2.Length - (LenB(st2) - st2.Length)) * 14

@@ -141,7 +141,7 @@ Partial Public Class Form91
 
                 'LenBで文字数 - Lenで文字数 = 漢字の数
                 If st2.Length = LenB(st2) Then
-                    rx2 = rx2 + st2.Length * 32
+                    rx2 = rx2 + st2.Length * 14
                     m = m + st2.Length
                 Else
                     rx2 = rx2 + (LenB(st2) - st2.Length) * 32 + (st2.Length - (LenB(st2) - st2.Length)) * 14
