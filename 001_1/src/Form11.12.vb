@@ -642,9 +642,9 @@ Partial Public Class Form11
                 If .Image IsNot Nothing Then
                     ' True keeps the image on the clipboard after the program exits.
                     Clipboard.SetDataObject(.Image, True)
+                    MessageBox.Show("クリックボードにコピーしました。")
                 End If
             End With
-            MessageBox.Show("クリックボードにコピーしました。")
         End If
     End Sub
 
@@ -657,9 +657,9 @@ Partial Public Class Form11
             With PictureBox3
                 If .Image IsNot Nothing Then
                     Clipboard.SetDataObject(.Image, True)
+                    MessageBox.Show("クリックボードにコピーしました。")
                 End If
             End With
-            MessageBox.Show("クリックボードにコピーしました。")
         End If
     End Sub
 End Class

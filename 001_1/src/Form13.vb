@@ -78,6 +78,8 @@ Public Class Form13
             pd.Print()
         End If
         memoryImage.Dispose()
+        printDialog1.Dispose()
+        pd.Dispose()
     End Sub
 
     ''' <summary>
@@ -616,9 +618,9 @@ Public Class Form13
                 If Not .Image Is Nothing Then
                     '画像をクリップボードにコピー
                     Clipboard.SetDataObject(.Image, True)
+                    MessageBox.Show("クリックボードにコピーしました。")
                 End If
             End With
-            MessageBox.Show("クリックボードにコピーしました。")
         End If
     End Sub
 End Class

@@ -78,6 +78,8 @@ Public Class Form53
         End If
         ' dispose memory image
         memoryImage.Dispose()
+        dlg.Dispose()
+        myDoc.Dispose()
     End Sub
 
     ''' <summary>
@@ -116,6 +118,7 @@ Public Class Form53
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Me.Button1.Hide()
         Me.BackColor = Color.White
+        Me.Refresh()
         Me.PrintForm(Me)
         Me.BackColor = SystemColors.Control
         Me.Button1.Show()
@@ -583,10 +586,9 @@ Public Class Form53
                 If Not (.Image Is Nothing) Then
                     ' True keeps the image on the clipboard after the application exits.
                     Clipboard.SetDataObject(.Image, True)
+                    MessageBox.Show("クリックボードにコピーしました。")
                 End If
             End With
-
-            MessageBox.Show("クリックボードにコピーしました。")
 
         End If
 

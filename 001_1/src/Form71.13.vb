@@ -403,11 +403,10 @@ Partial Public Class Form71
                     'オブジェクトをコピー (設定) する.
                     Windows.Forms.Clipboard.SetDataObject(.Image, True)
 
+                    MessageBox.Show("クリックボードにコピーしました。")
                 End If
 
             End With
-
-            MessageBox.Show("クリックボードにコピーしました。")
 
         Else
             Exit Sub
@@ -432,11 +431,10 @@ Partial Public Class Form71
                     'オブジェクトをコピー (設定) する.
                     Windows.Forms.Clipboard.SetDataObject(.Image, True)
 
+                    MessageBox.Show("クリックボードにコピーしました。")
                 End If
 
             End With
-
-            MessageBox.Show("クリックボードにコピーしました。")
 
         Else
             Exit Sub

@@ -607,9 +607,9 @@ Public Class Form73
                 If Not .Image Is Nothing Then
                     ' True keeps the data on the clipboard after the application exits.
                     Clipboard.SetDataObject(.Image, True)
+                    MessageBox.Show("クリックボードにコピーしました。")
                 End If
             End With
-            MessageBox.Show("クリックボードにコピーしました。")
         End If
     End Sub
 End Class

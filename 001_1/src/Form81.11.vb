@@ -401,9 +401,9 @@ Partial Public Class Form81
             If (pic.Image IsNot Nothing) Then
                 ' True keeps the image on the clipboard after the program exits.
                 Clipboard.SetDataObject(pic.Image, True)
+                MessageBox.Show("クリックボードにコピーしました。")
             End If
             pic = Nothing
-            MessageBox.Show("クリックボードにコピーしました。")
         End If
     End Sub
 End Class

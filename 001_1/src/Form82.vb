@@ -22,7 +22,9 @@ Public Class Form82
                 pd.Print()
             End If
         End If
-
+        pdS.Dispose()
+        pDialog.Dispose()
+        pd.Dispose()
 
     End Sub
     Private Sub pd_PrintPage(ByVal sender As Object, _
@@ -54,9 +56,9 @@ Public Class Form82
             If (pic.Image IsNot Nothing) Then
                 ' True keeps the image on the clipboard after the program exits.
                 Clipboard.SetDataObject(pic.Image, True)
+                MessageBox.Show("クリックボードにコピーしました。")
             End If
             pic = Nothing
-            MessageBox.Show("クリックボードにコピーしました。")
         End If
 
     End Sub

@@ -120,6 +120,8 @@ Public Class Form83
         End If
         '後始末
         memoryImage.Dispose()
+        dlg.Dispose()
+        pd.Dispose()
     End Sub
     'コントロールのイメージを取得する
     Public Function CaptureControl(ByVal ctrl As Control) As Bitmap
@@ -838,9 +840,9 @@ Public Class Form83
             If (Not (pic.Image Is Nothing)) Then
                 ' Passing True keeps the image on the clipboard after the program exits.
                 Clipboard.SetDataObject(CType(pic.Image, Object), True)
+                MessageBox.Show("クリックボードにコピーしました。")
             End If
             pic = Nothing
-            MessageBox.Show("クリックボードにコピーしました。")
         End If
     End Sub
 End Class

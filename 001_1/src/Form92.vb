@@ -26,6 +26,9 @@ Public Class Form92
                 printDoc.Print()
             End If
         End If
+        prtSetupDlg.Dispose()
+        prtDlg.Dispose()
+        printDoc.Dispose()
     End Sub
     Private Sub pd_PrintPage(ByVal sender As Object, _
     ByVal e As System.Drawing.Printing.PrintPageEventArgs)

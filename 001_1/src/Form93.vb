@@ -765,9 +765,9 @@ Public Class Form93
                     ' exits.
                     System.Windows.Forms.Clipboard.SetDataObject _
                     (.Image, True)
+                    MessageBox.Show("クリックボードにコピーしました。")
                 End If
             End With
-            MessageBox.Show("クリックボードにコピーしました。")
 
         End If
     End Sub

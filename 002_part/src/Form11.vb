@@ -301,9 +301,9 @@ Public Class Form11
                 If Not (.Image Is Nothing) Then
                     ' Passing True keeps the image on the clipboard after the program exits.
                     ClipBoard.SetDataObject(.Image, True)
+                    MessageBox.Show("クリックボードにコピーしました。")
                 End If
             End With
-            MessageBox.Show("クリックボードにコピーしました。")
         End If
     End Sub
 

@@ -204,9 +204,9 @@ Public Class Form24
                 If Not .Image Is Nothing Then
                     ' True keeps the image on the clipboard after the program exits.
                     Clipboard.SetDataObject(.Image, True)
+                    MessageBox.Show("クリックボードにコピーしました。")
                 End If
             End With
-            MessageBox.Show("クリックボードにコピーしました。")
         End If
     End Sub
 
