@@ -21,6 +21,13 @@ Public Class GraphTests
         Return False
     End Function
 
+    ''' <summary>Raises KeyPress on the box, so the program's own handler runs.</summary>
+    Shared Function Press(box As TextBox, key As Char) As KeyPressEventArgs
+        Dim e = New KeyPressEventArgs(key)
+        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {e})
+        Return e
+    End Function
+
     Shared Function SameArea(a As Bitmap, b As Bitmap, r As Rectangle) As Boolean
         For y = r.Top To r.Bottom - 1
             For x = r.Left To r.Right - 1
@@ -87,6 +94,10 @@ Public Class GraphTests
         CloseAll()
         Dim f = GraphForms.Form24
         f.Show()
+        Dim bare = New Bitmap(f.PictureBox1.Image)
+        f.TextBox11.Text = ""
+        Click(f, "Button7")
+        Assert.True(SameArea(bare, DirectCast(f.PictureBox1.Image, Bitmap), New Rectangle(0, 0, 420, 460)))
         f.TextBox11.Text = "2"
         Assert.Equal("-", f.Label24.Text)
         f.ComboBox1.SelectedItem = "赤"
@@ -113,6 +124,12 @@ Public Class GraphTests
         Assert.Equal(If(before = "-", "", "-"), f.Label24.Text)
         Click(f, "Button8")
         Assert.Equal(before, f.Label24.Text)
+        ' A sign typed in the box is the one the button flips next, twice over whatever came before.
+        For n = 1 To 2
+            Press(f.TextBox11, "+"c)
+            Click(f, "Button8")
+            Assert.Equal("-", f.Label24.Text)
+        Next
     End Sub
 
     <Fact>
@@ -138,9 +155,7 @@ Public Class GraphTests
         Dim f = GraphForms.Form24
         f.Show()
         f.Label24.Text = "x"
-        Dim e = New KeyPressEventArgs(key)
-        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.TextBox11, {e})
-        Assert.Equal(swallowed, e.Handled)
+        Assert.Equal(swallowed, Press(f.TextBox11, key).Handled)
         Assert.Equal(If(sign, "x"), f.Label24.Text)
     End Sub
 
