@@ -3,7 +3,7 @@ Partial Public Class Form91
 
     ''' <summary>
     ''' Draws a dashed arc from (ax, ay) to (bx, by) and a label near its middle. Calls with write
-    ''' False draw nothing and only compute the result. The result is always len5 / bai stored as an
+    ''' False draw nothing and only compute the result. The result is always chordLen / bai stored as an
     ''' Integer. The G4Senatai values set inside the root loops only serve as the end x of the root
     ''' bar before being overwritten. bai of zero makes the division infinite, and storing that in
     ''' the Integer result throws.
@@ -13,21 +13,21 @@ Partial Public Class Form91
         '(形)syurui(1.上へ曲がってる,2.下へ曲がってる),(書く文字)sh,(%付きかどうか)sen,(modori 0.a/b and √ in √,1.普通の小数,2.繰り上がらない)
         '写直用に線分を曲げる関数　線と直線が線対称であることを考慮に入れる必要がある
         Dim bangle As Single
-        Dim len4 As Single
+        Dim labelAngle As Single
         Dim x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer, x3 As Integer, y3 As Integer, x4 As Integer, y4 As Integer
         Dim x5 As Integer, y5 As Integer, x6 As Integer, y6 As Integer, x7 As Integer, y7 As Integer, x8 As Integer, y8 As Integer
         Dim xcenter As Integer, ycenter As Integer
-        Dim empty As String, sh2 As String, sh3 As String
-        Dim p As Integer, len5 As Integer, len6 As Integer, len7 As Integer
-        Dim len8 As Single, len9 As Integer
-        Dim deletex As Integer
-        Dim deletey As Integer
-        Dim euix1 As Integer
-        Dim euix2 As Integer
-        Dim len91 As Integer, len92 As Integer
-        Dim euix5 As Integer, euix6 As Integer, euix7 As Integer, euix8 As Integer, euix9 As Integer
-        Dim Euler2 As Integer, Euler4 As Integer, Euler5 As Integer
-        Dim Muler1 As String, Muler2 As String
+        Dim unit As String, sh2 As String, labelUnit As String
+        Dim p As Integer, chordLen As Integer, step1 As Integer, step2 As Integer
+        Dim bulgeAngle As Single, step3 As Integer
+        Dim labelX As Integer
+        Dim labelY As Integer
+        Dim textX As Integer
+        Dim rootStart As Integer
+        Dim halfWidth As Integer, result As Integer
+        Dim charCount As Integer, rootWiden As Integer, rootShift As Integer, numX As Integer, fracY As Integer
+        Dim centreShift As Integer, rootBarEnd As Integer, barWidth As Integer
+        Dim numerator As String, denominator As String
 
         'ここからが本体
         xcenter = (ax + bx) / 2
@@ -38,277 +38,277 @@ Partial Public Class Form91
         ' This is the direction from a to b in degrees. Screen y grows downward, so positive
         ' angles turn clockwise.
         bangle = (Math.Atan2(by - ay, bx - ax) * 180) / Math.PI
-        len5 = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        ' Control points sit at 1/7, 2/7 and 3/7 of the length from each end. For len5 = 140 they
+        chordLen = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        ' Control points sit at 1/7, 2/7 and 3/7 of the length from each end. For chordLen = 140 they
         ' are at 20, 40 and 60.
-        len6 = len5 / 7
-        len7 = len5 * 2 / 7
-        len9 = len5 * 3 / 7
-        ' This is the bulge angle, and it is larger for short segments. For len5 = 80 it is 45°,
-        ' and for len5 = 140 it is about 29.7°. Offsets of 1.5, 1.2 and 1 times this angle shrink
-        ' toward the middle, so the spline rises smoothly. len4 uses 110 so that x7 and x8 land
+        step1 = chordLen / 7
+        step2 = chordLen * 2 / 7
+        step3 = chordLen * 3 / 7
+        ' This is the bulge angle, and it is larger for short segments. For chordLen = 80 it is 45°,
+        ' and for chordLen = 140 it is about 29.7°. Offsets of 1.5, 1.2 and 1 times this angle shrink
+        ' toward the middle, so the spline rises smoothly. labelAngle uses 110 so that x7 and x8 land
         ' outside the arc; they only place the label.
-        len8 = Math.Abs((Math.Atan2(80, len5) * 180) / Math.PI)
-        len4 = Math.Abs((Math.Atan2(110, len5) * 180) / Math.PI)
+        bulgeAngle = Math.Abs((Math.Atan2(80, chordLen) * 180) / Math.PI)
+        labelAngle = Math.Abs((Math.Atan2(110, chordLen) * 180) / Math.PI)
 
         ' Type 1 adds the angle at a and subtracts it at b (measured from the reversed direction).
         ' Both halves then bend to the same side; the Else branch mirrors this.
         If syurui = 1 Then
-            x1 = ax + len6 * Math.Cos((bangle + len8 * 1.5) / 180 * Math.PI)
-            y1 = ay + len6 * Math.Sin((bangle + len8 * 1.5) / 180 * Math.PI)
-            x2 = ax + len7 * Math.Cos((bangle + len8 * 1.2) / 180 * Math.PI)
-            y2 = ay + len7 * Math.Sin((bangle + len8 * 1.2) / 180 * Math.PI)
-            x3 = ax + len9 * Math.Cos((bangle + len8 * 1) / 180 * Math.PI)
-            y3 = ay + len9 * Math.Sin((bangle + len8 * 1) / 180 * Math.PI)
-            x4 = bx + len9 * Math.Cos((180 + bangle - len8 * 1) / 180 * Math.PI)
-            y4 = by + len9 * Math.Sin((180 + bangle - len8 * 1) / 180 * Math.PI)
-            x5 = bx + len7 * Math.Cos((180 + bangle - len8 * 1.2) / 180 * Math.PI)
-            y5 = by + len7 * Math.Sin((180 + bangle - len8 * 1.2) / 180 * Math.PI)
-            x6 = bx + len6 * Math.Cos((180 + bangle - len8 * 1.5) / 180 * Math.PI)
-            y6 = by + len6 * Math.Sin((180 + bangle - len8 * 1.5) / 180 * Math.PI)
-            x7 = ax + len9 * Math.Cos((bangle + len4 * 1) / 180 * Math.PI)
-            y7 = ay + len9 * Math.Sin((bangle + len4 * 1) / 180 * Math.PI)
-            x8 = bx + len9 * Math.Cos((180 + bangle - len4 * 1) / 180 * Math.PI)
-            y8 = by + len9 * Math.Sin((180 + bangle - len4 * 1) / 180 * Math.PI)
+            x1 = ax + step1 * Math.Cos((bangle + bulgeAngle * 1.5) / 180 * Math.PI)
+            y1 = ay + step1 * Math.Sin((bangle + bulgeAngle * 1.5) / 180 * Math.PI)
+            x2 = ax + step2 * Math.Cos((bangle + bulgeAngle * 1.2) / 180 * Math.PI)
+            y2 = ay + step2 * Math.Sin((bangle + bulgeAngle * 1.2) / 180 * Math.PI)
+            x3 = ax + step3 * Math.Cos((bangle + bulgeAngle * 1) / 180 * Math.PI)
+            y3 = ay + step3 * Math.Sin((bangle + bulgeAngle * 1) / 180 * Math.PI)
+            x4 = bx + step3 * Math.Cos((180 + bangle - bulgeAngle * 1) / 180 * Math.PI)
+            y4 = by + step3 * Math.Sin((180 + bangle - bulgeAngle * 1) / 180 * Math.PI)
+            x5 = bx + step2 * Math.Cos((180 + bangle - bulgeAngle * 1.2) / 180 * Math.PI)
+            y5 = by + step2 * Math.Sin((180 + bangle - bulgeAngle * 1.2) / 180 * Math.PI)
+            x6 = bx + step1 * Math.Cos((180 + bangle - bulgeAngle * 1.5) / 180 * Math.PI)
+            y6 = by + step1 * Math.Sin((180 + bangle - bulgeAngle * 1.5) / 180 * Math.PI)
+            x7 = ax + step3 * Math.Cos((bangle + labelAngle * 1) / 180 * Math.PI)
+            y7 = ay + step3 * Math.Sin((bangle + labelAngle * 1) / 180 * Math.PI)
+            x8 = bx + step3 * Math.Cos((180 + bangle - labelAngle * 1) / 180 * Math.PI)
+            y8 = by + step3 * Math.Sin((180 + bangle - labelAngle * 1) / 180 * Math.PI)
         Else
-            x1 = ax + len6 * Math.Cos((bangle - len8 * 1.5) / 180 * Math.PI)
-            y1 = ay + len6 * Math.Sin((bangle - len8 * 1.5) / 180 * Math.PI)
-            x2 = ax + len7 * Math.Cos((bangle - len8 * 1.2) / 180 * Math.PI)
-            y2 = ay + len7 * Math.Sin((bangle - len8 * 1.2) / 180 * Math.PI)
-            x3 = ax + len9 * Math.Cos((bangle - len8 * 1) / 180 * Math.PI)
-            y3 = ay + len9 * Math.Sin((bangle - len8 * 1) / 180 * Math.PI)
-            x4 = bx + len9 * Math.Cos((180 + bangle + len8 * 1) / 180 * Math.PI)
-            y4 = by + len9 * Math.Sin((180 + bangle + len8 * 1) / 180 * Math.PI)
-            x5 = bx + len7 * Math.Cos((180 + bangle + len8 * 1.2) / 180 * Math.PI)
-            y5 = by + len7 * Math.Sin((180 + bangle + len8 * 1.2) / 180 * Math.PI)
-            x6 = bx + len6 * Math.Cos((180 + bangle + len8 * 1.5) / 180 * Math.PI)
-            y6 = by + len6 * Math.Sin((180 + bangle + len8 * 1.5) / 180 * Math.PI)
-            x7 = ax + len9 * Math.Cos((bangle - len4 * 1) / 180 * Math.PI)
-            y7 = ay + len9 * Math.Sin((bangle - len4 * 1) / 180 * Math.PI)
-            x8 = bx + len9 * Math.Cos((180 + bangle + len4 * 1) / 180 * Math.PI)
-            y8 = by + len9 * Math.Sin((180 + bangle + len4 * 1) / 180 * Math.PI)
+            x1 = ax + step1 * Math.Cos((bangle - bulgeAngle * 1.5) / 180 * Math.PI)
+            y1 = ay + step1 * Math.Sin((bangle - bulgeAngle * 1.5) / 180 * Math.PI)
+            x2 = ax + step2 * Math.Cos((bangle - bulgeAngle * 1.2) / 180 * Math.PI)
+            y2 = ay + step2 * Math.Sin((bangle - bulgeAngle * 1.2) / 180 * Math.PI)
+            x3 = ax + step3 * Math.Cos((bangle - bulgeAngle * 1) / 180 * Math.PI)
+            y3 = ay + step3 * Math.Sin((bangle - bulgeAngle * 1) / 180 * Math.PI)
+            x4 = bx + step3 * Math.Cos((180 + bangle + bulgeAngle * 1) / 180 * Math.PI)
+            y4 = by + step3 * Math.Sin((180 + bangle + bulgeAngle * 1) / 180 * Math.PI)
+            x5 = bx + step2 * Math.Cos((180 + bangle + bulgeAngle * 1.2) / 180 * Math.PI)
+            y5 = by + step2 * Math.Sin((180 + bangle + bulgeAngle * 1.2) / 180 * Math.PI)
+            x6 = bx + step1 * Math.Cos((180 + bangle + bulgeAngle * 1.5) / 180 * Math.PI)
+            y6 = by + step1 * Math.Sin((180 + bangle + bulgeAngle * 1.5) / 180 * Math.PI)
+            x7 = ax + step3 * Math.Cos((bangle - labelAngle * 1) / 180 * Math.PI)
+            y7 = ay + step3 * Math.Sin((bangle - labelAngle * 1) / 180 * Math.PI)
+            x8 = bx + step3 * Math.Cos((180 + bangle + labelAngle * 1) / 180 * Math.PI)
+            y8 = by + step3 * Math.Sin((180 + bangle + labelAngle * 1) / 180 * Math.PI)
         End If
-        deletex = (x7 + x8) / 2
-        deletey = (y7 + y8) / 2
+        labelX = (x7 + x8) / 2
+        labelY = (y7 + y8) / 2
         'この対処方法で行く
-        If ((deletex - xcenter) ^ 2 + (deletey - ycenter) ^ 2) < 1000 Then
-            deletex = (deletex - xcenter) * 1.8 + xcenter
+        If ((labelX - xcenter) ^ 2 + (labelY - ycenter) ^ 2) < 1000 Then
+            labelX = (labelX - xcenter) * 1.8 + xcenter
         End If
 
         If syurui = 1 Then
-            deletex = deletex - 10
+            labelX = labelX - 10
         Else
-            deletex = deletex + 10
+            labelX = labelX + 10
         End If
-        empty = ""
+        unit = ""
 
         ' For modori 0 and 2, sh is drawn as given, and 2 also accepts "#num/den#" fractions.
-        ' Cases 1 and 3 draw len5 / bai rounded; only case 1 adds the extra 20 px shift.
+        ' Cases 1 and 3 draw chordLen / bai rounded; only case 1 adds the extra 20 px shift.
         Select Case modori
             Case 0
                 sh2 = sh
                 If sen = True Then
-                    empty = "cm"
+                    unit = "cm"
                 End If
-                sh3 = sh2 + empty
+                labelUnit = sh2 + unit
                 ' Half the label width at 15 px per character, "cm" included. "12cm" gives 30.
-                len91 = ((sh3.Length) / 2) * 15
+                halfWidth = ((labelUnit.Length) / 2) * 15
                 If write = True Then
                     ' "{" is the character after "z", so this picks labels starting with a
                     ' lowercase letter. These are drawn in fntcc, 6 px higher.
                     If sh >= "a" And sh2 < "{" Then
                         If syurui = 1 Then
-                            deletex = deletex + 20
+                            labelX = labelX + 20
                         Else
-                            deletex = deletex - 20
+                            labelX = labelX - 20
                         End If
-                        g4.DrawString(sh2, fntcc, Brushes.Black, deletex - len91, (deletey - 18))
-                        g4.DrawString(empty, fnt1, Brushes.Black, deletex - len91 + sh2.Length * 15 + 2, (deletey - 12))
+                        g4.DrawString(sh2, fntcc, Brushes.Black, labelX - halfWidth, (labelY - 18))
+                        g4.DrawString(unit, fnt1, Brushes.Black, labelX - halfWidth + sh2.Length * 15 + 2, (labelY - 12))
                     Else
                         sh2 = sh
-                        euix1 = deletex - len91
-                        euix2 = 0
+                        textX = labelX - halfWidth
+                        rootStart = 0
                         G4Senatai = 0
                         ' Each pass draws and cuts off the first character. A √ advances 19 px
                         ' instead of 14 and records where the radicand starts.
                         For i = 1 To sh2.Length
                             If Strings.Left(sh2, 1) = "√" Then
-                                g4.DrawString("√", fnt1, Brushes.Black, euix1, (deletey - 12))
-                                euix1 = euix1 + 14 + 5
-                                euix2 = euix1
+                                g4.DrawString("√", fnt1, Brushes.Black, textX, (labelY - 12))
+                                textX = textX + 14 + 5
+                                rootStart = textX
                             Else
-                                g4.DrawString(Strings.Left(sh2, 1), fnt1, Brushes.Black, euix1, (deletey - 12))
-                                euix1 = euix1 + 14
+                                g4.DrawString(Strings.Left(sh2, 1), fnt1, Brushes.Black, textX, (labelY - 12))
+                                textX = textX + 14
                             End If
                             sh2 = sh2.Substring(1)
                         Next
-                        G4Senatai = euix1 + 7
-                        If euix2 <> 0 Then
+                        G4Senatai = textX + 7
+                        If rootStart <> 0 Then
                             ' The root bar is drawn only when a √ was seen, from the radicand
                             ' start to 7 px past the last character.
-                            g4.DrawLine(pen2b, euix2, (deletey - 12) + 2, G4Senatai, (deletey - 12) + 1)
+                            g4.DrawLine(pen2b, rootStart, (labelY - 12) + 2, G4Senatai, (labelY - 12) + 1)
                         End If
-                        g4.DrawString(empty, fnt1, Brushes.Black, euix1 + 5, (deletey - 12))
+                        g4.DrawString(unit, fnt1, Brushes.Black, textX + 5, (labelY - 12))
                     End If
                 End If
-                len92 = len5 / bai
+                result = chordLen / bai
             Case 1
-                sh2 = Math.Round(len5 / bai).ToString
+                sh2 = Math.Round(chordLen / bai).ToString
                 If sen = True Then
-                    empty = "cm"
+                    unit = "cm"
                 End If
-                sh3 = sh2 + empty
-                len91 = ((sh3.Length) / 2) * 15
+                labelUnit = sh2 + unit
+                halfWidth = ((labelUnit.Length) / 2) * 15
                 If write = True Then
                     If syurui = 1 Then
-                        deletex = deletex + 20
+                        labelX = labelX + 20
                     Else
-                        deletex = deletex - 20
+                        labelX = labelX - 20
                     End If
                     If sh2 >= "a" And sh2 < "{" Then
-                        g4.DrawString(sh2, fntcc, Brushes.Black, deletex - len91, (deletey - 18))
-                        g4.DrawString(empty, fnt1, Brushes.Black, deletex - len91 + sh2.Length * 15 + 2, (deletey - 12))
+                        g4.DrawString(sh2, fntcc, Brushes.Black, labelX - halfWidth, (labelY - 18))
+                        g4.DrawString(unit, fnt1, Brushes.Black, labelX - halfWidth + sh2.Length * 15 + 2, (labelY - 12))
                     Else
-                        g4.DrawString(sh2, fnt1, Brushes.Black, deletex - len91, (deletey - 12))
-                        g4.DrawString(empty, fnt1, Brushes.Black, deletex - len91 + sh2.Length * 15, (deletey - 12))
+                        g4.DrawString(sh2, fnt1, Brushes.Black, labelX - halfWidth, (labelY - 12))
+                        g4.DrawString(unit, fnt1, Brushes.Black, labelX - halfWidth + sh2.Length * 15, (labelY - 12))
                     End If
                 End If
-                len92 = len5 / bai
+                result = chordLen / bai
             Case 2
                 sh2 = sh
                 If sen = True Then
-                    empty = "cm"
+                    unit = "cm"
                 End If
-                sh3 = sh2 + empty
-                len91 = ((sh3.Length) / 2) * 15
+                labelUnit = sh2 + unit
+                halfWidth = ((labelUnit.Length) / 2) * 15
                 If write = True Then
                     If Strings.Left(sh2, 1) = "#" Then
                         sh2 = sh
-                        euix1 = deletex - len91
-                        euix9 = (deletey - 20) + 11
-                        Dim euix3 As Integer
-                        Dim euix4 As Integer
-                        ' Parsing "#3/4#" gives Muler1 "3" and Muler2 "4". The text needs a "/"
+                        textX = labelX - halfWidth
+                        fracY = (labelY - 20) + 11
+                        Dim rootBarStart As Integer
+                        Dim advance As Integer
+                        ' Parsing "#3/4#" gives numerator "3" and denominator "4". The text needs a "/"
                         ' and a closing "#"; otherwise IndexOf gives -1 and Left throws.
                         sh2 = sh2.Remove(0, 1) + " "
                         p = sh2.IndexOf("/")
-                        Muler1 = Strings.Left(sh2, p)
+                        numerator = Strings.Left(sh2, p)
                         sh2 = sh2.Remove(0, p + 1) + "   　  "
                         p = sh2.IndexOf("#")
-                        Muler2 = Strings.Left(sh2, p)
+                        denominator = Strings.Left(sh2, p)
                         sh2 = sh2.Remove(0, p) + "    　 "
 
                         ' A zero numerator prints only "0", and a denominator of 1 prints only the
-                        ' numerator. Both leave Euler5 at 0.
-                        If Muler1 = "0" Then
-                            g4.DrawString("0", fnt1, Brushes.Black, euix1 + euix4, euix9)
-                            euix4 = euix4 + 15
-                            euix5 += 1
-                        ElseIf Muler2 = "1" Then
-                            g4.DrawString(Muler1, fnt1, Brushes.Black, euix1 + euix4, euix9)
-                            euix4 = euix4 + Muler1.Length * 15
-                            euix5 = euix5 + Muler1.ToString.Length
+                        ' numerator. Both leave barWidth at 0.
+                        If numerator = "0" Then
+                            g4.DrawString("0", fnt1, Brushes.Black, textX + advance, fracY)
+                            advance = advance + 15
+                            charCount += 1
+                        ElseIf denominator = "1" Then
+                            g4.DrawString(numerator, fnt1, Brushes.Black, textX + advance, fracY)
+                            advance = advance + numerator.Length * 15
+                            charCount = charCount + numerator.ToString.Length
                         Else
                             ' A shorter numerator is centred by 7 px per missing digit. The
-                            ' numerator is drawn 13 px above euix9, the denominator 11 px below,
+                            ' numerator is drawn 13 px above fracY, the denominator 11 px below,
                             ' and the bar lies between them.
-                            If Muler1.ToString.Length < Muler2.ToString.Length Then
-                                Euler2 = (Muler2.ToString.Length - Muler1.ToString.Length) * 7
-                                g4.DrawString(Muler1.ToString, fnt1, Brushes.Black, euix1 + euix4 + 5 + Euler2, euix9 - 13)
-                                g4.DrawString(Muler2.ToString, fnt1, Brushes.Black, euix1 + euix4 + 5, 23 + euix9 - 12)
+                            If numerator.ToString.Length < denominator.ToString.Length Then
+                                centreShift = (denominator.ToString.Length - numerator.ToString.Length) * 7
+                                g4.DrawString(numerator.ToString, fnt1, Brushes.Black, textX + advance + 5 + centreShift, fracY - 13)
+                                g4.DrawString(denominator.ToString, fnt1, Brushes.Black, textX + advance + 5, 23 + fracY - 12)
                                 ' Bar length is 13 px per denominator character plus 5. "12" gives
                                 ' 31.
-                                Euler5 = (Muler2.ToString.Length) * 13 + 5
-                                g4.DrawLine(pen2b, euix1 + euix4 + 5, 25 + euix9 - 12, euix1 + euix4 + Euler5 + 7, 25 + euix9 - 12)
-                                euix5 = euix5 + Muler2.ToString.Length + 1
+                                barWidth = (denominator.ToString.Length) * 13 + 5
+                                g4.DrawLine(pen2b, textX + advance + 5, 25 + fracY - 12, textX + advance + barWidth + 7, 25 + fracY - 12)
+                                charCount = charCount + denominator.ToString.Length + 1
                             Else
-                                Euler2 = (Muler1.ToString.Length - Muler2.ToString.Length) * 7
-                                euix8 = euix1 + euix4 + 5
-                                euix6 = 0
-                                euix3 = 0
-                                Euler4 = 0
-                                euix7 = 0
+                                centreShift = (numerator.ToString.Length - denominator.ToString.Length) * 7
+                                numX = textX + advance + 5
+                                rootWiden = 0
+                                rootBarStart = 0
+                                rootBarEnd = 0
+                                rootShift = 0
                                 ' The numerator may hold a √. Then its radicand gets an overbar,
                                 ' the fraction bar grows by 6 px, and the denominator moves 2 px
                                 ' right.
-                                For l = 0 To Muler1.Length - 1
-                                    If Muler1.Substring(l, 1) = "√" Then
-                                        g4.DrawString("√", fnt1, Brushes.Black, euix8, euix9 - 12)
-                                        euix3 = euix8 + 15 + 5
-                                        euix8 = euix8 + 15 + 2
-                                        euix6 = 6
-                                        euix7 = 2
+                                For l = 0 To numerator.Length - 1
+                                    If numerator.Substring(l, 1) = "√" Then
+                                        g4.DrawString("√", fnt1, Brushes.Black, numX, fracY - 12)
+                                        rootBarStart = numX + 15 + 5
+                                        numX = numX + 15 + 2
+                                        rootWiden = 6
+                                        rootShift = 2
                                     Else
-                                        g4.DrawString(Muler1.Substring(l, 1), fnt1, Brushes.Black, euix8, euix9 - 13)
-                                        euix8 = euix8 + 14
+                                        g4.DrawString(numerator.Substring(l, 1), fnt1, Brushes.Black, numX, fracY - 13)
+                                        numX = numX + 14
                                     End If
                                 Next
-                                If euix6 = 6 Then
-                                    Euler4 = euix8 + 5
-                                    g4.DrawLine(pen2b, euix3, (euix9 - 10), Euler4, euix9 - 10)
+                                If rootWiden = 6 Then
+                                    rootBarEnd = numX + 5
+                                    g4.DrawLine(pen2b, rootBarStart, (fracY - 10), rootBarEnd, fracY - 10)
                                 End If
-                                g4.DrawString(Muler2.ToString, fnt1, Brushes.Black, euix1 + euix4 + 5 + Euler2 + euix7, 23 + euix9 - 12)
-                                Euler5 = (Muler1.ToString.Length) * 13 + 5
-                                g4.DrawLine(pen2b, euix1 + euix4 + 5, 25 + euix9 - 12, euix1 + euix4 + Euler5 + 7 + euix6, 25 + euix9 - 12)
+                                g4.DrawString(denominator.ToString, fnt1, Brushes.Black, textX + advance + 5 + centreShift + rootShift, 23 + fracY - 12)
+                                barWidth = (numerator.ToString.Length) * 13 + 5
+                                g4.DrawLine(pen2b, textX + advance + 5, 25 + fracY - 12, textX + advance + barWidth + 7 + rootWiden, 25 + fracY - 12)
                             End If
                         End If
                         If sen = True Then
                             ' The unit goes 5 px past the fraction bar's right end.
-                            g4.DrawString(empty, fnt1, Brushes.Black, euix1 + euix4 + Euler5 + 7 + euix6 + 5, (deletey - 12))
+                            g4.DrawString(unit, fnt1, Brushes.Black, textX + advance + barWidth + 7 + rootWiden + 5, (labelY - 12))
                         End If
                     Else
                         If sh2 >= "a" And sh2 < "{" Then
                             If syurui = 1 Then
-                                deletex = deletex + 20 - 10
+                                labelX = labelX + 20 - 10
                             Else
-                                deletex = deletex - 20 + 10
+                                labelX = labelX - 20 + 10
                             End If
-                            g4.DrawString(sh2, fntcc, Brushes.Black, deletex - len91, (deletey - 18))
-                            g4.DrawString(empty, fnt1, Brushes.Black, deletex - len91 + sh2.Length * 15 + 2, (deletey - 12))
+                            g4.DrawString(sh2, fntcc, Brushes.Black, labelX - halfWidth, (labelY - 18))
+                            g4.DrawString(unit, fnt1, Brushes.Black, labelX - halfWidth + sh2.Length * 15 + 2, (labelY - 12))
                         Else
                             sh2 = sh
-                            euix1 = deletex - len91
-                            euix2 = 0
+                            textX = labelX - halfWidth
+                            rootStart = 0
                             G4Senatai = 0
                             For i = 1 To sh2.Length
                                 If Strings.Left(sh2, 1) = "√" Then
-                                    g4.DrawString("√", fnt1, Brushes.Black, euix1, (deletey - 12))
-                                    euix1 = euix1 + 14 + 5
-                                    euix2 = euix1
+                                    g4.DrawString("√", fnt1, Brushes.Black, textX, (labelY - 12))
+                                    textX = textX + 14 + 5
+                                    rootStart = textX
                                 Else
-                                    g4.DrawString(Strings.Left(sh2, 1), fnt1, Brushes.Black, euix1, (deletey - 12))
-                                    euix1 = euix1 + 14
+                                    g4.DrawString(Strings.Left(sh2, 1), fnt1, Brushes.Black, textX, (labelY - 12))
+                                    textX = textX + 14
                                 End If
                                 sh2 = sh2.Substring(1)
                             Next
-                            G4Senatai = euix1 + 7
-                            If euix2 <> 0 Then
-                                g4.DrawLine(pen2b, euix2, (deletey - 12) + 2, G4Senatai, (deletey - 12) + 1)
+                            G4Senatai = textX + 7
+                            If rootStart <> 0 Then
+                                g4.DrawLine(pen2b, rootStart, (labelY - 12) + 2, G4Senatai, (labelY - 12) + 1)
                             End If
                             If sen = True Then
-                                g4.DrawString(empty, fnt1, Brushes.Black, euix1 + 5, (deletey - 12))
+                                g4.DrawString(unit, fnt1, Brushes.Black, textX + 5, (labelY - 12))
                             End If
                         End If
                     End If
                 End If
-                len92 = len5 / bai
+                result = chordLen / bai
             Case 3
-                sh2 = Math.Round(len5 / bai).ToString
+                sh2 = Math.Round(chordLen / bai).ToString
                 If sen = True Then
-                    empty = "cm"
+                    unit = "cm"
                 End If
-                sh3 = sh2 + empty
-                len91 = ((sh3.Length) / 2) * 15
+                labelUnit = sh2 + unit
+                halfWidth = ((labelUnit.Length) / 2) * 15
                 If write = True Then
                     If sh2 >= "a" And sh2 < "{" Then
-                        g4.DrawString(sh2, fntcc, Brushes.Black, deletex - len91, (deletey - 18))
-                        g4.DrawString(empty, fnt1, Brushes.Black, deletex - len91 + sh2.Length * 15 + 2, (deletey - 12))
+                        g4.DrawString(sh2, fntcc, Brushes.Black, labelX - halfWidth, (labelY - 18))
+                        g4.DrawString(unit, fnt1, Brushes.Black, labelX - halfWidth + sh2.Length * 15 + 2, (labelY - 12))
                     Else
-                        g4.DrawString(sh2, fnt1, Brushes.Black, deletex - len91, (deletey - 12))
-                        g4.DrawString(empty, fnt1, Brushes.Black, deletex - len91 + sh2.Length * 15, (deletey - 12))
+                        g4.DrawString(sh2, fnt1, Brushes.Black, labelX - halfWidth, (labelY - 12))
+                        g4.DrawString(unit, fnt1, Brushes.Black, labelX - halfWidth + sh2.Length * 15, (labelY - 12))
                     End If
                 End If
-                len92 = len5 / bai
+                result = chordLen / bai
         End Select
 
         If write = True Then
@@ -320,7 +320,7 @@ Partial Public Class Form91
             ' 0.2 keeps it close to the polyline between them.
             g4.DrawCurve(npen, apoints, 0.2F)
         End If
-        G4Senatai = len92
+        G4Senatai = result
     End Function
 
 End Class
