@@ -9,17 +9,17 @@ Partial Public Class Form11
         Dim CClen As Integer
         Dim Klen As Integer
 
-        Dim s1_1 As String
-        Dim s1_2 As String
-        Dim s1_3 As Integer
-        Dim s1_5 As Integer
-        Dim s1_6 As Integer
-        Dim s1_7 As Integer
-        Dim s1_8 As Integer
-        Dim s1_9 As Integer
-        Dim sr_10 As Integer
-        Dim sl_11 As String
-        Dim s_12 As String
+        Dim numerator As String
+        Dim denominator As String
+        Dim pos As Integer
+        Dim sabun As Integer
+        Dim barLen As Integer
+        Dim rootWiden As Integer
+        Dim numX As Integer
+        Dim rootStart As Integer
+        Dim rootEnd As Integer
+        Dim marked As String
+        Dim pad As String
 
         Dim l As Integer
 
@@ -58,89 +58,89 @@ Partial Public Class Form11
                 If Strings.Left(st, 1) = "&" Then
                     ' The marker is dropped and three spaces are added. After the Remove below,
                     ' the closing & sits at the front and the Remove at the end of the pass
-                    ' deletes it, so this pass eats len + 2 characters. The len + 2 spaces in s_12
+                    ' deletes it, so this pass eats len + 2 characters. The len + 2 spaces in pad
                     ' give that back, so later passes still have a character to remove.
                     st = st.Remove(0, 1) + "   "
-                    s1_3 = st.IndexOf("&")
-                    sl_11 = Strings.Left(st, s1_3)
-                    s_12 = ""
-                    For j = 1 To sl_11.Length + 2
-                        s_12 += " "
+                    pos = st.IndexOf("&")
+                    marked = Strings.Left(st, pos)
+                    pad = ""
+                    For j = 1 To marked.Length + 2
+                        pad += " "
                     Next
-                    st = st.Remove(0, s1_3) + s_12
+                    st = st.Remove(0, pos) + pad
                     g4.DrawString("√", fnt, Brushes.Black, xx + px + 3, yy)
-                    g4.DrawString(sl_11, fnt, Brushes.Black, xx + px + 3 + 19, yy)
+                    g4.DrawString(marked, fnt, Brushes.Black, xx + px + 3 + 19, yy)
                     ' For &12& at px 0, the √ sits at 3 and the digits at 22. px becomes 2 * 16 +
                     ' 24 = 56, and the overbar runs from 24 to 56, over the digits only.
-                    px += sl_11.Length * 16 + 24
-                    suu += sl_11.Length + 1
-                    g4.DrawLine(pen1b, xx + px - sl_11.Length * 16, yy + 1, xx + px, yy + 1)
+                    px += marked.Length * 16 + 24
+                    suu += marked.Length + 1
+                    g4.DrawLine(pen1b, xx + px - marked.Length * 16, yy + 1, xx + px, yy + 1)
 
                 Else
                     If Strings.Left(st, 1) = "@" Then
                         st = st.Remove(0, 1) + "   "
-                        s1_3 = st.IndexOf("@")
-                        sl_11 = Strings.Left(st, s1_3)
-                        s_12 = ""
-                        For j = 1 To sl_11.Length + 2
-                            s_12 += " "
+                        pos = st.IndexOf("@")
+                        marked = Strings.Left(st, pos)
+                        pad = ""
+                        For j = 1 To marked.Length + 2
+                            pad += " "
                         Next
-                        st = st.Remove(0, s1_3) + s_12
-                        g4.DrawString(sl_11, fnt, Brushes.Black, xx + px + 3, yy)
+                        st = st.Remove(0, pos) + pad
+                        g4.DrawString(marked, fnt, Brushes.Black, xx + px + 3, yy)
                         ' Text between @ markers advances 16 px and one unit per character, with
                         ' no decoration.
-                        px += sl_11.Length * 16
-                        suu += sl_11.Length
+                        px += marked.Length * 16
+                        suu += marked.Length
                     Else
                         If Strings.Left(st, 1) = "¢" Then
                             st = st.Remove(0, 1) + "   "
-                            s1_3 = st.IndexOf("¢")
-                            sl_11 = Strings.Left(st, s1_3)
-                            s_12 = ""
-                            For j = 1 To sl_11.Length + 2
-                                s_12 += " "
+                            pos = st.IndexOf("¢")
+                            marked = Strings.Left(st, pos)
+                            pad = ""
+                            For j = 1 To marked.Length + 2
+                                pad += " "
                             Next
-                            st = st.Remove(0, s1_3) + s_12
-                            g4.DrawString(sl_11, fnt, Brushes.Black, xx + px + 3, yy)
-                            px += sl_11.Length * 16
-                            suu += sl_11.Length
+                            st = st.Remove(0, pos) + pad
+                            g4.DrawString(marked, fnt, Brushes.Black, xx + px + 3, yy)
+                            px += marked.Length * 16
+                            suu += marked.Length
                             ' DrawArc angles run clockwise from the positive x axis, so 185 to 355
                             ' is the upper part of the ellipse, an arc over the text. xx + px -
                             ' len * 8 is the middle of the text just drawn. A 2-character run gets
                             ' a 24 px arc shifted left by 8; any other length gets a 40 px arc
                             ' shifted by 17. For 3 characters from px 0, px becomes 48 and the arc
                             ' spans 7 to 47.
-                            If sl_11.Length = 2 Then
-                                g4.DrawArc(pen1b, xx + px - sl_11.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                            If marked.Length = 2 Then
+                                g4.DrawArc(pen1b, xx + px - marked.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                             Else
-                                g4.DrawArc(pen1b, xx + px - sl_11.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
+                                g4.DrawArc(pen1b, xx + px - marked.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
                             End If
                             '漢字1文字
                         Else
                             If Strings.Left(st, 1) = "£" Then
                                 st = st.Remove(0, 1) + "   "
-                                s1_3 = st.IndexOf("£")
-                                sl_11 = Strings.Left(st, s1_3)
-                                s_12 = ""
-                                For j = 1 To sl_11.Length + 2
-                                    s_12 += " "
+                                pos = st.IndexOf("£")
+                                marked = Strings.Left(st, pos)
+                                pad = ""
+                                For j = 1 To marked.Length + 2
+                                    pad += " "
                                 Next
-                                st = st.Remove(0, s1_3) + s_12
-                                g4.DrawString(sl_11, fnti, Brushes.Black, xx + px + 3, yy)
+                                st = st.Remove(0, pos) + pad
+                                g4.DrawString(marked, fnti, Brushes.Black, xx + px + 3, yy)
                                 ' When LenB equals Length, each character takes 14 px and one
                                 ' unit. Otherwise d = LenB - Length characters take 32 px and the
                                 ' other Length - d take 14 px. With Length 3 and LenB 5, d is 2,
                                 ' giving 2 * 32 + 1 * 14 = 78 px.
-                                If sl_11.Length = LenB(sl_11) Then
-                                    px += sl_11.Length * 14
-                                    suu += sl_11.Length
+                                If marked.Length = LenB(marked) Then
+                                    px += marked.Length * 14
+                                    suu += marked.Length
                                 Else
-                                    px += (LenB(sl_11) - sl_11.Length) * 32 + (sl_11.Length - (LenB(sl_11) - sl_11.Length)) * 14
+                                    px += (LenB(marked) - marked.Length) * 32 + (marked.Length - (LenB(marked) - marked.Length)) * 14
                                     ' The / makes this a Double, so the sum is rounded back into
                                     ' the Integer suu with banker's rounding. With d 2 and one
                                     ' narrow character, 0 + 2.5 becomes 2 but 1 + 2.5 becomes 4.
                                     ' This compiles only with Option Strict Off.
-                                    suu += (LenB(sl_11) - sl_11.Length) + (sl_11.Length - (LenB(sl_11) - sl_11.Length)) / 2
+                                    suu += (LenB(marked) - marked.Length) + (marked.Length - (LenB(marked) - marked.Length)) / 2
                                 End If
                                 '±
                             Else
@@ -169,80 +169,80 @@ Partial Public Class Form11
                                             ' denominator character leave st longer than the
                                             ' passes need.
                                             st = st.Remove(0, 1) + " "
-                                            s1_3 = st.IndexOf("/")
-                                            s1_1 = Strings.Left(st, s1_3)
-                                            st = st.Remove(0, s1_3 + 1) + "   　  "
-                                            s1_3 = st.IndexOf("#")
-                                            s1_2 = Strings.Left(st, s1_3)
-                                            st = st.Remove(0, s1_3) + "    　 " + Space(s1_1.Length + s1_2.Length)
+                                            pos = st.IndexOf("/")
+                                            numerator = Strings.Left(st, pos)
+                                            st = st.Remove(0, pos + 1) + "   　  "
+                                            pos = st.IndexOf("#")
+                                            denominator = Strings.Left(st, pos)
+                                            st = st.Remove(0, pos) + "    　 " + Space(numerator.Length + denominator.Length)
                                             ' A numerator of 0 is drawn as a single 0. A
                                             ' denominator of 1 draws only the numerator, inline.
-                                            If s1_1 = "0" Then
+                                            If numerator = "0" Then
                                                 g4.DrawString("0", fnt, Brushes.Black, xx + px, yy)
                                                 px += 15
                                                 suu += 1
                                             Else
-                                                If s1_2 = "1" Then
-                                                    g4.DrawString(s1_1, fnt, Brushes.Black, xx + px, yy)
-                                                    px += s1_1.Length * 15
-                                                    suu += s1_1.ToString.Length
+                                                If denominator = "1" Then
+                                                    g4.DrawString(numerator, fnt, Brushes.Black, xx + px, yy)
+                                                    px += numerator.Length * 15
+                                                    suu += numerator.ToString.Length
                                                 Else
                                                     ' The shorter part is shifted right 7 px per missing
                                                     ' character, about half a digit, to centre it. In
                                                     ' 1/12 the 1 moves 7 px.
-                                                    If s1_1.ToString.Length < s1_2.ToString.Length Then
-                                                        s1_5 = (s1_2.ToString.Length - s1_1.ToString.Length) * 7
-                                                        If s1_1 = "x" Then
-                                                            g4.DrawString(s1_1.ToString, fnt, Brushes.Black, xx + px + 5 + s1_5, yy - 12 - 5)
+                                                    If numerator.ToString.Length < denominator.ToString.Length Then
+                                                        sabun = (denominator.ToString.Length - numerator.ToString.Length) * 7
+                                                        If numerator = "x" Then
+                                                            g4.DrawString(numerator.ToString, fnt, Brushes.Black, xx + px + 5 + sabun, yy - 12 - 5)
                                                         Else
-                                                            g4.DrawString(s1_1.ToString, fnt, Brushes.Black, xx + px + 5 + s1_5, yy - 12)
+                                                            g4.DrawString(numerator.ToString, fnt, Brushes.Black, xx + px + 5 + sabun, yy - 12)
                                                         End If
-                                                        g4.DrawString(s1_2.ToString, fnt, Brushes.Black, xx + px + 5, 23 + yy - 12)
-                                                        s1_6 = s1_2.ToString.Length * 13 + 5
+                                                        g4.DrawString(denominator.ToString, fnt, Brushes.Black, xx + px + 5, 23 + yy - 12)
+                                                        barLen = denominator.ToString.Length * 13 + 5
                                                         ' The bar sits at yy + 13, between the numerator at
                                                         ' yy - 12 and the denominator at yy + 11. It spans
-                                                        ' px + 5 to px + s1_6 + 7, so for 1/12 it runs 5 to
+                                                        ' px + 5 to px + barLen + 7, so for 1/12 it runs 5 to
                                                         ' 38 and px advances 43.
-                                                        g4.DrawLine(pen1b, xx + px + 5, 25 + yy - 12, xx + px + s1_6 + 7, 25 + yy - 12)
-                                                        px += s1_6 + 7 + 5
-                                                        suu += s1_2.ToString.Length + 1
+                                                        g4.DrawLine(pen1b, xx + px + 5, 25 + yy - 12, xx + px + barLen + 7, 25 + yy - 12)
+                                                        px += barLen + 7 + 5
+                                                        suu += denominator.ToString.Length + 1
                                                     Else
-                                                        s1_5 = (s1_1.ToString.Length - s1_2.ToString.Length) * 7
-                                                        s1_8 = xx + px + 5
-                                                        s1_7 = 0
-                                                        s1_9 = 0
-                                                        sr_10 = 0
+                                                        sabun = (numerator.ToString.Length - denominator.ToString.Length) * 7
+                                                        numX = xx + px + 5
+                                                        rootWiden = 0
+                                                        rootStart = 0
+                                                        rootEnd = 0
                                                         ecc = 0
                                                         CClen = 0
                                                         ' The numerator is drawn one character at a time, 14
                                                         ' px apart, so a √ inside it can get its own
                                                         ' overbar. A √ moves the cursor 17 px, starts the
                                                         ' overbar 20 px after the glyph, widens the fraction
-                                                        ' by s1_7 = 6 and shifts the denominator right by
+                                                        ' by rootWiden = 6 and shifts the denominator right by
                                                         ' ecc = 2.
-                                                        For k = 0 To s1_1.Length - 1
-                                                            If s1_1.Substring(k, 1) = "√" Then
-                                                                g4.DrawString("√", fnt, Brushes.Black, s1_8, yy - 12)
-                                                                s1_9 = s1_8 + 15 + 5
-                                                                s1_8 = s1_8 + 15 + 2
-                                                                s1_7 = 6
+                                                        For k = 0 To numerator.Length - 1
+                                                            If numerator.Substring(k, 1) = "√" Then
+                                                                g4.DrawString("√", fnt, Brushes.Black, numX, yy - 12)
+                                                                rootStart = numX + 15 + 5
+                                                                numX = numX + 15 + 2
+                                                                rootWiden = 6
                                                                 ecc = 2
                                                             Else
-                                                                If s1_1.Substring(k, 1) = "Æ" Then
-                                                                    g4.DrawString("+", fnt, Brushes.Black, s1_8, yy - 14)
-                                                                    g4.DrawString("-", fnt, Brushes.Black, s1_8, yy - 4)
-                                                                    s1_8 = s1_8 + 14
+                                                                If numerator.Substring(k, 1) = "Æ" Then
+                                                                    g4.DrawString("+", fnt, Brushes.Black, numX, yy - 14)
+                                                                    g4.DrawString("-", fnt, Brushes.Black, numX, yy - 4)
+                                                                    numX = numX + 14
 
                                                                 Else
-                                                                    g4.DrawString(s1_1.Substring(k, 1), fnt, Brushes.Black, s1_8, yy - 12)
-                                                                    s1_8 = s1_8 + 14
+                                                                    g4.DrawString(numerator.Substring(k, 1), fnt, Brushes.Black, numX, yy - 12)
+                                                                    numX = numX + 14
                                                                 End If
                                                                 ' After a √, each + or - sets CClen to 5 px past
                                                                 ' where that sign was drawn, so the last sign wins.
                                                                 ' Æ is not counted as a sign here.
-                                                                If s1_7 = 6 Then
-                                                                    If s1_1.Substring(k, 1) = "+" Or s1_1.Substring(k, 1) = "-" Then
-                                                                        CClen = s1_8 + 5 - 14
+                                                                If rootWiden = 6 Then
+                                                                    If numerator.Substring(k, 1) = "+" Or numerator.Substring(k, 1) = "-" Then
+                                                                        CClen = numX + 5 - 14
                                                                     End If
                                                                 End If
                                                             End If
@@ -252,27 +252,27 @@ Partial Public Class Form11
                                                         ' √, so in √3+1 it covers only the 3. Without a sign
                                                         ' it runs to 5 px past the last character. A CClen
                                                         ' above 0 means a sign was found.
-                                                        If s1_7 = 6 Then
-                                                            sr_10 = s1_8 + 5
-                                                            If sr_10 > CClen And CClen > 0 Then
-                                                                g4.DrawLine(pen1b, s1_9, yy - 11, CClen, yy - 11)
+                                                        If rootWiden = 6 Then
+                                                            rootEnd = numX + 5
+                                                            If rootEnd > CClen And CClen > 0 Then
+                                                                g4.DrawLine(pen1b, rootStart, yy - 11, CClen, yy - 11)
                                                             Else
-                                                                g4.DrawLine(pen1b, s1_9, yy - 11, sr_10, yy - 11)
+                                                                g4.DrawLine(pen1b, rootStart, yy - 11, rootEnd, yy - 11)
                                                             End If
                                                         End If
                                                         ' A lone x denominator uses fntcc raised 5 px, close
                                                         ' to how letters outside fractions are drawn.
-                                                        If s1_2 = "x" Then
-                                                            g4.DrawString(s1_2.ToString, fntcc, Brushes.Black, xx + px + 5 + s1_5 + ecc, 23 + yy - 12 - 5)
+                                                        If denominator = "x" Then
+                                                            g4.DrawString(denominator.ToString, fntcc, Brushes.Black, xx + px + 5 + sabun + ecc, 23 + yy - 12 - 5)
                                                         Else
-                                                            g4.DrawString(s1_2.ToString, fnt, Brushes.Black, xx + px + 5 + s1_5 + ecc, 23 + yy - 12)
+                                                            g4.DrawString(denominator.ToString, fnt, Brushes.Black, xx + px + 5 + sabun + ecc, 23 + yy - 12)
                                                         End If
-                                                        s1_6 = s1_1.ToString.Length * 13 + 5
-                                                        g4.DrawLine(pen1b, xx + px + 5, 25 + yy - 12, xx + px + s1_6 + 7 + s1_7, 25 + yy - 12)
-                                                        px += s1_6 + 7 + 5 + s1_7
+                                                        barLen = numerator.ToString.Length * 13 + 5
+                                                        g4.DrawLine(pen1b, xx + px + 5, 25 + yy - 12, xx + px + barLen + 7 + rootWiden, 25 + yy - 12)
+                                                        px += barLen + 7 + 5 + rootWiden
                                                         ' In either branch a fraction counts as its longer
                                                         ' part plus one unit.
-                                                        suu += s1_1.ToString.Length + 1
+                                                        suu += numerator.ToString.Length + 1
                                                     End If
                                                 End If
                                             End If
@@ -338,17 +338,17 @@ Partial Public Class Form11
         Dim CClen As Integer
         Dim Klen As Integer
 
-        Dim s1_1 As String
-        Dim s1_2 As String
-        Dim s1_3 As Integer
-        Dim s1_5 As Integer
-        Dim s1_6 As Integer
-        Dim s1_7 As Integer
-        Dim s1_8 As Integer
-        Dim s1_9 As Integer
-        Dim sr_10 As Integer
-        Dim sl_11 As String
-        Dim s_12 As String
+        Dim numerator As String
+        Dim denominator As String
+        Dim pos As Integer
+        Dim sabun As Integer
+        Dim barLen As Integer
+        Dim rootWiden As Integer
+        Dim numX As Integer
+        Dim rootStart As Integer
+        Dim rootEnd As Integer
+        Dim marked As String
+        Dim pad As String
 
         Dim l As Integer
 
@@ -378,68 +378,68 @@ Partial Public Class Form11
             Else
                 If Strings.Left(st, 1) = "&" Then
                     st = st.Remove(0, 1) + "   "
-                    s1_3 = st.IndexOf("&")
-                    sl_11 = Strings.Left(st, s1_3)
-                    s_12 = ""
-                    For j = 1 To sl_11.Length + 2
-                        s_12 += " "
+                    pos = st.IndexOf("&")
+                    marked = Strings.Left(st, pos)
+                    pad = ""
+                    For j = 1 To marked.Length + 2
+                        pad += " "
                     Next
-                    st = st.Remove(0, s1_3) + s_12
+                    st = st.Remove(0, pos) + pad
                     g.DrawString("√", fnt, Brushes.Black, xx + px + 3, yy)
-                    g.DrawString(sl_11, fnt, Brushes.Black, xx + px + 3 + 19, yy)
-                    px += sl_11.Length * 16 + 24
-                    suu += sl_11.Length + 1
-                    g.DrawLine(pen1b, xx + px - sl_11.Length * 16, yy + 1, xx + px, yy + 1)
+                    g.DrawString(marked, fnt, Brushes.Black, xx + px + 3 + 19, yy)
+                    px += marked.Length * 16 + 24
+                    suu += marked.Length + 1
+                    g.DrawLine(pen1b, xx + px - marked.Length * 16, yy + 1, xx + px, yy + 1)
 
                 Else
                     If Strings.Left(st, 1) = "@" Then
                         st = st.Remove(0, 1) + "   "
-                        s1_3 = st.IndexOf("@")
-                        sl_11 = Strings.Left(st, s1_3)
-                        s_12 = ""
-                        For j = 1 To sl_11.Length + 2
-                            s_12 += " "
+                        pos = st.IndexOf("@")
+                        marked = Strings.Left(st, pos)
+                        pad = ""
+                        For j = 1 To marked.Length + 2
+                            pad += " "
                         Next
-                        st = st.Remove(0, s1_3) + s_12
-                        g.DrawString(sl_11, fnt, Brushes.Black, xx + px + 3, yy)
-                        px += sl_11.Length * 16
-                        suu += sl_11.Length
+                        st = st.Remove(0, pos) + pad
+                        g.DrawString(marked, fnt, Brushes.Black, xx + px + 3, yy)
+                        px += marked.Length * 16
+                        suu += marked.Length
                     Else
                         If Strings.Left(st, 1) = "¢" Then
                             st = st.Remove(0, 1) + "   "
-                            s1_3 = st.IndexOf("¢")
-                            sl_11 = Strings.Left(st, s1_3)
-                            s_12 = ""
-                            For j = 1 To sl_11.Length + 2
-                                s_12 += " "
+                            pos = st.IndexOf("¢")
+                            marked = Strings.Left(st, pos)
+                            pad = ""
+                            For j = 1 To marked.Length + 2
+                                pad += " "
                             Next
-                            st = st.Remove(0, s1_3) + s_12
-                            g.DrawString(sl_11, fnt, Brushes.Black, xx + px + 3, yy)
-                            px += sl_11.Length * 16
-                            suu += sl_11.Length
-                            If sl_11.Length = 2 Then
-                                g.DrawArc(pen1b, xx + px - sl_11.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                            st = st.Remove(0, pos) + pad
+                            g.DrawString(marked, fnt, Brushes.Black, xx + px + 3, yy)
+                            px += marked.Length * 16
+                            suu += marked.Length
+                            If marked.Length = 2 Then
+                                g.DrawArc(pen1b, xx + px - marked.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                             Else
-                                g.DrawArc(pen1b, xx + px - sl_11.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
+                                g.DrawArc(pen1b, xx + px - marked.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
                             End If
                             '漢字1文字
                         Else
                             If Strings.Left(st, 1) = "£" Then
                                 st = st.Remove(0, 1) + "   "
-                                s1_3 = st.IndexOf("£")
-                                sl_11 = Strings.Left(st, s1_3)
-                                s_12 = ""
-                                For j = 1 To sl_11.Length + 2
-                                    s_12 += " "
+                                pos = st.IndexOf("£")
+                                marked = Strings.Left(st, pos)
+                                pad = ""
+                                For j = 1 To marked.Length + 2
+                                    pad += " "
                                 Next
-                                st = st.Remove(0, s1_3) + s_12
-                                g.DrawString(sl_11, fnti, Brushes.Black, xx + px + 3, yy)
-                                If sl_11.Length = LenB(sl_11) Then
-                                    px += sl_11.Length * 14
-                                    suu += sl_11.Length
+                                st = st.Remove(0, pos) + pad
+                                g.DrawString(marked, fnti, Brushes.Black, xx + px + 3, yy)
+                                If marked.Length = LenB(marked) Then
+                                    px += marked.Length * 14
+                                    suu += marked.Length
                                 Else
-                                    px += (LenB(sl_11) - sl_11.Length) * 32 + (sl_11.Length - (LenB(sl_11) - sl_11.Length)) * 14
-                                    suu += (LenB(sl_11) - sl_11.Length) + (sl_11.Length - (LenB(sl_11) - sl_11.Length)) / 2
+                                    px += (LenB(marked) - marked.Length) * 32 + (marked.Length - (LenB(marked) - marked.Length)) * 14
+                                    suu += (LenB(marked) - marked.Length) + (marked.Length - (LenB(marked) - marked.Length)) / 2
                                 End If
                                 '±
                             Else
@@ -458,84 +458,84 @@ Partial Public Class Form11
                                         '分数
                                         If Strings.Left(st, 1) = "#" Then
                                             st = st.Remove(0, 1) + " "
-                                            s1_3 = st.IndexOf("/")
-                                            s1_1 = Strings.Left(st, s1_3)
-                                            st = st.Remove(0, s1_3 + 1) + "   　  "
-                                            s1_3 = st.IndexOf("#")
-                                            s1_2 = Strings.Left(st, s1_3)
-                                            st = st.Remove(0, s1_3) + "    　 " + Space(s1_1.Length + s1_2.Length)
-                                            If s1_1 = "0" Then
+                                            pos = st.IndexOf("/")
+                                            numerator = Strings.Left(st, pos)
+                                            st = st.Remove(0, pos + 1) + "   　  "
+                                            pos = st.IndexOf("#")
+                                            denominator = Strings.Left(st, pos)
+                                            st = st.Remove(0, pos) + "    　 " + Space(numerator.Length + denominator.Length)
+                                            If numerator = "0" Then
                                                 g.DrawString("0", fnt, Brushes.Black, xx + px, yy)
                                                 px += 15
                                                 suu += 1
                                             Else
-                                                If s1_2 = "1" Then
-                                                    g.DrawString(s1_1, fnt, Brushes.Black, xx + px, yy)
-                                                    px += s1_1.Length * 15
-                                                    suu += s1_1.ToString.Length
+                                                If denominator = "1" Then
+                                                    g.DrawString(numerator, fnt, Brushes.Black, xx + px, yy)
+                                                    px += numerator.Length * 15
+                                                    suu += numerator.ToString.Length
                                                 Else
-                                                    If s1_1.ToString.Length < s1_2.ToString.Length Then
-                                                        s1_5 = (s1_2.ToString.Length - s1_1.ToString.Length) * 7
-                                                        If s1_1 = "x" Then
-                                                            g.DrawString(s1_1.ToString, fnt, Brushes.Black, xx + px + 5 + s1_5, yy - 12 - 5)
+                                                    If numerator.ToString.Length < denominator.ToString.Length Then
+                                                        sabun = (denominator.ToString.Length - numerator.ToString.Length) * 7
+                                                        If numerator = "x" Then
+                                                            g.DrawString(numerator.ToString, fnt, Brushes.Black, xx + px + 5 + sabun, yy - 12 - 5)
                                                         Else
-                                                            g.DrawString(s1_1.ToString, fnt, Brushes.Black, xx + px + 5 + s1_5, yy - 12)
+                                                            g.DrawString(numerator.ToString, fnt, Brushes.Black, xx + px + 5 + sabun, yy - 12)
                                                         End If
-                                                        g.DrawString(s1_2.ToString, fnt, Brushes.Black, xx + px + 5, 23 + yy - 12)
-                                                        s1_6 = s1_2.ToString.Length * 13 + 5
-                                                        g.DrawLine(pen1b, xx + px + 5, 25 + yy - 12, xx + px + s1_6 + 7, 25 + yy - 12)
-                                                        px += s1_6 + 7 + 5
-                                                        suu += s1_2.ToString.Length + 1
+                                                        g.DrawString(denominator.ToString, fnt, Brushes.Black, xx + px + 5, 23 + yy - 12)
+                                                        barLen = denominator.ToString.Length * 13 + 5
+                                                        g.DrawLine(pen1b, xx + px + 5, 25 + yy - 12, xx + px + barLen + 7, 25 + yy - 12)
+                                                        px += barLen + 7 + 5
+                                                        suu += denominator.ToString.Length + 1
                                                     Else
-                                                        s1_5 = (s1_1.ToString.Length - s1_2.ToString.Length) * 7
-                                                        s1_8 = xx + px + 5
-                                                        s1_7 = 0
-                                                        s1_9 = 0
-                                                        sr_10 = 0
+                                                        sabun = (numerator.ToString.Length - denominator.ToString.Length) * 7
+                                                        numX = xx + px + 5
+                                                        rootWiden = 0
+                                                        rootStart = 0
+                                                        rootEnd = 0
                                                         ecc = 0
                                                         CClen = 0
-                                                        For k = 0 To s1_1.Length - 1
-                                                            If s1_1.Substring(k, 1) = "√" Then
-                                                                g.DrawString("√", fnt, Brushes.Black, s1_8, yy - 12)
-                                                                s1_9 = s1_8 + 15 + 5
-                                                                s1_8 = s1_8 + 15 + 2
-                                                                s1_7 = 6
+                                                        For k = 0 To numerator.Length - 1
+                                                            If numerator.Substring(k, 1) = "√" Then
+                                                                g.DrawString("√", fnt, Brushes.Black, numX, yy - 12)
+                                                                rootStart = numX + 15 + 5
+                                                                numX = numX + 15 + 2
+                                                                rootWiden = 6
                                                                 ecc = 2
                                                             Else
-                                                                If s1_1.Substring(k, 1) = "Æ" Then
-                                                                    g.DrawString("+", fnt, Brushes.Black, s1_8, yy - 14)
-                                                                    g.DrawString("-", fnt, Brushes.Black, s1_8, yy - 4)
-                                                                    s1_8 = s1_8 + 14
+                                                                If numerator.Substring(k, 1) = "Æ" Then
+                                                                    g.DrawString("+", fnt, Brushes.Black, numX, yy - 14)
+                                                                    g.DrawString("-", fnt, Brushes.Black, numX, yy - 4)
+                                                                    numX = numX + 14
 
                                                                 Else
-                                                                    g.DrawString(s1_1.Substring(k, 1), fnt, Brushes.Black, s1_8, yy - 12)
-                                                                    s1_8 = s1_8 + 14
+                                                                    g.DrawString(numerator.Substring(k, 1), fnt, Brushes.Black, numX, yy - 12)
+                                                                    numX = numX + 14
                                                                 End If
-                                                                If s1_7 = 6 Then
-                                                                    If s1_1.Substring(k, 1) = "+" Or s1_1.Substring(k, 1) = "-" Then
-                                                                        CClen = s1_8 + 5 - 14
+                                                                If rootWiden = 6 Then
+                                                                    If numerator.Substring(k, 1) = "+" Or numerator.Substring(k, 1) = "-" Then
+                                                                        CClen = numX + 5 - 14
                                                                     End If
                                                                 End If
                                                             End If
 
                                                         Next
-                                                        If s1_7 = 6 Then
-                                                            sr_10 = s1_8 + 5
-                                                            If sr_10 > CClen And CClen > 0 Then
-                                                                g.DrawLine(pen1b, s1_9, yy - 11, CClen, yy - 11)
+                                                        If rootWiden = 6 Then
+                                                            rootEnd = numX + 5
+                                                            If rootEnd > CClen And CClen > 0 Then
+                                                                g.DrawLine(pen1b, rootStart, yy - 11, CClen, yy - 11)
                                                             Else
-                                                                g.DrawLine(pen1b, s1_9, yy - 11, sr_10, yy - 11)
+                                                                g.DrawLine(pen1b, rootStart, yy - 11, rootEnd, yy - 11)
                                                             End If
                                                         End If
-                                                        If s1_2 = "x" Then
-                                                            g.DrawString(s1_2.ToString, fntcc, Brushes.Black, xx + px + 5 + s1_5 + ecc, 23 + yy - 12 - 5)
+                                                        If denominator = "x" Then
+                                                            g.DrawString(denominator.ToString, fntcc, Brushes.Black, xx + px + 5 + sabun + ecc, 23 + yy - 12 - 5)
                                                         Else
-                                                            g.DrawString(s1_2.ToString, fnt, Brushes.Black, xx + px + 5 + s1_5 + ecc, 23 + yy - 12)
+                                                            g.DrawString(denominator.ToString, fnt, Brushes.Black, xx + px + 5 + sabun + ecc, 23 + yy - 12)
                                                         End If
-                                                        s1_6 = s1_1.ToString.Length * 13 + 5
-                                                        g.DrawLine(pen1b, xx + px + 5, 25 + yy - 12, xx + px + s1_6 + 7 + s1_7, 25 + yy - 12)
-                                                        px += s1_6 + 7 + 5 + s1_7
-                                                        suu += s1_1.ToString.Length + 1
+                                                        barLen = numerator.ToString.Length * 13 + 5
+                                                        g.DrawLine(pen1b, xx + px + 5, 25 + yy - 12, xx + px + barLen + 7 + rootWiden, 25 + yy - 12)
+                                                        px += barLen + 7 + 5 + rootWiden
+                                                        suu += numerator.ToString.Length + 1
                                                     End If
                                                 End If
                                             End If
