@@ -4,7 +4,7 @@ Partial Public Class Form81
     Sub gyou2pg(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         '数式表示   ①xx,yy開始座標  ②stは表示文字(^は右上2,~は右上3，#は分数)　　③ suは表示字数(全角半角問わず)
         Dim x1, x2, x3, x4, i, z As Integer  ' iは表示位置
-        Dim hoge As Integer = 40 '行の間隔
+        Dim gyoukan As Integer = 40 '行の間隔
         yy = 12 + yy 'y座標は12下げる
         i = 0
         z = 0 ' 各行の要素数カウント
@@ -241,7 +241,7 @@ Partial Public Class Form81
                 End If
                 x4 = i
                 z = 0
-                yy += hoge
+                yy += gyoukan
                 i = 0
             End If
             st = st.Remove(0, 1)
@@ -255,7 +255,7 @@ Partial Public Class Form81
     Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         '数式表示   ①xx,yy開始座標  ②stは表示文字(^は右上2,~は右上3，#は分数)　　③ suは表示字数(全角半角問わず)
         Dim x1, x2, x3, x4, i, z As Integer  ' iは表示位置
-        Dim hoge As Integer = 40 '行の間隔
+        Dim gyoukan As Integer = 40 '行の間隔
         yy = 12 + yy 'y座標は12下げる
         i = 0
         z = 0 ' 各行の要素数カウント
@@ -442,7 +442,7 @@ Partial Public Class Form81
                 End If
                 x4 = i
                 z = 0
-                yy += hoge
+                yy += gyoukan
                 i = 0
             End If
             st = st.Remove(0, 1)

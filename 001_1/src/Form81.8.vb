@@ -17,8 +17,8 @@ Partial Public Class Form81
         Dim x1, x2, x3, x4, x5, x6 As Integer
         Dim y1, y2, y3, y4, y5, y6 As Integer
         Dim cyunncyuuX, cyunncyuuy As Integer
-        Dim qu1, qu2, qu3, lcyunncyuu, qx1, qx2, quu As Integer
-        Dim neun As Integer
+        Dim qu1, qu2, qu3, lcyunncyuu, qx1, qx2, qy1 As Integer
+        Dim qy2 As Integer
 
         cyunncyuu = (ax + bx) / 2
         m = (ay + by) / 2
@@ -65,10 +65,10 @@ Partial Public Class Form81
             ' This is the label anchor: the midpoint of the two 3/7 points taken at the wider
             ' angle, so the text sits outside the arch.
             qx1 = ax + qu3 * Math.Cos((sita + ssee * 1) / 180 * Math.PI)
-            quu = ay + qu3 * Math.Sin((sita + ssee * 1) / 180 * Math.PI)
+            qy1 = ay + qu3 * Math.Sin((sita + ssee * 1) / 180 * Math.PI)
 
             qx2 = bx + qu3 * Math.Cos((180 + sita - ssee * 1) / 180 * Math.PI)
-            neun = by + qu3 * Math.Sin((180 + sita - ssee * 1) / 180 * Math.PI)
+            qy2 = by + qu3 * Math.Sin((180 + sita - ssee * 1) / 180 * Math.PI)
 
         Else
             x1 = ax + qu1 * Math.Cos((sita - ssed * 1.5) / 180 * Math.PI)
@@ -86,13 +86,13 @@ Partial Public Class Form81
             y6 = by + qu1 * Math.Sin((180 + sita + ssed * 1.5) / 180 * Math.PI)
 
             qx1 = ax + qu3 * Math.Cos((sita - ssee * 1) / 180 * Math.PI)
-            quu = ay + qu3 * Math.Sin((sita - ssee * 1) / 180 * Math.PI)
+            qy1 = ay + qu3 * Math.Sin((sita - ssee * 1) / 180 * Math.PI)
 
             qx2 = bx + qu3 * Math.Cos((180 + sita + ssee * 1) / 180 * Math.PI)
-            neun = by + qu3 * Math.Sin((180 + sita + ssee * 1) / 180 * Math.PI)
+            qy2 = by + qu3 * Math.Sin((180 + sita + ssee * 1) / 180 * Math.PI)
         End If
         cyunncyuuX = (qx1 + qx2) / 2
-        cyunncyuuy = (quu + neun) / 2
+        cyunncyuuy = (qy1 + qy2) / 2
 
         ' Within about 31.6 px (the square root of 1000) of the chord midpoint the label crowds
         ' the line. Only its horizontal offset is stretched, by 1.8 times.
