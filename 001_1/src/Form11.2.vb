@@ -19,7 +19,7 @@ Partial Public Class Form11
         ' passes only draw blanks.
         For kk As Integer = 1 To st.Length   '英字?
             If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
-                gc.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, CSng(xx + mi), yy - 6)  '先頭空行数の字? ※1次関数 A
+                gc.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + mi, yy - 6)  '先頭空行数の字? ※1次関数 A
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     mi = mi + 22
                 Else
@@ -28,7 +28,7 @@ Partial Public Class Form11
                 ma += 1 '末尾空系の数
                 '以下(3)指数"~"と√の表示処理
             ElseIf Strings.Left(st, 1) = "~" Then
-                gc.DrawString("3", fntt, Brushes.Black, CSng(xx + mi + 3), yy)
+                gc.DrawString("3", fntt, Brushes.Black, xx + mi + 3, yy)
                 mi += 12
                 ma += 1
             ElseIf Strings.Left(st, 1) = "&" Then
@@ -45,8 +45,8 @@ Partial Public Class Form11
                     ii3 = ii3 + " "
                 Next
                 st = st.Remove(0, zx) + ii3
-                gc.DrawString("√", fnt, Brushes.Black, CSng(xx + mi + 3), yy)  '@の小文字フォント
-                gc.DrawString(ss, fnt, Brushes.Black, CSng(xx + mi + 3 + 19), yy)  '@の小文字フォント
+                gc.DrawString("√", fnt, Brushes.Black, xx + mi + 3, yy)  '@の小文字フォント
+                gc.DrawString(ss, fnt, Brushes.Black, xx + mi + 3 + 19, yy)  '@の小文字フォント
                 ' Example: "&3&" adds 1*16 + 24 = 40 px. The overline covers the last 16 px of the
                 ' group.
                 mi += ss.Length * 16 + 24
@@ -63,7 +63,7 @@ Partial Public Class Form11
                 st = st.Remove(0, zx) + ii3
                 ' The group is drawn whole with fnt, so letters inside it skip the italic fntcc
                 ' branch. Each character takes 16 px.
-                gc.DrawString(ss, fnt, Brushes.Black, CSng(xx + mi + 3), yy)  '@の小文字フォント
+                gc.DrawString(ss, fnt, Brushes.Black, xx + mi + 3, yy)  '@の小文字フォント
                 mi += ss.Length * 16
                 ma += ss.Length
             ElseIf Strings.Left(st, 1) = "¢" Then
@@ -75,7 +75,7 @@ Partial Public Class Form11
                     ii3 = ii3 + " "
                 Next
                 st = st.Remove(0, zx) + ii3
-                gc.DrawString(ss, fnt, Brushes.Black, CSng(xx + mi + 3), yy)  '@の小文字フォント
+                gc.DrawString(ss, fnt, Brushes.Black, xx + mi + 3, yy)  '@の小文字フォント
                 mi += ss.Length * 16
                 ma += ss.Length
                 If ss.Length = 2 Then
@@ -94,7 +94,7 @@ Partial Public Class Form11
                     ii3 = ii3 + " "
                 Next
                 st = st.Remove(0, zx) + ii3
-                gc.DrawString(ss, fnti, Brushes.Black, CSng(xx + mi + 3), yy)  '@の小文字フォント
+                gc.DrawString(ss, fnti, Brushes.Black, xx + mi + 3, yy)  '@の小文字フォント
                 If ss.Length = LenB(ss) Then
                     mi += ss.Length * 14
                     ma += ss.Length
@@ -107,13 +107,13 @@ Partial Public Class Form11
                 '等号インデックス"Æ"変換処理
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' Draws "+" with "-" 10 px below it to form ±.
-                gc.DrawString("+", fnt, Brushes.Black, CSng(xx + mi + 3), yy - 2)
-                gc.DrawString("-", fnt, Brushes.Black, CSng(xx + mi + 3), yy + 8)
+                gc.DrawString("+", fnt, Brushes.Black, xx + mi + 3, yy - 2)
+                gc.DrawString("-", fnt, Brushes.Black, xx + mi + 3, yy + 8)
                 mi += 17
                 ma += 1
             ElseIf Strings.Left(st, 1) = "^" Then
                 ' "^" draws the exponent 2 and "~" draws 3, both in fntt and 12 px wide.
-                gc.DrawString("2", fntt, Brushes.Black, CSng(xx + mi + 3), yy)
+                gc.DrawString("2", fntt, Brushes.Black, xx + mi + 3, yy)
                 mi += 12
                 ma += 1
             ElseIf Strings.Left(st, 1) = "#" Then
@@ -129,14 +129,14 @@ Partial Public Class Form11
                 st = st.Remove(0, zx) + "    　 " + Space(qq.Length + rr.Length)
                 ' A numerator of "0" prints just "0", whatever rr holds.
                 If qq = "0" Then
-                    gc.DrawString("0", fnt, Brushes.Black, CSng(xx + mi), yy)
+                    gc.DrawString("0", fnt, Brushes.Black, xx + mi, yy)
                     mi += 15
                     ma += 1
                 Else
                     ' A denominator of "1" prints the numerator inline, 15 px per character, with
                     ' no bar.
                     If rr = "1" Then
-                        gc.DrawString(qq, fnt, Brushes.Black, CSng(xx + mi), yy)
+                        gc.DrawString(qq, fnt, Brushes.Black, xx + mi, yy)
                         mi = mi + qq.Length * 15
                         ma = ma + qq.ToString.Length  'マジック？
                     Else
@@ -145,12 +145,12 @@ Partial Public Class Form11
                             ' difference, so "1" over "12" shifts 7 px.
                             [is] = (rr.ToString.Length - qq.ToString.Length) * 7 '文字位置の補正
                             If qq = "x" Then
-                                gc.DrawString(qq.ToString, fnt, Brushes.Black, CSng(xx + mi + 5 + [is]), CSng(yy - 12 - 5))
+                                gc.DrawString(qq.ToString, fnt, Brushes.Black, xx + mi + 5 + [is], yy - 12 - 5)
                             Else
-                                gc.DrawString(qq.ToString, fnt, Brushes.Black, CSng(xx + mi + 5 + [is]), CSng(yy - 12))
+                                gc.DrawString(qq.ToString, fnt, Brushes.Black, xx + mi + 5 + [is], yy - 12)
                             End If
 
-                            gc.DrawString(rr.ToString, fnt, Brushes.Black, CSng(xx + mi + 5), CSng(23 + yy - 12))
+                            gc.DrawString(rr.ToString, fnt, Brushes.Black, xx + mi + 5, 23 + yy - 12)
                             ' Example: rr "12" gives ii = 31. The bar runs from xx+mi+5 to
                             ' xx+mi+38, and mi grows by 43.
                             ii = rr.ToString.Length * 13 + 5
@@ -165,7 +165,7 @@ Partial Public Class Form11
                             '入力文字に"√"があると下線の長さを伸ばす対応
                             For kt As Integer = 0 To qq.Length - 1
                                 If qq.Substring(kt, 1) = "√" Then
-                                    gc.DrawString("√", fnt, Brushes.Black, CSng(ox), CSng(yy - 12))
+                                    gc.DrawString("√", fnt, Brushes.Black, ox, yy - 12)
                                     ' After a √, the overline starts 20 px right of it, the bar
                                     ' grows by s1 = 6 px and the denominator moves right by sx = 2
                                     ' px.
@@ -175,11 +175,11 @@ Partial Public Class Form11
                                     sx = 2
                                 Else
                                     If qq.Substring(kt, 1) = "Æ" Then
-                                        gc.DrawString("+", fnt, Brushes.Black, CSng(ox), CSng(yy - 14))
-                                        gc.DrawString("-", fnt, Brushes.Black, CSng(ox), CSng(yy - 4))
+                                        gc.DrawString("+", fnt, Brushes.Black, ox, yy - 14)
+                                        gc.DrawString("-", fnt, Brushes.Black, ox, yy - 4)
                                         ox += 14
                                     Else
-                                        gc.DrawString(qq.Substring(kt, 1), fnt, Brushes.Black, CSng(ox), CSng(yy - 12))
+                                        gc.DrawString(qq.Substring(kt, 1), fnt, Brushes.Black, ox, yy - 12)
                                         ox += 14
                                     End If
                                     If s1 = 6 Then
@@ -203,9 +203,9 @@ Partial Public Class Form11
 
                             If rr = "x" Then
                                 ' A denominator of "x" uses fntcc and is lifted 5 px.
-                                gc.DrawString(rr.ToString, fntcc, Brushes.Black, CSng(xx + mi + 5 + [is] + sx), CSng(23 + yy - 12 - 5))
+                                gc.DrawString(rr.ToString, fntcc, Brushes.Black, xx + mi + 5 + [is] + sx, 23 + yy - 12 - 5)
                             Else
-                                gc.DrawString(rr.ToString, fnt, Brushes.Black, CSng(xx + mi + 5 + [is] + sx), CSng(23 + yy - 12))
+                                gc.DrawString(rr.ToString, fnt, Brushes.Black, xx + mi + 5 + [is] + sx, 23 + yy - 12)
                             End If
                             ' Example: "√3" over "2" gives ii = 31 and a bar ending at xx+mi+44,
                             ' and mi grows by 49.
@@ -217,7 +217,7 @@ Partial Public Class Form11
                     End If
                 End If
             Else  'Else '先頭側の "☆"の処理ではない時(Else部分)
-                gc.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, CSng(xx + mi), yy)  ' 1文字表示(先頭1文字のみ)
+                gc.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + mi, yy)  ' 1文字表示(先頭1文字のみ)
                 ' A character whose Length equals LenB takes 14 px and 1 unit. Any other character
                 ' takes 28 px ("°" takes 12 px) and 2 units.
                 If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then  ' LenBは半角かどうか?
@@ -240,7 +240,7 @@ Partial Public Class Form11
                     ' when ma reaches su * 2 or mi passes su * 27; with su 20 that is 40 units or
                     ' 540 px. If the next character is 。 ， , or ｡, it is drawn at the end of this
                     ' line so the next line does not start with it.
-                    gc.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, CSng(xx + mi), yy)
+                    gc.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, xx + mi, yy)
                     ' The added space makes up for the extra character taken. The head goes here
                     ' and the punctuation goes with the Remove at the end of the pass.
                     st = st & " " : st = st.Remove(0, 1)
@@ -266,7 +266,7 @@ Partial Public Class Form11
         Dim i1, ox, [is], ii, zx, sx, s1, s2, s0, s9 As Integer, qq, rr, ss As String
         For kk As Integer = 1 To st.Length   '英字?
             If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
-                g44.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, CSng(xx + mi), yy - 6)  '先頭空行数の字? ※1次関数 A
+                g44.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + mi, yy - 6)  '先頭空行数の字? ※1次関数 A
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     mi = mi + 22
                 Else
@@ -275,7 +275,7 @@ Partial Public Class Form11
                 ma += 1 '末尾空系の数
                 '以下(3)指数"~"と√の表示処理
             ElseIf Strings.Left(st, 1) = "~" Then
-                g44.DrawString("3", fntt, Brushes.Black, CSng(xx + mi + 3), yy)
+                g44.DrawString("3", fntt, Brushes.Black, xx + mi + 3, yy)
                 mi += 12
                 ma += 1
             ElseIf Strings.Left(st, 1) = "&" Then
@@ -289,8 +289,8 @@ Partial Public Class Form11
                     ii3 = ii3 + " "
                 Next
                 st = st.Remove(0, zx) + ii3
-                g44.DrawString("√", fnt, Brushes.Black, CSng(xx + mi + 3), yy)  '@の小文字フォント
-                g44.DrawString(ss, fnt, Brushes.Black, CSng(xx + mi + 3 + 19), yy)  '@の小文字フォント
+                g44.DrawString("√", fnt, Brushes.Black, xx + mi + 3, yy)  '@の小文字フォント
+                g44.DrawString(ss, fnt, Brushes.Black, xx + mi + 3 + 19, yy)  '@の小文字フォント
                 mi += ss.Length * 16 + 24
                 ma += ss.Length + 1
                 g44.DrawLine(pen1b, xx + mi - ss.Length * 16, yy + 1, xx + mi, yy + 1)
@@ -303,7 +303,7 @@ Partial Public Class Form11
                     ii3 = ii3 + " "
                 Next
                 st = st.Remove(0, zx) + ii3
-                g44.DrawString(ss, fnt, Brushes.Black, CSng(xx + mi + 3), yy)  '@の小文字フォント
+                g44.DrawString(ss, fnt, Brushes.Black, xx + mi + 3, yy)  '@の小文字フォント
                 mi += ss.Length * 16
                 ma += ss.Length
             ElseIf Strings.Left(st, 1) = "¢" Then
@@ -315,7 +315,7 @@ Partial Public Class Form11
                     ii3 = ii3 + " "
                 Next
                 st = st.Remove(0, zx) + ii3
-                g44.DrawString(ss, fnt, Brushes.Black, CSng(xx + mi + 3), yy)  '@の小文字フォント
+                g44.DrawString(ss, fnt, Brushes.Black, xx + mi + 3, yy)  '@の小文字フォント
                 mi += ss.Length * 16
                 ma += ss.Length
                 If ss.Length = 2 Then
@@ -332,7 +332,7 @@ Partial Public Class Form11
                     ii3 = ii3 + " "
                 Next
                 st = st.Remove(0, zx) + ii3
-                g44.DrawString(ss, fnti, Brushes.Black, CSng(xx + mi + 3), yy)  '@の小文字フォント
+                g44.DrawString(ss, fnti, Brushes.Black, xx + mi + 3, yy)  '@の小文字フォント
                 If ss.Length = LenB(ss) Then
                     mi += ss.Length * 14
                     ma += ss.Length
@@ -342,12 +342,12 @@ Partial Public Class Form11
                 End If
                 '等号インデックス"Æ"変換処理
             ElseIf Strings.Left(st, 1) = "Æ" Then
-                g44.DrawString("+", fnt, Brushes.Black, CSng(xx + mi + 3), yy - 2)
-                g44.DrawString("-", fnt, Brushes.Black, CSng(xx + mi + 3), yy + 8)
+                g44.DrawString("+", fnt, Brushes.Black, xx + mi + 3, yy - 2)
+                g44.DrawString("-", fnt, Brushes.Black, xx + mi + 3, yy + 8)
                 mi += 17
                 ma += 1
             ElseIf Strings.Left(st, 1) = "^" Then
-                g44.DrawString("2", fntt, Brushes.Black, CSng(xx + mi + 3), yy)
+                g44.DrawString("2", fntt, Brushes.Black, xx + mi + 3, yy)
                 mi += 12
                 ma += 1
             ElseIf Strings.Left(st, 1) = "#" Then
@@ -359,24 +359,24 @@ Partial Public Class Form11
                 rr = Strings.Left(st, zx)
                 st = st.Remove(0, zx) + "    　 " + Space(qq.Length + rr.Length)
                 If qq = "0" Then
-                    g44.DrawString("0", fnt, Brushes.Black, CSng(xx + mi), yy)
+                    g44.DrawString("0", fnt, Brushes.Black, xx + mi, yy)
                     mi += 15
                     ma += 1
                 Else
                     If rr = "1" Then
-                        g44.DrawString(qq, fnt, Brushes.Black, CSng(xx + mi), yy)
+                        g44.DrawString(qq, fnt, Brushes.Black, xx + mi, yy)
                         mi = mi + qq.Length * 15
                         ma = ma + qq.ToString.Length  'マジック？
                     Else
                         If qq.ToString.Length < rr.ToString.Length Then
                             [is] = (rr.ToString.Length - qq.ToString.Length) * 7 '文字位置の補正
                             If qq = "x" Then
-                                g44.DrawString(qq.ToString, fnt, Brushes.Black, CSng(xx + mi + 5 + [is]), CSng(yy - 12 - 5))
+                                g44.DrawString(qq.ToString, fnt, Brushes.Black, xx + mi + 5 + [is], yy - 12 - 5)
                             Else
-                                g44.DrawString(qq.ToString, fnt, Brushes.Black, CSng(xx + mi + 5 + [is]), CSng(yy - 12))
+                                g44.DrawString(qq.ToString, fnt, Brushes.Black, xx + mi + 5 + [is], yy - 12)
                             End If
 
-                            g44.DrawString(rr.ToString, fnt, Brushes.Black, CSng(xx + mi + 5), CSng(23 + yy - 12))
+                            g44.DrawString(rr.ToString, fnt, Brushes.Black, xx + mi + 5, 23 + yy - 12)
                             ii = rr.ToString.Length * 13 + 5
                             g44.DrawLine(pen1b, xx + mi + 5, 25 + yy - 12, xx + mi + ii + 7, 25 + yy - 12)
                             mi = mi + ii + 7 + 5
@@ -387,18 +387,18 @@ Partial Public Class Form11
                             '入力文字に"√"があると下線の長さを伸ばす対応
                             For kt As Integer = 0 To qq.Length - 1
                                 If qq.Substring(kt, 1) = "√" Then
-                                    g44.DrawString("√", fnt, Brushes.Black, CSng(ox), CSng(yy - 12))
+                                    g44.DrawString("√", fnt, Brushes.Black, ox, yy - 12)
                                     s2 = ox + 15 + 5
                                     ox = ox + 15 + 2
                                     s1 = 6
                                     sx = 2
                                 Else
                                     If qq.Substring(kt, 1) = "Æ" Then
-                                        g44.DrawString("+", fnt, Brushes.Black, CSng(ox), CSng(yy - 14))
-                                        g44.DrawString("-", fnt, Brushes.Black, CSng(ox), CSng(yy - 4))
+                                        g44.DrawString("+", fnt, Brushes.Black, ox, yy - 14)
+                                        g44.DrawString("-", fnt, Brushes.Black, ox, yy - 4)
                                         ox += 14
                                     Else
-                                        g44.DrawString(qq.Substring(kt, 1), fnt, Brushes.Black, CSng(ox), CSng(yy - 12))
+                                        g44.DrawString(qq.Substring(kt, 1), fnt, Brushes.Black, ox, yy - 12)
                                         ox += 14
                                     End If
                                     If s1 = 6 Then
@@ -416,9 +416,9 @@ Partial Public Class Form11
                             End If
 
                             If rr = "x" Then
-                                g44.DrawString(rr.ToString, fntcc, Brushes.Black, CSng(xx + mi + 5 + [is] + sx), CSng(23 + yy - 12 - 5))
+                                g44.DrawString(rr.ToString, fntcc, Brushes.Black, xx + mi + 5 + [is] + sx, 23 + yy - 12 - 5)
                             Else
-                                g44.DrawString(rr.ToString, fnt, Brushes.Black, CSng(xx + mi + 5 + [is] + sx), CSng(23 + yy - 12))
+                                g44.DrawString(rr.ToString, fnt, Brushes.Black, xx + mi + 5 + [is] + sx, 23 + yy - 12)
                             End If
                             ii = qq.ToString.Length * 13 + 5
                             g44.DrawLine(pen1b, xx + mi + 5, 25 + yy - 12, xx + mi + ii + 7 + s1, 25 + yy - 12)
@@ -428,7 +428,7 @@ Partial Public Class Form11
                     End If
                 End If
             Else  'Else '先頭側の "☆"の処理ではない時(Else部分)
-                g44.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, CSng(xx + mi), yy)  ' 1文字表示(先頭1文字のみ)
+                g44.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + mi, yy)  ' 1文字表示(先頭1文字のみ)
                 If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     mi = mi + 14
                     ma += 1
@@ -446,7 +446,7 @@ Partial Public Class Form11
                 'はみ出るバグ2(行頭の","などの表示)
                 If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
                     ' Closing punctuation stays on the line before, as in gyouc.
-                    g44.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, CSng(xx + mi), yy)
+                    g44.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, xx + mi, yy)
                     st = st & " " : st = st.Remove(0, 1)
                 End If
                 '-----------------------------------

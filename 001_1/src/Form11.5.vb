@@ -26,7 +26,7 @@ Partial Public Class Form11
             ' Lowercase letters use fntcc, raised 6 px. "m" and "w" advance 22 px, other letters
             ' 15 px, and each letter counts as one cell.
             If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then '英数字の場合
-                g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fntcc, Brushes.Black, CType(xx + suu1, Integer), CType(yy - 6, Integer))
+                g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fntcc, Brushes.Black, xx + suu1, yy - 6)
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     suu1 = suu1 + 22
                 Else
@@ -40,7 +40,7 @@ Partial Public Class Form11
 
                 If Microsoft.VisualBasic.Left(st, 1) = "~" Then
                     ' "~" stands for a power of 3 and "^" for a power of 2, both drawn with fntt.
-                    g3.DrawString("3", fntt, Brushes.Black, CType(xx + suu1 + 3, Integer), CType(yy, Integer))
+                    g3.DrawString("3", fntt, Brushes.Black, xx + suu1 + 3, yy)
                     suu1 = suu1 + 12
                     suu2 = suu2 + 1
                 Else
@@ -61,8 +61,8 @@ Partial Public Class Form11
                         Next
                         st = st.Remove(0, syoS) + syoSs
                         'ルート、ルート中の数値の表示
-                        g3.DrawString("√", fnt, Brushes.Black, CType(xx + suu1 + 3, Integer), CType(yy, Integer))
-                        g3.DrawString(syo, fnt, Brushes.Black, CType(xx + suu1 + 3 + 19, Integer), CType(yy, Integer))
+                        g3.DrawString("√", fnt, Brushes.Black, xx + suu1 + 3, yy)
+                        g3.DrawString(syo, fnt, Brushes.Black, xx + suu1 + 3 + 19, yy)
                         ' The root advance covers the sign (24 px) plus 16 px per character. For
                         ' "&12&" this is 56 px, and the overbar spans the last 32 px.
                         suu1 = suu1 + syo.Length * 16 + 24
@@ -79,7 +79,7 @@ Partial Public Class Form11
                                 syoSs &= " "
                             Next
                             st = st.Remove(0, syoS) + syoSs
-                            g3.DrawString(syo, fnt, Brushes.Black, CType(xx + suu1 + 3, Integer), CType(yy, Integer))
+                            g3.DrawString(syo, fnt, Brushes.Black, xx + suu1 + 3, yy)
                             suu1 = suu1 + syo.Length * 16
                             suu2 = suu2 + syo.Length
                         Else
@@ -93,7 +93,7 @@ Partial Public Class Form11
                                     syoSs &= " "
                                 Next
                                 st = st.Remove(0, syoS) + syoSs
-                                g3.DrawString(syo, fnt, Brushes.Black, CType(xx + suu1 + 3, Integer), CType(yy, Integer))
+                                g3.DrawString(syo, fnt, Brushes.Black, xx + suu1 + 3, yy)
                                 suu1 = suu1 + syo.Length * 16
                                 suu2 = suu2 + syo.Length
                                 ' The arc spans 185° to 355° of a 24×10 ellipse, which draws a
@@ -106,15 +106,15 @@ Partial Public Class Form11
 
                                     ' The plus-minus sign is a "+" stacked 10 px above a "-" and
                                     ' takes one cell.
-                                    g3.DrawString("+", fnt, Brushes.Black, CType(xx + suu1 + 3, Integer), CType(yy - 2, Integer))
-                                    g3.DrawString("-", fnt, Brushes.Black, CType(xx + suu1 + 3, Integer), CType(yy + 8, Integer))
+                                    g3.DrawString("+", fnt, Brushes.Black, xx + suu1 + 3, yy - 2)
+                                    g3.DrawString("-", fnt, Brushes.Black, xx + suu1 + 3, yy + 8)
                                     suu1 = suu1 + 17
                                     suu2 = suu2 + 1
                                 Else
 
 
                                     If Microsoft.VisualBasic.Left(st, 1) = "^" Then
-                                        g3.DrawString("2", fntt, Brushes.Black, CType(xx + suu1 + 3, Integer), CType(yy, Integer))
+                                        g3.DrawString("2", fntt, Brushes.Black, xx + suu1 + 3, yy)
                                         suu1 = suu1 + 12
                                         suu2 = suu2 + 1
                                     Else  '分数の表記
@@ -137,12 +137,12 @@ Partial Public Class Form11
                                             ' just n, so neither draws a fraction bar.
                                             If syo = "0" Then
 
-                                                g3.DrawString("0", fnt, Brushes.Black, CType(xx + suu1, Integer), CType(yy, Integer))
+                                                g3.DrawString("0", fnt, Brushes.Black, xx + suu1, yy)
                                                 suu1 = suu1 + 15
                                                 suu2 = suu2 + 1
                                             Else
                                                 If bun = "1" Then
-                                                    g3.DrawString(syo, fnt, Brushes.Black, CType(xx + suu1, Integer), CType(yy, Integer))
+                                                    g3.DrawString(syo, fnt, Brushes.Black, xx + suu1, yy)
                                                     suu1 = suu1 + syo.Length * 15
                                                     suu2 = suu2 + syo.ToString.Length
                                                 Else
@@ -154,9 +154,9 @@ Partial Public Class Form11
                                                         ' a 14 px shift.
                                                         masu3 = (bun.ToString.Length - syo.ToString.Length) * 7
                                                         If syo = "x" Then
-                                                            g3.DrawString(syo.ToString, fntcc, Brushes.Black, CType(xx + suu1 + masu3 + 5, Integer), CType(yy - 12 - 5, Integer))
+                                                            g3.DrawString(syo.ToString, fntcc, Brushes.Black, xx + suu1 + masu3 + 5, yy - 12 - 5)
                                                         Else
-                                                            g3.DrawString(syo.ToString, fnt, Brushes.Black, CType(xx + suu1 + masu3 + 5, Integer), CType(yy - 12, Integer))
+                                                            g3.DrawString(syo.ToString, fnt, Brushes.Black, xx + suu1 + masu3 + 5, yy - 12)
                                                         End If
                                                         For kk = 0 To bun.Length - 1
 
@@ -164,9 +164,9 @@ Partial Public Class Form11
                                                                 ' Lowercase letters use fntcc and sit 5 px higher
                                                                 ' than digits, matching the letter offset in the
                                                                 ' main text.
-                                                                g3.DrawString(bun.Substring(kk, 1), fntcc, Brushes.Black, CType(xx + suu1 + 5 + 15 * kk, Integer), CType(23 + yy - 12 - 5, Integer))  '分母
+                                                                g3.DrawString(bun.Substring(kk, 1), fntcc, Brushes.Black, xx + suu1 + 5 + 15 * kk, 23 + yy - 12 - 5)  '分母
                                                             Else
-                                                                g3.DrawString(bun.Substring(kk, 1), fnt, Brushes.Black, CType(xx + suu1 + 5 + 15 * kk, Integer), CType(23 + yy - 12, Integer))  '分母
+                                                                g3.DrawString(bun.Substring(kk, 1), fnt, Brushes.Black, xx + suu1 + 5 + 15 * kk, 23 + yy - 12)  '分母
                                                             End If
 
                                                         Next
@@ -174,27 +174,27 @@ Partial Public Class Form11
 
                                                         If rnd.Next(0, 2) > 5 Then
                                                             If bun = "x" Then
-                                                                g3.DrawString(bun.ToString, fntcc, Brushes.Black, CType(xx + suu1 + 5, Integer), CType(23 + yy - 12 - 5, Integer))  '分母
+                                                                g3.DrawString(bun.ToString, fntcc, Brushes.Black, xx + suu1 + 5, 23 + yy - 12 - 5)  '分母
                                                             Else
                                                                 If bun = "2x" Then
-                                                                    g3.DrawString("2", fnt, Brushes.Black, CType(xx + suu1 + 5, Integer), CType(23 + yy - 12, Integer))
-                                                                    g3.DrawString("x", fntcc, Brushes.Black, CType(xx + suu1 + 5 + 15, Integer), CType(23 + yy - 12 - 5, Integer))  '分母
+                                                                    g3.DrawString("2", fnt, Brushes.Black, xx + suu1 + 5, 23 + yy - 12)
+                                                                    g3.DrawString("x", fntcc, Brushes.Black, xx + suu1 + 5 + 15, 23 + yy - 12 - 5)  '分母
 
                                                                 Else
                                                                     If bun = "3x" Then
-                                                                        g3.DrawString("3", fnt, Brushes.Black, CType(xx + suu1 + 5, Integer), CType(23 + yy - 12, Integer))
-                                                                        g3.DrawString("x", fntcc, Brushes.Black, CType(xx + suu1 + 5 + 15, Integer), CType(23 + yy - 12 - 5, Integer))  '分母
+                                                                        g3.DrawString("3", fnt, Brushes.Black, xx + suu1 + 5, 23 + yy - 12)
+                                                                        g3.DrawString("x", fntcc, Brushes.Black, xx + suu1 + 5 + 15, 23 + yy - 12 - 5)  '分母
                                                                     Else
                                                                         If bun = "x+3" Then
-                                                                            g3.DrawString("x", fntcc, Brushes.Black, CType(xx + suu1 + 5, Integer), CType(23 + yy - 12 - 5, Integer))
-                                                                            g3.DrawString("+3", fnt, Brushes.Black, CType(xx + suu1 + 5 + 15, Integer), CType(23 + yy - 12, Integer))  '分母
+                                                                            g3.DrawString("x", fntcc, Brushes.Black, xx + suu1 + 5, 23 + yy - 12 - 5)
+                                                                            g3.DrawString("+3", fnt, Brushes.Black, xx + suu1 + 5 + 15, 23 + yy - 12)  '分母
                                                                         Else
                                                                             If bun = "x+4" Then
-                                                                                g3.DrawString("x", fntcc, Brushes.Black, CType(xx + suu1 + 5, Integer), CType(23 + yy - 12 - 5, Integer))
-                                                                                g3.DrawString("+4", fnt, Brushes.Black, CType(xx + suu1 + 5 + 15, Integer), CType(23 + yy - 12, Integer))  '分母
+                                                                                g3.DrawString("x", fntcc, Brushes.Black, xx + suu1 + 5, 23 + yy - 12 - 5)
+                                                                                g3.DrawString("+4", fnt, Brushes.Black, xx + suu1 + 5 + 15, 23 + yy - 12)  '分母
 
                                                                             Else
-                                                                                g3.DrawString(bun.ToString, fnt, Brushes.Black, CType(xx + suu1 + 5, Integer), CType(23 + yy - 12, Integer))  '分母
+                                                                                g3.DrawString(bun.ToString, fnt, Brushes.Black, xx + suu1 + 5, 23 + yy - 12)  '分母
                                                                             End If
                                                                         End If
                                                                     End If
@@ -205,7 +205,7 @@ Partial Public Class Form11
                                                         ' px. A 2-character denominator gives a 31 px value,
                                                         ' and the advance is that value plus 12, so 43 px.
                                                         masu3 = bun.ToString.Length * 13 + 5
-                                                        g3.DrawLine(pen1b, CType(xx + suu1 + 5, Integer), 25 + yy - 12, CType(xx + suu1 + masu3 + 7, Integer), 25 + yy - 12)
+                                                        g3.DrawLine(pen1b, xx + suu1 + 5, 25 + yy - 12, xx + suu1 + masu3 + 7, 25 + yy - 12)
                                                         suu1 = suu1 + masu3 + 7 + 5
                                                         suu2 = suu2 + bun.ToString.Length + 1
                                                     Else   '分子の数が多い場合
@@ -223,7 +223,7 @@ Partial Public Class Form11
 
                                                             'ルートが特殊な形の時に修正
                                                             If syo.Substring(kk, 1) = "√" Then
-                                                                g3.DrawString("√", fnt, Brushes.Black, CType(syoS, Integer), CType(yy - 12, Integer))
+                                                                g3.DrawString("√", fnt, Brushes.Black, syoS, yy - 12)
                                                                 ' The overbar starts 20 px right of the root sign.
                                                                 ' rut widens the fraction bar and the advance by 6
                                                                 ' px. rutH shifts the denominator 2 px so it stays
@@ -234,12 +234,12 @@ Partial Public Class Form11
                                                                 rutH = 2
                                                             Else
                                                                 If syo.Substring(kk, 1) = "Æ" Then
-                                                                    g3.DrawString("+", fnt, Brushes.Black, CType(syoS, Integer), CType(yy - 14, Integer))
-                                                                    g3.DrawString("-", fnt, Brushes.Black, CType(syoS, Integer), CType(yy - 4, Integer))
+                                                                    g3.DrawString("+", fnt, Brushes.Black, syoS, yy - 14)
+                                                                    g3.DrawString("-", fnt, Brushes.Black, syoS, yy - 4)
 
                                                                     syoS = syoS + 14
                                                                 Else
-                                                                    g3.DrawString(syo.Substring(kk, 1), fnt, Brushes.Black, CType(syoS, Integer), CType(yy - 12, Integer))
+                                                                    g3.DrawString(syo.Substring(kk, 1), fnt, Brushes.Black, syoS, yy - 12)
                                                                     syoS = syoS + 14
                                                                 End If
                                                             End If
@@ -267,35 +267,35 @@ Partial Public Class Form11
                                                         For kk = 0 To bun.Length - 1
 
                                                             If bun.Substring(kk, 1) >= "a" And bun.Substring(kk, 1) <= "z" Then
-                                                                g3.DrawString(bun.Substring(kk, 1), fntcc, Brushes.Black, CType(xx + suu1 + 5 + masu3 + rutH + 15 * kk, Integer), CType(23 + yy - 12 - 5, Integer))  '分母
+                                                                g3.DrawString(bun.Substring(kk, 1), fntcc, Brushes.Black, xx + suu1 + 5 + masu3 + rutH + 15 * kk, 23 + yy - 12 - 5)  '分母
                                                             Else
-                                                                g3.DrawString(bun.Substring(kk, 1), fnt, Brushes.Black, CType(xx + suu1 + 5 + masu3 + rutH + 15 * kk, Integer), CType(23 + yy - 12, Integer))  '分母
+                                                                g3.DrawString(bun.Substring(kk, 1), fnt, Brushes.Black, xx + suu1 + 5 + masu3 + rutH + 15 * kk, 23 + yy - 12)  '分母
                                                             End If
                                                         Next
 
                                                         If rnd.Next(0, 2) > 5 Then
                                                             If bun = "x" Then
-                                                                g3.DrawString(bun.ToString, fntcc, Brushes.Black, CType(xx + suu1 + 5 + masu3 + rutH, Integer), CType(23 + yy - 12 - 5, Integer))  '分母
+                                                                g3.DrawString(bun.ToString, fntcc, Brushes.Black, xx + suu1 + 5 + masu3 + rutH, 23 + yy - 12 - 5)  '分母
                                                             Else
                                                                 If bun = "2x" Then
-                                                                    g3.DrawString("2", fnt, Brushes.Black, CType(xx + suu1 + 5 + masu3 + rutH, Integer), CType(23 + yy - 12, Integer))
-                                                                    g3.DrawString("x", fntcc, Brushes.Black, CType(xx + suu1 + 5 + masu3 + rutH + 15, Integer), CType(23 + yy - 12 - 5, Integer))  '分母
+                                                                    g3.DrawString("2", fnt, Brushes.Black, xx + suu1 + 5 + masu3 + rutH, 23 + yy - 12)
+                                                                    g3.DrawString("x", fntcc, Brushes.Black, xx + suu1 + 5 + masu3 + rutH + 15, 23 + yy - 12 - 5)  '分母
                                                                 Else
                                                                     If bun = "3x" Then
-                                                                        g3.DrawString("3", fnt, Brushes.Black, CType(xx + suu1 + 5 + masu3 + rutH, Integer), CType(23 + yy - 12, Integer))
-                                                                        g3.DrawString("x", fntcc, Brushes.Black, CType(xx + suu1 + 5 + masu3 + rutH + 15, Integer), CType(23 + yy - 12 - 5, Integer))  '分母
+                                                                        g3.DrawString("3", fnt, Brushes.Black, xx + suu1 + 5 + masu3 + rutH, 23 + yy - 12)
+                                                                        g3.DrawString("x", fntcc, Brushes.Black, xx + suu1 + 5 + masu3 + rutH + 15, 23 + yy - 12 - 5)  '分母
                                                                     Else
                                                                         If bun = "x+3" Then
-                                                                            g3.DrawString("x", fntcc, Brushes.Black, CType(xx + suu1 + 5 + masu3 + rutH, Integer), CType(23 + yy - 12 - 5, Integer))
-                                                                            g3.DrawString("+3", fnt, Brushes.Black, CType(xx + suu1 + 5 + masu3 + rutH + 15, Integer), CType(23 + yy - 12, Integer))  '分母
+                                                                            g3.DrawString("x", fntcc, Brushes.Black, xx + suu1 + 5 + masu3 + rutH, 23 + yy - 12 - 5)
+                                                                            g3.DrawString("+3", fnt, Brushes.Black, xx + suu1 + 5 + masu3 + rutH + 15, 23 + yy - 12)  '分母
 
                                                                         Else
                                                                             If bun = "x+4" Then
 
-                                                                                g3.DrawString("x", fntcc, Brushes.Black, CType(xx + suu1 + 5 + masu3 + rutH, Integer), CType(23 + yy - 12 - 5, Integer))
-                                                                                g3.DrawString("+4", fnt, Brushes.Black, CType(xx + suu1 + 5 + masu3 + rutH + 15, Integer), CType(23 + yy - 12, Integer))  '分母
+                                                                                g3.DrawString("x", fntcc, Brushes.Black, xx + suu1 + 5 + masu3 + rutH, 23 + yy - 12 - 5)
+                                                                                g3.DrawString("+4", fnt, Brushes.Black, xx + suu1 + 5 + masu3 + rutH + 15, 23 + yy - 12)  '分母
                                                                             Else
-                                                                                g3.DrawString(bun.ToString, fnt, Brushes.Black, CType(xx + suu1 + 5 + masu3 + rutH, Integer), CType(23 + yy - 12, Integer))  '分母
+                                                                                g3.DrawString(bun.ToString, fnt, Brushes.Black, xx + suu1 + 5 + masu3 + rutH, 23 + yy - 12)  '分母
                                                                             End If
                                                                         End If
                                                                     End If
@@ -307,7 +307,7 @@ Partial Public Class Form11
                                                         ' The bar width follows the numerator length, plus 6
                                                         ' px more when a root is present.
                                                         masu3 = syo.ToString.Length * 13 + 5
-                                                        g3.DrawLine(pen1b, CType(xx + suu1 + 5, Integer), 25 + yy - 12, xx + suu1 + masu3 + 7 + rut, 25 + yy - 12)
+                                                        g3.DrawLine(pen1b, xx + suu1 + 5, 25 + yy - 12, xx + suu1 + masu3 + 7 + rut, 25 + yy - 12)
                                                         suu1 = suu1 + masu3 + 7 + 5 + rut
                                                         suu2 = suu2 + syo.ToString.Length + 1
                                                     End If
@@ -316,7 +316,7 @@ Partial Public Class Form11
 
                                             End If
                                         Else
-                                            g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fnt, Brushes.Black, CType(xx + suu1, Integer), CType(yy, Integer))
+                                            g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fnt, Brushes.Black, xx + suu1, yy)
 
 
                                             ' A character whose LenB equals its length takes one

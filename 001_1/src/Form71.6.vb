@@ -102,7 +102,7 @@ Partial Class Form71
                         Else
                             dx2 = dx2 - 20
                         End If
-                        g.DrawString(sa1, fntcc, Brushes.Black, dx2 - x2, CSng(dy2 - 18))
+                        g.DrawString(sa1, fntcc, Brushes.Black, dx2 - x2, dy2 - 18)
                         g.DrawString(sa, fnt1, Brushes.Black, dx2 - x2 + sa1.Length * 15 + 2, dy2 - 12)
                     Else
                         '根号がある時
@@ -150,11 +150,11 @@ Partial Class Form71
                     End If
                     If "a" <= sa1 And sa1 < "{" Then
                         '特殊フォント
-                        g.DrawString(sa1, fntcc, Brushes.Black, dx2 - x2, CSng(dy2 - 18))
-                        g.DrawString(sa, fnt1, Brushes.Black, dx2 - x2 + sa1.Length * 15 + 2, CSng(dy2 - 12))
+                        g.DrawString(sa1, fntcc, Brushes.Black, dx2 - x2, dy2 - 18)
+                        g.DrawString(sa, fnt1, Brushes.Black, dx2 - x2 + sa1.Length * 15 + 2, dy2 - 12)
                     Else
-                        g.DrawString(sa1, fnt1, Brushes.Black, dx2 - x2, CSng(dy2 - 12))
-                        g.DrawString(sa, fnt1, Brushes.Black, dx2 - x2 + sa1.Length * 15, CSng(dy2 - 12))
+                        g.DrawString(sa1, fnt1, Brushes.Black, dx2 - x2, dy2 - 12)
+                        g.DrawString(sa, fnt1, Brushes.Black, dx2 - x2 + sa1.Length * 15, dy2 - 12)
                     End If
                 End If
                 Senatai = CInt(r / bai)
@@ -263,7 +263,7 @@ Partial Class Form71
                         Else
                             dx2 = dx2 - 20 + 10
                         End If
-                        g.DrawString(sa1, fntcc, Brushes.Black, dx2 - x2, CSng(dy2 - 18))
+                        g.DrawString(sa1, fntcc, Brushes.Black, dx2 - x2, dy2 - 18)
                         g.DrawString(sa, fnt1, Brushes.Black, dx2 - x2 + sa1.Length * 15 + 2, dy2 - 12)
                     Else
                         '根号がある時
@@ -305,10 +305,10 @@ Partial Class Form71
                 If write = True Then
                     If "a" <= sa1 And sa1 < "{" Then
                         '特殊フォント
-                        g.DrawString(sa1, fntcc, Brushes.Black, dx2 - x2, CSng(dy2 - 18))
+                        g.DrawString(sa1, fntcc, Brushes.Black, dx2 - x2, dy2 - 18)
                         g.DrawString(sa, fnt1, Brushes.Black, dx2 - x2 + sa1.Length * 15 + 2, dy2 - 12)
                     Else
-                        g.DrawString(sa1, fnt1, Brushes.Black, dx2 - x2, CSng(dy2 - 12))
+                        g.DrawString(sa1, fnt1, Brushes.Black, dx2 - x2, dy2 - 12)
                         g.DrawString(sa, fnt1, Brushes.Black, dx2 - x2 + sa1.Length * 15, dy2 - 12)
                     End If
                 End If

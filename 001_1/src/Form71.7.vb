@@ -105,17 +105,17 @@ Partial Public Class Form71
                         Else
                             x11 = x11 - 20
                         End If
-                        pg.DrawString(age, fntcc, Brushes.Black, CSng(x11 - sa), CSng(x12 - 18))
-                        pg.DrawString(agec, fnt1, Brushes.Black, CSng(x11 - sa + age.Length * 15 + 2), CSng(x12 - 12))
+                        pg.DrawString(age, fntcc, Brushes.Black, x11 - sa, x12 - 18)
+                        pg.DrawString(agec, fnt1, Brushes.Black, x11 - sa + age.Length * 15 + 2, x12 - 12)
                     Else
                         age = sh
                         x13 = x11 - sa : x14 = 0 : x15 = 0
                         For ix = 1 To age.Length
                             If VB.Left(age, 1) = "√" Then
-                                pg.DrawString("√", fnt1, Brushes.Black, CSng(x13), CSng(x12 - 12))
+                                pg.DrawString("√", fnt1, Brushes.Black, x13, x12 - 12)
                                 x13 = x13 + 14 + 5 : x14 = x13
                             Else
-                                pg.DrawString(VB.Left(age, 1), fnt1, Brushes.Black, CSng(x13), CSng(x12 - 12))
+                                pg.DrawString(VB.Left(age, 1), fnt1, Brushes.Black, x13, x12 - 12)
                                 x13 = x13 + 14
                             End If
                             age = age.Substring(1)
@@ -126,7 +126,7 @@ Partial Public Class Form71
                         If x14 <> 0 Then
                             pg.DrawLine(pen2b, x14, x12 - 12 + 2, x15, x12 - 12 + 1)
                         End If
-                        pg.DrawString(agec, fnt1, Brushes.Black, CSng(x13 + 5), CSng(x12 - 12))
+                        pg.DrawString(agec, fnt1, Brushes.Black, x13 + 5, x12 - 12)
                     End If
                 End If
 
@@ -144,11 +144,11 @@ Partial Public Class Form71
                         x11 = x11 - 20
                     End If
                     If age >= "a" And age < "{" Then
-                        pg.DrawString(age, fntcc, Brushes.Black, CSng(x11 - sa), CSng(x12 - 18))
-                        pg.DrawString(agec, fnt1, Brushes.Black, CSng(x11 - sa + age.Length * 15 + 2), CSng(x12 - 12))
+                        pg.DrawString(age, fntcc, Brushes.Black, x11 - sa, x12 - 18)
+                        pg.DrawString(agec, fnt1, Brushes.Black, x11 - sa + age.Length * 15 + 2, x12 - 12)
                     Else
-                        pg.DrawString(age, fnt1, Brushes.Black, CSng(x11 - sa), CSng(x12 - 12))
-                        pg.DrawString(agec, fnt1, Brushes.Black, CSng(x11 - sa + age.Length * 15), CSng(x12 - 12))
+                        pg.DrawString(age, fnt1, Brushes.Black, x11 - sa, x12 - 12)
+                        pg.DrawString(agec, fnt1, Brushes.Black, x11 - sa + age.Length * 15, x12 - 12)
                     End If
                 End If
                 ' CInt rounds halves to even, like Math.Round, so the return equals the printed
@@ -183,10 +183,10 @@ Partial Public Class Form71
                         ' A numerator of "0" prints just "0", and a denominator of "1" prints just
                         ' the numerator, both without a bar.
                         If m_b1 = "0" Then
-                            pg.DrawString("0", fnt1, Brushes.Black, CSng(bunx + bunw), CSng(buny))
+                            pg.DrawString("0", fnt1, Brushes.Black, bunx + bunw, buny)
                             bunw = bunw + 15 : bunn = bunn + 1
                         ElseIf m_b2 = "1" Then
-                            pg.DrawString(m_b1, fnt1, Brushes.Black, CSng(bunx + bunw), CSng(buny))
+                            pg.DrawString(m_b1, fnt1, Brushes.Black, bunx + bunw, buny)
                             bunw = bunw + m_b1.Length * 15
                             bunn = bunn + m_b1.ToString.Length
                         Else
@@ -194,8 +194,8 @@ Partial Public Class Form71
                             ' digit to centre it over the denominator, e.g. "1/12" indents 7.
                             If m_b1.ToString.Length < m_b2.ToString.Length Then
                                 m_b1_n = (m_b2.ToString.Length - m_b1.ToString.Length) * 7
-                                pg.DrawString(m_b1.ToString, fnt1, Brushes.Black, CSng(bunx + bunw + 5 + m_b1_n), CSng(buny - 13))
-                                pg.DrawString(m_b2.ToString, fnt1, Brushes.Black, CSng(bunx + bunw + 5), CSng(23 + buny - 12))
+                                pg.DrawString(m_b1.ToString, fnt1, Brushes.Black, bunx + bunw + 5 + m_b1_n, buny - 13)
+                                pg.DrawString(m_b2.ToString, fnt1, Brushes.Black, bunx + bunw + 5, 23 + buny - 12)
                                 m_b2_n = m_b2.ToString.Length * 13 + 5
                                 pg.DrawLine(pen2b, bunx + bunw + 5, 25 + buny - 12, bunx + bunw + m_b2_n + 7, 25 + buny - 12)
                                 bunn = bunn + m_b2.ToString.Length + 1
@@ -204,11 +204,11 @@ Partial Public Class Form71
                                 kurai = bunx + bunw + 5 : hon = 0 : hanbun1 = 0 : hanbun2 = 0 : hanbun3 = 0
                                 For ra1 = 0 To m_b1.Length - 1
                                     If m_b1.Substring(ra1, 1) = "√" Then
-                                        pg.DrawString("√", fnt1, Brushes.Black, CSng(kurai), CSng(buny - 12))
+                                        pg.DrawString("√", fnt1, Brushes.Black, kurai, buny - 12)
                                         hanbun2 = kurai + 15 + 5
                                         kurai = kurai + 15 + 2 : hon = 6 : hanbun3 = 2
                                     Else
-                                        pg.DrawString(m_b1.Substring(ra1, 1), fnt1, Brushes.Black, CSng(kurai), CSng(buny - 13))
+                                        pg.DrawString(m_b1.Substring(ra1, 1), fnt1, Brushes.Black, kurai, buny - 13)
                                         kurai = kurai + 14
                                     End If
                                 Next
@@ -219,7 +219,7 @@ Partial Public Class Form71
                                     hanbun1 = kurai + 5
                                     pg.DrawLine(pen2b, hanbun2, buny - 10, hanbun1, buny - 10)
                                 End If
-                                pg.DrawString(m_b2.ToString, fnt1, Brushes.Black, CSng(bunx + bunw + 5 + m_b1_n + hanbun3), CSng(23 + buny - 12))
+                                pg.DrawString(m_b2.ToString, fnt1, Brushes.Black, bunx + bunw + 5 + m_b1_n + hanbun3, 23 + buny - 12)
                                 ' Here the bar width follows the numerator, at 13 px per character
                                 ' plus 5.
                                 m_b2_n = m_b1.ToString.Length * 13 + 5
@@ -227,7 +227,7 @@ Partial Public Class Form71
                             End If
                         End If
                         If sen = True Then
-                            pg.DrawString(agec, fnt1, Brushes.Black, CSng(bunx + bunw + m_b2_n + 7 + hon + 5), CSng(x12 - 12))
+                            pg.DrawString(agec, fnt1, Brushes.Black, bunx + bunw + m_b2_n + 7 + hon + 5, x12 - 12)
                         End If
                     Else
                         ' Letter labels move 10 px here instead of 20, which cancels the 10 px
@@ -238,17 +238,17 @@ Partial Public Class Form71
                             Else
                                 x11 = x11 - 20 + 10
                             End If
-                            pg.DrawString(age, fntcc, Brushes.Black, CSng(x11 - sa), CSng(x12 - 18))
-                            pg.DrawString(agec, fnt1, Brushes.Black, CSng(x11 - sa + age.Length * 15 + 2), CSng(x12 - 12))
+                            pg.DrawString(age, fntcc, Brushes.Black, x11 - sa, x12 - 18)
+                            pg.DrawString(agec, fnt1, Brushes.Black, x11 - sa + age.Length * 15 + 2, x12 - 12)
                         Else
                             age = sh
                             x13 = x11 - sa : x14 = 0 : x15 = 0
                             For ix = 1 To age.Length
                                 If VB.Left(age, 1) = "√" Then
-                                    pg.DrawString("√", fnt1, Brushes.Black, CSng(x13), CSng(x12 - 12))
+                                    pg.DrawString("√", fnt1, Brushes.Black, x13, x12 - 12)
                                     x13 = x13 + 14 + 5 : x14 = x13
                                 Else
-                                    pg.DrawString(VB.Left(age, 1), fnt1, Brushes.Black, CSng(x13), CSng(x12 - 12))
+                                    pg.DrawString(VB.Left(age, 1), fnt1, Brushes.Black, x13, x12 - 12)
                                     x13 = x13 + 14
                                 End If
                                 age = age.Substring(1)
@@ -258,7 +258,7 @@ Partial Public Class Form71
                                 pg.DrawLine(pen2b, x14, x12 - 12 + 2, x15, x12 - 12 + 1)
                             End If
                             If sen = True Then
-                                pg.DrawString(agec, fnt1, Brushes.Black, CSng(x13 + 5), CSng(x12 - 12))
+                                pg.DrawString(agec, fnt1, Brushes.Black, x13 + 5, x12 - 12)
                             End If
                         End If
                     End If
@@ -276,11 +276,11 @@ Partial Public Class Form71
                 sa = CInt(heno.Length / 2 * 15)
                 If write = True Then
                     If age >= "a" And age < "{" Then
-                        pg.DrawString(age, fntcc, Brushes.Black, CSng(x11 - sa), CSng(x12 - 18))
-                        pg.DrawString(agec, fnt1, Brushes.Black, CSng(x11 - sa + age.Length * 15 + 2), CSng(x12 - 12))
+                        pg.DrawString(age, fntcc, Brushes.Black, x11 - sa, x12 - 18)
+                        pg.DrawString(agec, fnt1, Brushes.Black, x11 - sa + age.Length * 15 + 2, x12 - 12)
                     Else
-                        pg.DrawString(age, fnt1, Brushes.Black, CSng(x11 - sa), CSng(x12 - 12))
-                        pg.DrawString(agec, fnt1, Brushes.Black, CSng(x11 - sa + age.Length * 15), CSng(x12 - 12))
+                        pg.DrawString(age, fnt1, Brushes.Black, x11 - sa, x12 - 12)
+                        pg.DrawString(agec, fnt1, Brushes.Black, x11 - sa + age.Length * 15, x12 - 12)
                     End If
                 End If
                 GSenatai = CInt(ch1 / bai)

@@ -337,14 +337,14 @@ Partial Public Class Form71
                                 ' missing character, half the 14 px advance, to center it: "1"
                                 ' over "12" gives z5 = 7.
                                 If bun.ToString.Length < bun1.ToString.Length Then
-                                    z5 = (CType(bun1.ToString.Length, Integer) - bun.ToString.Length) * 7
+                                    z5 = (bun1.ToString.Length - bun.ToString.Length) * 7
                                     g.DrawString(bun.ToString, fnt1, System.Drawing.Brushes.Black, atai1 + z7 + 5 + z5, atai2 - 13)
                                     g.DrawString(bun1.ToString, fnt1, System.Drawing.Brushes.Black, atai1 + z7 + 5, 23 + atai2 - 12)
-                                    z6 = CType(bun1.ToString.Length, Integer) * 13 + 5
+                                    z6 = bun1.ToString.Length * 13 + 5
                                     g.DrawLine(pen2b, atai1 + z7 + 5, 25 + atai2 - 12, atai1 + z7 + z6 + 7, 25 + atai2 - 12)
-                                    z8 = z8 + CType(bun1.ToString.Length, Integer) + 1
+                                    z8 = z8 + bun1.ToString.Length + 1
                                 Else
-                                    z5 = (CType(bun.ToString.Length, Integer) - bun1.ToString.Length) * 7
+                                    z5 = (bun.ToString.Length - bun1.ToString.Length) * 7
                                     z9 = atai1 + z7 + 5
                                     z10 = 0
                                     lyo1 = 0
@@ -375,7 +375,7 @@ Partial Public Class Form71
 
                                     g.DrawString(bun1.ToString, fnt1, System.Drawing.Brushes.Black, atai1 + z7 + 5 + z5 + lyo2, 23 + atai2 - 12)
 
-                                    z6 = CType(bun.ToString.Length, Integer) * 13 + 5
+                                    z6 = bun.ToString.Length * 13 + 5
 
                                     g.DrawLine(pen2b, atai1 + z7 + 5, 25 + atai2 - 12, atai1 + z7 + z6 + 7 + z10, 25 + atai2 - 12)
                                 End If

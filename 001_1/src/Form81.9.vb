@@ -174,7 +174,7 @@ Partial Public Class Form81
                         ' Moving left by half the text length times 15 roughly centres it at about
                         ' 15 pixels per character; "/" is floating division, so "45" moves 15
                         ' pixels and "5" moves 7.5.
-                        g.DrawString(st2 & "°", fnt1, Brushes.Black, CSng(xx - st2.Length / 2 * 15), CSng(yy - 15))
+                        g.DrawString(st2 & "°", fnt1, Brushes.Black, CSng(xx - st2.Length / 2 * 15), yy - 15)
 
 
                         Select Case sen
@@ -200,7 +200,7 @@ Partial Public Class Form81
                     xx = x2 + hiti * Math.Cos((hr + hr2) / 2.0 / 180 * Math.PI)
                     yy = y2 + hiti * Math.Sin((hr + hr2) / 2.0 / 180 * Math.PI)
                     ' st2 still holds st here, written without a degree sign and raised 20 pixels.
-                    g.DrawString(st2, fntcc, Brushes.Black, CSng(xx - st2.Length / 2 * 15 - 5), CSng(yy - 20))
+                    g.DrawString(st2, fntcc, Brushes.Black, CSng(xx - st2.Length / 2 * 15 - 5), yy - 20)
 
                     Select Case sen
                         Case 0
@@ -246,7 +246,7 @@ Partial Public Class Form81
                         Dim yy As Integer
                         xx = x2 + hiti * Math.Cos((hr + hr2) / 2.0 / 180 * Math.PI)
                         yy = y2 + hiti * Math.Sin((hr + hr2) / 2.0 / 180 * Math.PI)
-                        g.DrawString(st2 & "°", fnt1, Brushes.Black, CSng(xx - st2.Length / 2 * 15), CSng(yy - 15))
+                        g.DrawString(st2 & "°", fnt1, Brushes.Black, CSng(xx - st2.Length / 2 * 15), yy - 15)
 
                         Select Case sen
                             Case 0
@@ -272,7 +272,7 @@ Partial Public Class Form81
                     yy = y2 + hiti * Math.Sin((hr + hr2) / 2.0 / 180 * Math.PI)
                     ' DrawString places the text's top left at the given point, so with no upward
                     ' shift this label hangs below the bisector point.
-                    g.DrawString(st2, fntc, Brushes.Black, CSng(xx - st2.Length / 2 * 15 - 10), CSng(yy))
+                    g.DrawString(st2, fntc, Brushes.Black, CSng(xx - st2.Length / 2 * 15 - 10), yy)
 
                     Select Case sen
                         Case 0
@@ -440,7 +440,7 @@ Partial Public Class Form81
                         Dim yy As Integer
                         xx = x2 + hiti * Math.Cos((hr + hr2) / 2.0 / 180 * Math.PI)
                         yy = y2 + hiti * Math.Sin((hr + hr2) / 2.0 / 180 * Math.PI)
-                        pg.DrawString(st2 & "°", fnt1, Brushes.Black, CSng(xx - st2.Length / 2 * 15), CSng(yy - 15))
+                        pg.DrawString(st2 & "°", fnt1, Brushes.Black, CSng(xx - st2.Length / 2 * 15), yy - 15)
 
 
                         Select Case sen
@@ -466,7 +466,7 @@ Partial Public Class Form81
                     Dim yy As Integer
                     xx = x2 + hiti * Math.Cos((hr + hr2) / 2.0 / 180 * Math.PI)
                     yy = y2 + hiti * Math.Sin((hr + hr2) / 2.0 / 180 * Math.PI)
-                    pg.DrawString(st2, fntcc, Brushes.Black, CSng(xx - st2.Length / 2 * 15 - 5), CSng(yy - 20))
+                    pg.DrawString(st2, fntcc, Brushes.Black, CSng(xx - st2.Length / 2 * 15 - 5), yy - 20)
 
                     Select Case sen
                         Case 0
@@ -509,7 +509,7 @@ Partial Public Class Form81
                         Dim yy As Integer
                         xx = x2 + hiti * Math.Cos((hr + hr2) / 2.0 / 180 * Math.PI)
                         yy = y2 + hiti * Math.Sin((hr + hr2) / 2.0 / 180 * Math.PI)
-                        pg.DrawString(st2 & "°", fnt1, Brushes.Black, CSng(xx - st2.Length / 2 * 15), CSng(yy - 15))
+                        pg.DrawString(st2 & "°", fnt1, Brushes.Black, CSng(xx - st2.Length / 2 * 15), yy - 15)
 
                         Select Case sen
                             Case 0
@@ -536,7 +536,7 @@ Partial Public Class Form81
                     Dim yy As Integer
                     xx = x2 + hiti * Math.Cos((hr + hr2) / 2.0 / 180 * Math.PI)
                     yy = y2 + hiti * Math.Sin((hr + hr2) / 2.0 / 180 * Math.PI)
-                    pg.DrawString(st2, fntc, Brushes.Black, CSng(xx - st2.Length / 2 * 15 - 10), CSng(yy))
+                    pg.DrawString(st2, fntc, Brushes.Black, CSng(xx - st2.Length / 2 * 15 - 10), yy)
 
                     Select Case sen
                         Case 0
@@ -706,7 +706,7 @@ Partial Public Class Form81
 
                         xx = x2 + hiti * Math.Cos((hr + hr2) / 2.0 / 180 * Math.PI)
                         yy = y2 + hiti * Math.Sin((hr + hr2) / 2.0 / 180 * Math.PI)
-                        g4.DrawString(st2 & "°", fnt1, Brushes.Black, CSng(xx - st2.Length / 2 * 15), CSng(yy - 15))
+                        g4.DrawString(st2 & "°", fnt1, Brushes.Black, CSng(xx - st2.Length / 2 * 15), yy - 15)
 
 
                         Select Case sen
@@ -731,7 +731,7 @@ Partial Public Class Form81
 
                     xx = x2 + hiti * Math.Cos((hr + hr2) / 2.0 / 180 * Math.PI)
                     yy = y2 + hiti * Math.Sin((hr + hr2) / 2.0 / 180 * Math.PI)
-                    g4.DrawString(st2, fntcc, Brushes.Black, CSng(xx - st2.Length / 2 * 15 - 5), CSng(yy - 20))
+                    g4.DrawString(st2, fntcc, Brushes.Black, CSng(xx - st2.Length / 2 * 15 - 5), yy - 20)
 
                     Select Case sen
                         Case 0
@@ -775,7 +775,7 @@ Partial Public Class Form81
                         Dim yy As Integer
                         xx = x2 + hiti * Math.Cos((hr + hr2) / 2.0 / 180 * Math.PI)
                         yy = y2 + hiti * Math.Sin((hr + hr2) / 2.0 / 180 * Math.PI)
-                        g4.DrawString(st2 & "°", fnt1, Brushes.Black, CSng(xx - st2.Length / 2 * 15), CSng(yy - 15))
+                        g4.DrawString(st2 & "°", fnt1, Brushes.Black, CSng(xx - st2.Length / 2 * 15), yy - 15)
 
                         Select Case sen
                             Case 0
@@ -799,7 +799,7 @@ Partial Public Class Form81
                     Dim yy As Integer
                     xx = x2 + hiti * Math.Cos((hr + hr2) / 2.0 / 180 * Math.PI)
                     yy = y2 + hiti * Math.Sin((hr + hr2) / 2.0 / 180 * Math.PI)
-                    g4.DrawString(st2, fntc, Brushes.Black, CSng(xx - st2.Length / 2 * 15 - 10), CSng(yy))
+                    g4.DrawString(st2, fntc, Brushes.Black, CSng(xx - st2.Length / 2 * 15 - 10), yy)
 
                     Select Case sen
                         Case 0

@@ -95,9 +95,9 @@ Partial Public Class Form91
             ' Under binary string comparison this is true when the text starts with a lowercase
             ' a–z, since "{" follows "z". Such labels use fntcc and sit 8 px higher.
             If labelText >= "a" And labelText < "{" Then
-                g.DrawString(labelText, fntcc, Brushes.Black, CType(labelX - halfWidth, Single), CType(labelY - 20, Single))
+                g.DrawString(labelText, fntcc, Brushes.Black, labelX - halfWidth, labelY - 20)
             Else
-                g.DrawString(labelText, fnt1, Brushes.Black, CType(labelX - halfWidth, Single), CType(labelY - 12, Single))
+                g.DrawString(labelText, fnt1, Brushes.Black, labelX - halfWidth, labelY - 12)
             End If
         Else
             ' bai > 0 here. Math.Round rounds halves to even: 70/20 gives "4" and 50/20 gives "2".
@@ -108,9 +108,9 @@ Partial Public Class Form91
             labelText = labelText & unit
             halfWidth = CType(labelText.Length / 2 * 15, Integer)
             If labelText >= "a" And labelText < "{" Then
-                g.DrawString(labelText, fntcc, Brushes.Black, CType(labelX - halfWidth, Single), CType(labelY - 20, Single))
+                g.DrawString(labelText, fntcc, Brushes.Black, labelX - halfWidth, labelY - 20)
             Else
-                g.DrawString(labelText, fnt1, Brushes.Black, CType(labelX - halfWidth, Single), CType(labelY - 12, Single))
+                g.DrawString(labelText, fnt1, Brushes.Black, labelX - halfWidth, labelY - 12)
             End If
         End If
 
@@ -228,13 +228,13 @@ Partial Public Class Form91
                         Else
                             labelX = labelX - 20
                         End If
-                        g.DrawString(labelText, fntcc, Brushes.Black, CType(labelX - halfWidth, Single), CType(labelY - 18, Single))
+                        g.DrawString(labelText, fntcc, Brushes.Black, labelX - halfWidth, labelY - 18)
                         ' The unit is drawn in fnt1 after the fntcc text, assuming 15 px per
                         ' character plus a 2 px gap.
-                        g.DrawString(unit, fnt1, Brushes.Black, CType(labelX - halfWidth + (labelText.Length) * 15 + 2, Single), CType(labelY - 12, Single))
+                        g.DrawString(unit, fnt1, Brushes.Black, CType(labelX - halfWidth + (labelText.Length) * 15 + 2, Single), labelY - 12)
                     Else
                         labelText = sh
-                        textX = CType(labelX - halfWidth, Integer)
+                        textX = labelX - halfWidth
                         rootStart = 0
                         rootEnd = 0
                         ' Draws one character per pass and consumes sh from the front. Each
@@ -242,13 +242,13 @@ Partial Public Class Form91
                         ' clear of the sign. An empty sh draws nothing here.
                         For i As Integer = 1 To labelText.Length
                             If Microsoft.VisualBasic.Left(labelText, 1) = "√" Then
-                                g.DrawString("√", fnt1, Brushes.Black, CType(textX, Single), CType(labelY - 12, Single))
+                                g.DrawString("√", fnt1, Brushes.Black, textX, labelY - 12)
                                 textX = textX + 14 + 5
                                 ' Start of the overline. Only the last "√" counts, and 0 means no
                                 ' root was seen.
                                 rootStart = textX
                             Else
-                                g.DrawString(Microsoft.VisualBasic.Left(labelText, 1), fnt1, Brushes.Black, CType(textX, Single), CType(labelY - 12, Single))
+                                g.DrawString(Microsoft.VisualBasic.Left(labelText, 1), fnt1, Brushes.Black, textX, labelY - 12)
                                 textX = textX + 14
                             End If
 
@@ -260,7 +260,7 @@ Partial Public Class Form91
                             ' last character. For "2√3" starting at x0 it spans x0+33 to x0+54.
                             g.DrawLine(pen2b, rootStart, labelY - 12 + 2, rootEnd, labelY - 12 + 1)
                         End If
-                        g.DrawString(unit, fnt1, Brushes.Black, CType(textX + 5, Single), CType(labelY - 12, Single))
+                        g.DrawString(unit, fnt1, Brushes.Black, textX + 5, labelY - 12)
                     End If
                 End If
                 ' bai must be nonzero here. A zero divisor gives infinity or NaN, and converting
@@ -282,11 +282,11 @@ Partial Public Class Form91
                         labelX = labelX - 20
                     End If
                     If labelText >= "a" And labelText < "{" Then
-                        g.DrawString(labelText, fntcc, Brushes.Black, CType(labelX - halfWidth, Single), CType(labelY - 18, Single))
-                        g.DrawString(unit, fnt1, Brushes.Black, CType(labelX - halfWidth + (labelText.Length) * 15 + 2, Single), CType(labelY - 12, Single))
+                        g.DrawString(labelText, fntcc, Brushes.Black, labelX - halfWidth, labelY - 18)
+                        g.DrawString(unit, fnt1, Brushes.Black, CType(labelX - halfWidth + (labelText.Length) * 15 + 2, Single), labelY - 12)
                     Else
-                        g.DrawString(labelText, fnt1, Brushes.Black, CType(labelX - halfWidth, Single), CType(labelY - 12, Single))
-                        g.DrawString(unit, fnt1, Brushes.Black, CType(labelX - halfWidth + (labelText.Length) * 15, Single), CType(labelY - 12, Single))
+                        g.DrawString(labelText, fnt1, Brushes.Black, labelX - halfWidth, labelY - 12)
+                        g.DrawString(unit, fnt1, Brushes.Black, CType(labelX - halfWidth + (labelText.Length) * 15, Single), labelY - 12)
                     End If
                 End If
                 result = CType(chordLen / bai, Integer)
@@ -303,10 +303,10 @@ Partial Public Class Form91
                     ' ArgumentException.
                     If Microsoft.VisualBasic.Left(labelText, 1) = "#" Then
                         labelText = sh
-                        textX = CType(labelX - halfWidth, Integer)
+                        textX = labelX - halfWidth
                         ' Fraction baseline, 9 px below the anchor's y. Relative to it, the
                         ' numerator sits at -13, the bar at +13 and the denominator at +11.
-                        fracY = CType(labelY - 20 + 11, Integer)
+                        fracY = labelY - 20 + 11
                         labelText = labelText.Remove(0, 1) & " "
                         Dim 分子 As Integer = labelText.IndexOf("/")
                         Dim 分子２ As String = Microsoft.VisualBasic.Left(labelText, 分子)
@@ -321,11 +321,11 @@ Partial Public Class Form91
                         ' A numerator of "0" is shown as a plain 0, and a denominator of "1" shows
                         ' the numerator alone; neither gets a bar.
                         If 分子２ = "0" Then
-                            g.DrawString("0", fnt1, Brushes.Black, CType(textX + 数, Single), CType(fracY, Single))
+                            g.DrawString("0", fnt1, Brushes.Black, textX + 数, fracY)
                             数 = 数 + 15
                             位置 = 位置 + 1
                         ElseIf 分母２ = "1" Then
-                            g.DrawString(分子２, fnt1, Brushes.Black, CType(textX + 数, Single), CType(fracY, Single))
+                            g.DrawString(分子２, fnt1, Brushes.Black, textX + 数, fracY)
                             数 = 数 + 分子２.Length * 15
                             位置 = 位置 + 分子２.ToString.Length
                         Else
@@ -334,8 +334,8 @@ Partial Public Class Form91
                                 ' px character) per missing digit. Example: in 3/12 the 3 moves
                                 ' right by 7.
                                 Dim 数２ As Integer = (分母２.ToString.Length - 分子２.ToString.Length) * 7
-                                g.DrawString(分子２.ToString, fnt1, Brushes.Black, CType(textX + 数 + 5 + 数２, Single), CType(fracY - 13, Single))
-                                g.DrawString(分母２.ToString, fnt1, Brushes.Black, CType(textX + 数 + 5, Single), CType(23 + fracY - 12, Single))
+                                g.DrawString(分子２.ToString, fnt1, Brushes.Black, textX + 数 + 5 + 数２, fracY - 13)
+                                g.DrawString(分母２.ToString, fnt1, Brushes.Black, textX + 数 + 5, 23 + fracY - 12)
                                 数５ = 分母２.ToString.Length * 13 + 5
                                 ' The bar is 13 px per denominator character plus 7, so two digits
                                 ' give 33 px.
@@ -346,7 +346,7 @@ Partial Public Class Form91
                                 ' instead. It shifts 7 px per extra numerator character, plus 2 px
                                 ' more when the numerator contains a root.
                                 Dim 数２ As Integer = (分子２.ToString.Length - 分母２.ToString.Length) * 7
-                                Dim 数３ As Integer = CType(textX + 数 + 5, Integer)
+                                Dim 数３ As Integer = textX + 数 + 5
                                 数４ = 0
                                 Dim 判定1 As Integer = 0
                                 Dim 判定2 As Integer = 0
@@ -357,30 +357,30 @@ Partial Public Class Form91
                                     ' can take a 17 px advance and get an overline over what
                                     ' follows. Only the last root counts.
                                     If 分子２.Substring(i, 1) = "√" Then
-                                        g.DrawString("√", fnt1, Brushes.Black, CType(数３, Single), CType(fracY - 12, Single))
-                                        判定1 = CType(数３ + 15 + 5, Integer)
-                                        数３ = CType(数３ + 15 + 2, Integer)
+                                        g.DrawString("√", fnt1, Brushes.Black, 数３, fracY - 12)
+                                        判定1 = 数３ + 15 + 5
+                                        数３ = 数３ + 15 + 2
                                         数４ = 6
                                         判定3 = 2
                                     Else
-                                        g.DrawString(分子２.Substring(i, 1), fnt1, Brushes.Black, CType(数３, Single), CType(fracY - 13, Single))
-                                        数３ = CType(数３ + 14, Integer)
+                                        g.DrawString(分子２.Substring(i, 1), fnt1, Brushes.Black, 数３, fracY - 13)
+                                        数３ = 数３ + 14
                                     End If
                                 Next
                                 If 数４ = 6 Then
-                                    判定2 = CType(数３ + 5, Integer)
+                                    判定2 = 数３ + 5
                                     ' The overline runs from 20 px after the last root's left edge
                                     ' to 5 px past the end of the numerator.
                                     g.DrawLine(pen2b, 判定1, fracY - 10, 判定2, fracY - 10)
                                 End If
-                                g.DrawString(分母２.ToString, fnt1, Brushes.Black, CType(textX + 数 + 5 + 数２ + 判定3, Single), CType(23 + fracY - 12, Single))
+                                g.DrawString(分母２.ToString, fnt1, Brushes.Black, textX + 数 + 5 + 数２ + 判定3, 23 + fracY - 12)
                                 数５ = 分子２.ToString.Length * 13 + 5
                                 ' 数４ widens the bar by 6 px when the numerator contains a root.
                                 g.DrawLine(pen2b, textX + 数 + 5, 25 + fracY - 12, textX + 数 + 数５ + 7 + 数４, 25 + fracY - 12)
                             End If
                         End If
                         If sen = True Then
-                            g.DrawString(unit, fnt1, Brushes.Black, CType(textX + 数 + 数５ + 7 + 数４ + 5, Single), CType(labelY - 12, Single))
+                            g.DrawString(unit, fnt1, Brushes.Black, textX + 数 + 数５ + 7 + 数４ + 5, labelY - 12)
                         End If
                     Else
                         If sh >= "a" And labelText < "{" Then
@@ -391,20 +391,20 @@ Partial Public Class Form91
                             Else
                                 labelX = labelX - 20 + 10
                             End If
-                            g.DrawString(labelText, fntcc, Brushes.Black, CType(labelX - halfWidth, Single), CType(labelY - 18, Single))
-                            g.DrawString(unit, fnt1, Brushes.Black, CType(labelX - halfWidth + (labelText.Length) * 15 + 2, Single), CType(labelY - 12, Single))
+                            g.DrawString(labelText, fntcc, Brushes.Black, labelX - halfWidth, labelY - 18)
+                            g.DrawString(unit, fnt1, Brushes.Black, CType(labelX - halfWidth + (labelText.Length) * 15 + 2, Single), labelY - 12)
                         Else
                             labelText = sh
-                            textX = CType(labelX - halfWidth, Integer)
+                            textX = labelX - halfWidth
                             rootStart = 0
                             rootEnd = 0
                             For i As Integer = 1 To labelText.Length
                                 If Microsoft.VisualBasic.Left(labelText, 1) = "√" Then
-                                    g.DrawString("√", fnt1, Brushes.Black, CType(textX, Single), CType(labelY - 12, Single))
+                                    g.DrawString("√", fnt1, Brushes.Black, textX, labelY - 12)
                                     textX = textX + 14 + 5
                                     rootStart = textX
                                 Else
-                                    g.DrawString(Microsoft.VisualBasic.Left(labelText, 1), fnt1, Brushes.Black, CType(textX, Single), CType(labelY - 12, Single))
+                                    g.DrawString(Microsoft.VisualBasic.Left(labelText, 1), fnt1, Brushes.Black, textX, labelY - 12)
                                     textX = textX + 14
                                 End If
                                 labelText = labelText.Substring(1)
@@ -414,7 +414,7 @@ Partial Public Class Form91
                                 g.DrawLine(pen2b, rootStart, labelY - 12 + 2, rootEnd, labelY - 12 + 1)
                             End If
                             If sen = True Then
-                                g.DrawString(unit, fnt1, Brushes.Black, CType(textX + 5, Single), CType(labelY - 12, Single))
+                                g.DrawString(unit, fnt1, Brushes.Black, textX + 5, labelY - 12)
                             End If
                         End If
                     End If
@@ -432,11 +432,11 @@ Partial Public Class Form91
                 ' Unlike modori 1, the anchor gets no extra 20 px shift here.
                 If write = True Then
                     If labelText >= "a" And labelText < "{" Then
-                        g.DrawString(labelText, fntcc, Brushes.Black, CType(labelX - halfWidth, Single), CType(labelY - 18, Single))
-                        g.DrawString(unit, fnt1, Brushes.Black, CType(labelX - halfWidth + (labelText.Length) * 15 + 2, Single), CType(labelY - 12, Single))
+                        g.DrawString(labelText, fntcc, Brushes.Black, labelX - halfWidth, labelY - 18)
+                        g.DrawString(unit, fnt1, Brushes.Black, CType(labelX - halfWidth + (labelText.Length) * 15 + 2, Single), labelY - 12)
                     Else
-                        g.DrawString(labelText, fnt1, Brushes.Black, CType(labelX - halfWidth, Single), CType(labelY - 12, Single))
-                        g.DrawString(unit, fnt1, Brushes.Black, CType(labelX - halfWidth + (labelText.Length) * 15, Single), CType(labelY - 12, Single))
+                        g.DrawString(labelText, fnt1, Brushes.Black, labelX - halfWidth, labelY - 12)
+                        g.DrawString(unit, fnt1, Brushes.Black, CType(labelX - halfWidth + (labelText.Length) * 15, Single), labelY - 12)
                     End If
                 End If
                 result = CType(Math.Round(chordLen), Integer)
