@@ -175,7 +175,7 @@ Public Class Form24
         End Select
     End Sub
 
-    Private Sub Form14_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form24_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' A new Bitmap starts transparent, so it is painted white before the grid.
         g.FillRectangle(Brushes.White, 0, 0, 420, 460)
         memori()
