@@ -126,7 +126,7 @@ Partial Public Class Form11
                 st = st.Remove(0, mm + 1) & "   " & "　" & "  "
                 nn = st.IndexOf("#")
                 s = Microsoft.VisualBasic.Left(st, nn)
-                st = st.Remove(0, nn) & "    " & "　" & " " & New String(" "c, gyo.Length + s.Length)
+                st = st.Remove(0, nn) & "    " & "　" & " " & Space(gyo.Length + s.Length)
                 If gyo = "0" Then
                     pg.DrawString("0", fnt, Brushes.Black, xx + xo, yy)
                     xo = xo + 15

@@ -141,7 +141,7 @@ Partial Public Class Form71
                 st = st.Remove(0, aa + 1) + "   " + "　" + "  " '------------↓
                 aa = st.IndexOf("#")
                 s2 = Strings.Left(st, aa)   '分母　　　　　　　　　　　　　　　　　↓分子をカットして
-                st = st.Remove(0, aa) + "    " + "　" + " " + New String(" "c, s1.Length + s2.Length) '分母の部分になる
+                st = st.Remove(0, aa) + "    " + "　" + " " + Space(s1.Length + s2.Length) '分母の部分になる
                 ' A zero numerator draws just 0, and a denominator of 1 draws the numerator
                 ' inline; neither case draws a bar.
                 If s1 = "0" Then
@@ -381,7 +381,7 @@ Partial Public Class Form71
                 st = st.Remove(0, aa + 1) + "   " + "　" + "  " '------------↓
                 aa = st.IndexOf("#")
                 s2 = Strings.Left(st, aa)   '分母　　　　　　　　　　　　　　　　　↓分子をカットして
-                st = st.Remove(0, aa) + "    " + "　" + " " + New String(" "c, s1.Length + s2.Length) '分母の部分になる
+                st = st.Remove(0, aa) + "    " + "　" + " " + Space(s1.Length + s2.Length) '分母の部分になる
                 If s1 = "0" Then
                     g44.DrawString("0", fnt, Brushes.Black, xx + a, yy)
                     a = a + 15

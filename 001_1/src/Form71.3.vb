@@ -117,7 +117,7 @@ Partial Public Class Form71
                 st = st.Remove(0, 1) + " " : su1 = st.IndexOf("/")
                 xx3 = Strings.Left(st, su1)
                 st = st.Remove(0, su1 + 1) + "   　  " : su1 = st.IndexOf("#")
-                xx4 = Strings.Left(st, su1) : st = st.Remove(0, su1) + "    　 " + New String(" "c, xx3.Length + xx4.Length)
+                xx4 = Strings.Left(st, su1) : st = st.Remove(0, su1) + "    　 " + Space(xx3.Length + xx4.Length)
                 ' A zero numerator is drawn as a plain 0, and a denominator of 1 as the numerator
                 ' alone, both inline without a bar.
                 If xx3 = "0" Then
@@ -341,7 +341,7 @@ Partial Public Class Form71
                 st = st.Remove(0, 1) + " " : su1 = st.IndexOf("/")
                 xx3 = Strings.Left(st, su1)
                 st = st.Remove(0, su1 + 1) + "   　  " : su1 = st.IndexOf("#")
-                xx4 = Strings.Left(st, su1) : st = st.Remove(0, su1) + "    　 " + New String(" "c, xx3.Length + xx4.Length)
+                xx4 = Strings.Left(st, su1) : st = st.Remove(0, su1) + "    　 " + Space(xx3.Length + xx4.Length)
                 If xx3 = "0" Then
                     g.DrawString("0", fnt, Brushes.Black, xx + x3, yy)
                     x3 += 15 : x4 += 1

@@ -119,8 +119,7 @@ Partial Public Class Form91
                 st = st.Remove(0, dd + 1) & "   　  "
                 dd = st.IndexOf("#")
                 te2 = Strings.Left(st, dd)
-                st = st.Remove(0, dd) & "    　 "
-                If te1.Length + te2.Length > 11 Then st = st & New String(" "c, te1.Length + te2.Length - 11)
+                st = st.Remove(0, dd) & "    　 " & Space(te1.Length + te2.Length)
                 ' A numerator of "0" is drawn as a single 0, and a denominator of "1" leaves the
                 ' numerator alone; both are inline with no bar.
                 If te1 = "0" Then
@@ -322,8 +321,7 @@ Partial Public Class Form91
                 st = st.Remove(0, dd + 1) & "   　  "
                 dd = st.IndexOf("#")
                 te2 = Strings.Left(st, dd)
-                st = st.Remove(0, dd) & "    　 "
-                If te1.Length + te2.Length > 11 Then st = st & New String(" "c, te1.Length + te2.Length - 11)
+                st = st.Remove(0, dd) & "    　 " & Space(te1.Length + te2.Length)
                 If te1 = "0" Then
                     g44.DrawString("0", fnt, Brushes.Black, xx + s3, yy)
                     s3 = s3 + 11 + 4

@@ -138,7 +138,7 @@ Partial Public Class Form91
                 st = st.Remove(0, k + 1) & Chr(32) & Chr(32) & Chr(32) & "　" & "  "
                 k = st.IndexOf("#")
                 st2 = Strings.Left(st, k)
-                st = st.Remove(0, k) & Chr(32) & Chr(32) & Chr(32) & Chr(32) & "　" & " " & Space(Math.Max(0, st1.Length + st2.Length - 11))
+                st = st.Remove(0, k) & Chr(32) & Chr(32) & Chr(32) & Chr(32) & "　" & " " & Space(st1.Length + st2.Length)
                 ' A numerator of "0" is drawn as a bare 0, and a denominator of "1" as the
                 ' numerator alone; neither gets a bar.
                 If st1 = "0" Then
@@ -384,7 +384,7 @@ Partial Public Class Form91
                 st = st.Remove(0, k + 1) & Chr(32) & Chr(32) & Chr(32) & "　" & "  "
                 k = st.IndexOf("#")
                 st2 = Strings.Left(st, k)
-                st = st.Remove(0, k) & Chr(32) & Chr(32) & Chr(32) & Chr(32) & "　" & " " & Space(Math.Max(0, st1.Length + st2.Length - 11))
+                st = st.Remove(0, k) & Chr(32) & Chr(32) & Chr(32) & Chr(32) & "　" & " " & Space(st1.Length + st2.Length)
                 If st1 = "0" Then
                     g.DrawString("0", fnt, Brushes.Black, xx + sw, yy)
                     sw = sw + 15

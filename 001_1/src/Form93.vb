@@ -290,7 +290,7 @@ Public Class Form93
                 st = st.Remove(0, tura + 1) & "   　  "
                 tura = st.IndexOf("#")
                 Dim tur2 As String = Strings.Left(st, tura)
-                st = st.Remove(0, tura) & "    　 " & New String(" "c, tur.Length + tur2.Length)
+                st = st.Remove(0, tura) & "    　 " & Space(tur.Length + tur2.Length)
                 Dim syaku As Integer
                 If tur = "0" Then
                     g.DrawString("0", fnt, Brushes.Black, xx + kug, yy)
