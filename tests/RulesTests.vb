@@ -32,7 +32,7 @@ Public Class RulesTests
     End Function
 
     Shared Function Perpendicular(form As String, x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer, cx As Integer, cy As Integer) As Integer()
-        Return If(form = "Form71", Forms.Form71.Suisen(x1, y1, x2, y2, cx, cy), Forms.Form91.Suisen(x1, y1, x2, y2, cx, cy))
+        Return CallByName(CallByName(Forms, form, CallType.Get), "Suisen", CallType.Method, x1, y1, x2, y2, cx, cy)
     End Function
 
     ' Tkten: the foot of the perpendicular from (x3, y3) to the line through the first two points.
@@ -54,6 +54,8 @@ Public Class RulesTests
     <InlineData("Form91", 0, 0, 10, 10, 5, 5)>
     <InlineData("Form91", 5, 0, 15, 10, 5, 0)>
     <InlineData("Form91", 3, 0, 3, 9, 3, 4)>
+    <InlineData("Form11", 3, 0, 3, 9, 3, 4)>
+    <InlineData("Form81", 3, 0, 3, 9, 3, 4)>
     Sub Suisen_gives_a_point_on_the_perpendicular(form As String, x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer, cx As Integer, cy As Integer)
         Dim p = Perpendicular(form, x1, y1, x2, y2, cx, cy)
         Assert.False(p(1) = cx AndAlso p(2) = cy)

@@ -109,6 +109,25 @@ Public Class UnitFormTests
         AssertProblem(f, n, Function() f.monnum, f.monkotas, first, last)
     End Sub
 
+    ' Problem 2's speeds are per minute, so its graph's speed axis reads (m/分).
+    <Fact>
+    Sub Form91_problem2_graph_labels_the_speed_axis_per_minute()
+        Dim f = Forms.Form91
+        f.Show()
+        Click(f, "Button2")
+        Dim expected As New Bitmap(80, 16)
+        Using g = Graphics.FromImage(expected), font As New Font("ＭＳ Ｐゴシック", 12)
+            g.FillRectangle(Brushes.White, 0, 0, 80, 16)
+            g.DrawString("(m/分)", font, Brushes.Black, 0, 0)
+        End Using
+        Dim shown = CType(f.PictureBox1.Image, Bitmap)
+        For x = 0 To 79
+            For y = 0 To 15
+                Assert.Equal(expected.GetPixel(x, y).GetBrightness() < 0.5, shown.GetPixel(750 + x, 103 + y).GetBrightness() < 0.5)
+            Next
+        Next
+    End Sub
+
     <Fact>
     Sub Form91_answer_button()
         AssertAnswers(Function() Forms.Form91, 3)

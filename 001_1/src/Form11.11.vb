@@ -163,8 +163,8 @@ Partial Public Class Form11
         Dim cp(2) As Integer
 
         If (x1 = x2) Then
-            sx = cx
-            sy = cy + 100
+            sx = cx + 100
+            sy = cy
         ElseIf (x1 = cx) Then
             sx = x2
             sy = (x1 - x2) * (x2 - cx) / (y2 - y1) + cy

@@ -225,8 +225,8 @@ Partial Public Class Form81
 
 
         If x1 = x2 Then
-            w = cx
-            v = cy + 100
+            w = cx + 100
+            v = cy
         Else
             If x1 = cx Then
                 w = x2

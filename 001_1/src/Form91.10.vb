@@ -579,7 +579,7 @@ Lend2:
             End If
 
         Next
-        g2.DrawString("(m/秒)", fntt, Brushes.Black, 50, 150 - 17)
+        g2.DrawString("(m/分)", fntt, Brushes.Black, 50, 150 - 17)
 
         x(1) = 0 : y(1) = 0
         x(2) = rnd.Next(3, 7) * 5 : y(2) = rnd.Next(15, 21) * 500
