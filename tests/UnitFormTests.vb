@@ -110,6 +110,7 @@ Public Class UnitFormTests
     End Sub
 
     ' Problem 2's speeds are per minute, so its graph's speed axis reads (m/分).
+    ' The label sits at (50, 133) of the graph, which is copied into the picture at (700, -30).
     <Fact>
     Sub Form91_problem2_graph_labels_the_speed_axis_per_minute()
         Dim f = Forms.Form91
